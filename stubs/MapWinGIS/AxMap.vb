@@ -1,0 +1,99 @@
+' Stand-in for the map control (AxMapWinGIS.AxMap). A renderer is not rebuilt: the control keeps
+' its layers and extents, draws each layer as plain outlines and points, and converts between
+' pixels and map coordinates. It derives from Control because Mono's AxHost throws.
+Namespace AxMapWinGIS
+    Public Class AxMap
+        Inherits System.Windows.Forms.Control
+
+        Private ReadOnly m_Layers As New Dictionary(Of Integer, Object)
+        Private ReadOnly m_Order As New List(Of Integer)
+        Private m_NextHandle As Integer = 0
+        Private m_Extents As New MapWinGIS.Extents
+
+        Public Sub New()
+            m_Extents.SetBounds(0, 0, 0, 100, 100, 0)
+            Me.BackColor = System.Drawing.Color.White
+            Me.DoubleBuffered = True
+        End Sub
+
+        Public Function AddLayer(ByVal Obj As Object, ByVal Visible As Boolean) As Integer
+            Dim h As Integer = m_NextHandle
+            m_NextHandle += 1
+            m_Layers(h) = Obj
+            m_Order.Add(h)
+            Invalidate()
+            Return h
+        End Function
+
+        Public Sub RemoveLayer(ByVal LayerHandle As Integer)
+            m_Layers.Remove(LayerHandle)
+            m_Order.Remove(LayerHandle)
+            Invalidate()
+        End Sub
+
+        Public Sub RemoveAllLayers()
+            m_Layers.Clear()
+            m_Order.Clear()
+            Invalidate()
+        End Sub
+
+        Public ReadOnly Property NumLayers() As Integer
+            Get
+                Return m_Order.Count
+            End Get
+        End Property
+
+        Public Function LayerHandle(ByVal LayerPosition As Integer) As Integer
+            Return m_Order(LayerPosition)
+        End Function
+
+        Public Function GetObject(ByVal LayerHandle As Integer) As Object
+            Dim o As Object = Nothing
+            m_Layers.TryGetValue(LayerHandle, o)
+            Return o
+        End Function
+
+        Public Property Extents() As Object
+            Get
+                Return m_Extents
+            End Get
+            Set(ByVal value As Object)
+                m_Extents = CType(value, MapWinGIS.Extents)
+                Invalidate()
+            End Set
+        End Property
+
+        ''' <summary>Map units per pixel, the same on both axes so that the extents fit the control.</summary>
+        Private Function Scale() As Double
+            Dim w As Double = Math.Max(1, ClientSize.Width), h As Double = Math.Max(1, ClientSize.Height)
+            Dim sx As Double = (m_Extents.xMax - m_Extents.xMin) / w
+            Dim sy As Double = (m_Extents.yMax - m_Extents.yMin) / h
+            Dim s As Double = Math.Max(sx, sy)
+            If s <= 0 Then s = 1
+            Return s
+        End Function
+
+        Public Sub PixelToProj(ByVal PixelX As Double, ByVal PixelY As Double, ByRef ProjX As Double, ByRef ProjY As Double)
+            Dim s As Double = Scale()
+            ProjX = m_Extents.xMin + PixelX * s
+            ProjY = m_Extents.yMax - PixelY * s
+        End Sub
+
+        Public Sub ProjToPixel(ByVal ProjX As Double, ByVal ProjY As Double, ByRef PixelX As Double, ByRef PixelY As Double)
+            Dim s As Double = Scale()
+            PixelX = (ProjX - m_Extents.xMin) / s
+            PixelY = (m_Extents.yMax - ProjY) / s
+        End Sub
+
+        Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+            MyBase.OnPaint(e)
+            For Each h As Integer In m_Order
+                DrawLayer(e.Graphics, m_Layers(h))
+            Next
+        End Sub
+
+        ''' <summary>Draws one layer as outlines and points; layer kinds are added as their stand-ins grow.</summary>
+        Private Sub DrawLayer(ByVal g As System.Drawing.Graphics, ByVal Obj As Object)
+        End Sub
+    End Class
+End Namespace

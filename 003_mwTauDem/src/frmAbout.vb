@@ -8,6 +8,6 @@ Friend Class frmAbout
 
     Private Sub frmAbout_Load(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles MyBase.Load
 
-        lblVersion.Text = "Version " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
+        lblVersion.Text = "Version " & Me.GetType().Assembly.GetName().Version.Major & "." & Me.GetType().Assembly.GetName().Version.Minor & "." & Me.GetType().Assembly.GetName().Version.Revision
     End Sub
 End Class

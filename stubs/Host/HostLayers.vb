@@ -1,0 +1,181 @@
+' Stand-in for the host application's layers: each file added becomes a MapWinGIS object on the
+' map control stand-in, listed in the main window's layer list.
+Imports MapWindow.Interfaces
+
+Public Class HostLayer
+    Implements Layer
+    Private ReadOnly m_Handle As Integer
+    Private ReadOnly m_FileName As String
+    Private ReadOnly m_Object As Object
+    Private ReadOnly m_Type As eLayerType
+    Private m_Name As String
+    Private m_Visible As Boolean = True
+
+    Public Sub New(ByVal Handle As Integer, ByVal FileName As String, ByVal Name As String, ByVal Obj As Object, ByVal LayerType As eLayerType)
+        m_Handle = Handle : m_FileName = FileName : m_Name = Name : m_Object = Obj : m_Type = LayerType
+    End Sub
+    Public ReadOnly Property Handle() As Integer Implements Layer.Handle
+        Get
+            Return m_Handle
+        End Get
+    End Property
+    Public Property Name() As String Implements Layer.Name
+        Get
+            Return m_Name
+        End Get
+        Set(ByVal value As String)
+            m_Name = value
+        End Set
+    End Property
+    Public ReadOnly Property FileName() As String Implements Layer.FileName
+        Get
+            Return m_FileName
+        End Get
+    End Property
+    Public ReadOnly Property LayerType() As eLayerType Implements Layer.LayerType
+        Get
+            Return m_Type
+        End Get
+    End Property
+    Public Property Visible() As Boolean Implements Layer.Visible
+        Get
+            Return m_Visible
+        End Get
+        Set(ByVal value As Boolean)
+            m_Visible = value
+        End Set
+    End Property
+    Public Function GetObject() As Object Implements Layer.GetObject
+        Return m_Object
+    End Function
+    Public Overrides Function ToString() As String
+        Return m_Name
+    End Function
+End Class
+
+Friend Class HostLayers
+    Implements Layers
+    Private ReadOnly m_Host As MainForm
+    Private m_Current As Integer = -1
+
+    Public Sub New(ByVal Host As MainForm)
+        m_Host = Host
+    End Sub
+
+    Private ReadOnly Property All() As IEnumerable(Of HostLayer)
+        Get
+            Return m_Host.LayerList.Items.Cast(Of HostLayer)()
+        End Get
+    End Property
+
+    Public Function Add(ByVal Filename As String) As Layer Implements Layers.Add
+        Return Add(Filename, IO.Path.GetFileNameWithoutExtension(Filename))
+    End Function
+
+    ''' <summary>Opens the file by its extension (.shp, .asc or an image), adds it to the map and tells the plug-ins.</summary>
+    Public Function Add(ByVal Filename As String, ByVal LayerName As String) As Layer Implements Layers.Add
+        Dim obj As Object = Nothing
+        Dim lt As eLayerType = eLayerType.Invalid
+        Select Case IO.Path.GetExtension(Filename).ToLowerInvariant()
+            Case ".shp"
+                Dim sf As New MapWinGIS.Shapefile()
+                If Not sf.Open(Filename) Then Return Nothing
+                obj = sf
+                Select Case sf.ShapefileType
+                    Case MapWinGIS.ShpfileType.SHP_POINT, MapWinGIS.ShpfileType.SHP_POINTM, MapWinGIS.ShpfileType.SHP_POINTZ, MapWinGIS.ShpfileType.SHP_MULTIPOINT, MapWinGIS.ShpfileType.SHP_MULTIPOINTM, MapWinGIS.ShpfileType.SHP_MULTIPOINTZ
+                        lt = eLayerType.PointShapefile
+                    Case MapWinGIS.ShpfileType.SHP_POLYLINE, MapWinGIS.ShpfileType.SHP_POLYLINEM, MapWinGIS.ShpfileType.SHP_POLYLINEZ
+                        lt = eLayerType.LineShapefile
+                    Case MapWinGIS.ShpfileType.SHP_POLYGON, MapWinGIS.ShpfileType.SHP_POLYGONM, MapWinGIS.ShpfileType.SHP_POLYGONZ
+                        lt = eLayerType.PolygonShapefile
+                End Select
+            Case ".asc"
+                Dim g As New MapWinGIS.Grid()
+                If Not g.Open(Filename) Then Return Nothing
+                obj = g : lt = eLayerType.Grid
+            Case ".bmp", ".jpg", ".jpeg", ".png", ".gif", ".tif", ".tiff"
+                Dim im As New MapWinGIS.Image()
+                If Not im.Open(Filename) Then Return Nothing
+                obj = im : lt = eLayerType.Image
+            Case Else
+                Return Nothing
+        End Select
+        Dim h As Integer = m_Host.Map.AddLayer(obj, True)
+        Dim l As New HostLayer(h, Filename, LayerName, obj, lt)
+        m_Host.LayerList.Items.Add(l)
+        If m_Host.LayerList.Items.Count = 1 Then ZoomTo(obj)
+        m_Host.Project.Modified = True
+        CurrentLayer = h
+        For Each p As IPlugin In m_Host.PluginList.ToArray()
+            p.LayersAdded(New Layer() {l})
+        Next
+        Return l
+    End Function
+
+    ''' <summary>Sets the view to the extents of a layer object that has them.</summary>
+    Private Sub ZoomTo(ByVal Obj As Object)
+        Try
+            Dim ext As Object = Obj.Extents
+            If ext IsNot Nothing Then m_Host.View.Extents = ext
+        Catch ex As MissingMemberException
+        End Try
+    End Sub
+
+    Public Function Remove(ByVal LayerHandle As Integer) As Boolean Implements Layers.Remove
+        Dim l As HostLayer = Item(LayerHandle)
+        If l Is Nothing Then Return False
+        m_Host.LayerList.Items.Remove(l)
+        m_Host.Map.RemoveLayer(LayerHandle)
+        If m_Current = LayerHandle Then m_Current = If(m_Host.LayerList.Items.Count > 0, All.Last().Handle, -1)
+        m_Host.Project.Modified = True
+        For Each p As IPlugin In m_Host.PluginList.ToArray()
+            p.LayerRemoved(LayerHandle)
+        Next
+        Return True
+    End Function
+
+    Public Sub Clear() Implements Layers.Clear
+        m_Host.LayerList.Items.Clear()
+        m_Host.Map.RemoveAllLayers()
+        m_Current = -1
+        For Each p As IPlugin In m_Host.PluginList.ToArray()
+            p.LayersCleared()
+        Next
+    End Sub
+
+    Default Public ReadOnly Property Item(ByVal LayerHandle As Integer) As Layer Implements Layers.Item
+        Get
+            Return All.FirstOrDefault(Function(l) l.Handle = LayerHandle)
+        End Get
+    End Property
+
+    ''' <summary>The selected layer's handle; setting it selects the layer in the list and calls LayerSelected.</summary>
+    Public Property CurrentLayer() As Integer Implements Layers.CurrentLayer
+        Get
+            Return m_Current
+        End Get
+        Set(ByVal value As Integer)
+            m_Current = value
+            Dim l As HostLayer = Item(value)
+            If l IsNot Nothing AndAlso m_Host.LayerList.SelectedItem IsNot l Then m_Host.LayerList.SelectedItem = l
+            For Each p As IPlugin In m_Host.PluginList.ToArray()
+                p.LayerSelected(value)
+            Next
+        End Set
+    End Property
+
+    Public ReadOnly Property NumLayers() As Integer Implements Layers.NumLayers
+        Get
+            Return m_Host.LayerList.Items.Count
+        End Get
+    End Property
+
+    Public Function GetHandle(ByVal GlobalPosition As Integer) As Integer Implements Layers.GetHandle
+        If GlobalPosition < 0 OrElse GlobalPosition >= NumLayers Then Return -1
+        Return CType(m_Host.LayerList.Items(GlobalPosition), HostLayer).Handle
+    End Function
+
+    Public Function IsValidHandle(ByVal LayerHandle As Integer) As Boolean Implements Layers.IsValidHandle
+        Return Item(LayerHandle) IsNot Nothing
+    End Function
+End Class

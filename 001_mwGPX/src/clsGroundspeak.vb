@@ -61,8 +61,8 @@ Public Class clsGroundspeakCache
             "<container>" & container & "</container>" & vbLf & "<difficulty>" & difficulty & "</difficulty>" & _
             vbLf & "<terrain>" & terrain & "</terrain>" & vbLf & "<short_description>" & short_description & "</short_description>" & _
             vbLf & "<long_description>" & long_description & "</long_description>" & vbLf & "<encoded_hints>" & _
-            encoded_hints & "</encoded_hints>" & vbLf & "<logs>" & logs.ToString & "</logs>" & _
-            vbLf & "<travelbugs>" & travelbugs & "</travelbugs>" & vbLf
+            encoded_hints & "</encoded_hints>" & vbLf & "<logs>" & String.Join("", logs) & "</logs>" & _
+            vbLf & "<travelbugs>" & travelbugs & "</travelbugs>" & vbLf & "</groundspeak:cache>" & vbLf
     End Function
 End Class
 ''' <summary>
@@ -94,6 +94,6 @@ Public Class clsGroundspeakLog
                 "<groundspeak:date>" & logdate & "</groundspeak:date>" & vbLf & _
                 "<groundspeak:type>" & logtype & "</groundspeak:type>" & vbLf & _
                 "<groundspeak:finder id=" & Chr(34) & logfinderid & Chr(34) & ">" & logfinder & "</groundspeak:finder>" & vbLf & _
-                "<groundspeak:text>" & logtext & "</groundspeak:text>" & vbLf
+                "<groundspeak:text>" & logtext & "</groundspeak:text>" & vbLf & "</groundspeak:log>" & vbLf
     End Function
 End Class

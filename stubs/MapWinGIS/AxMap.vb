@@ -92,8 +92,27 @@ Namespace AxMapWinGIS
             Next
         End Sub
 
-        ''' <summary>Draws one layer as outlines and points; layer kinds are added as their stand-ins grow.</summary>
+        ''' <summary>Draws one layer as outlines and points; layer kinds are added as their stand-ins grow.
+        ''' A shapefile: polylines and polygons as outlines, points and multipoints as small marks.</summary>
         Private Sub DrawLayer(ByVal g As System.Drawing.Graphics, ByVal Obj As Object)
+            Dim sf As MapWinGIS.Shapefile = TryCast(Obj, MapWinGIS.Shapefile)
+            If sf Is Nothing Then Return
+            For Each s As MapWinGIS.ShpShape In sf.Shapes
+                Dim pts(s.X.Count - 1) As System.Drawing.PointF, px, py As Double
+                For i As Integer = 0 To pts.Length - 1
+                    ProjToPixel(s.X(i), s.Y(i), px, py)
+                    pts(i) = New System.Drawing.PointF(CSng(px), CSng(py))
+                Next
+                If s.Parts.Count = 0 Then
+                    For Each p As System.Drawing.PointF In pts
+                        g.FillRectangle(System.Drawing.Brushes.Black, p.X - 2, p.Y - 2, 4, 4)
+                    Next
+                End If
+                For k As Integer = 0 To s.Parts.Count - 1
+                    Dim last As Integer = If(k + 1 < s.Parts.Count, s.Parts(k + 1), pts.Length)
+                    If last - s.Parts(k) >= 2 Then g.DrawLines(System.Drawing.Pens.Black, pts.Skip(s.Parts(k)).Take(last - s.Parts(k)).ToArray())
+                Next
+            Next
         End Sub
     End Class
 End Namespace

@@ -1,4 +1,6 @@
-' Stand-in for MapWinGIS.Shapefile: reads and writes ESRI shapefiles (.shp, .shx, .dbf).
+' Stand-in for MapWinGIS.Shapefile: reads and writes ESRI shapefiles (.shp, .shx, .dbf) of points,
+' multipoints, polylines and polygons, with Z and M. The shapes stay in memory as ShpShape records,
+' the attribute table as a DbfTable (Dbf.vb).
 Namespace MapWinGIS
     Public Enum ShpfileType
         SHP_NULLSHAPE = 0
@@ -16,21 +18,76 @@ Namespace MapWinGIS
         SHP_MULTIPOINTM = 28
     End Enum
 
+    Public Enum FieldType
+        STRING_FIELD = 0
+        INTEGER_FIELD = 1
+        DOUBLE_FIELD = 2
+    End Enum
+
+    ''' <summary>One attribute column; it shares its definition with the shapefile's table.</summary>
+    Public Class Field
+        Friend Def As New DbfField("", "C"c, 10, 0)
+
+        Public ReadOnly Property Name() As String
+            Get
+                Return Def.Name
+            End Get
+        End Property
+
+        ''' <summary>C, L and D read as text, N without decimals as integer, other N and F as double.</summary>
+        Public ReadOnly Property Type() As FieldType
+            Get
+                If Def.Type = "N"c AndAlso Def.Decimals = 0 Then Return FieldType.INTEGER_FIELD
+                If Def.Type = "N"c OrElse Def.Type = "F"c Then Return FieldType.DOUBLE_FIELD
+                Return FieldType.STRING_FIELD
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>One shape record: Parts holds the index of each part's first point (empty for points).</summary>
+    Friend Class ShpShape
+        Public ShapeType As ShpfileType
+        Public ReadOnly Parts As New List(Of Integer)
+        Public ReadOnly X, Y, Z, M As New List(Of Double)
+    End Class
+
     Public Class Shapefile
         Private m_Filename As String = ""
         Private m_Type As ShpfileType = ShpfileType.SHP_NULLSHAPE
+        Friend ReadOnly Shapes As New List(Of ShpShape)
+        Friend Table As New DbfTable
 
         Public Function Open(ByVal ShapefileName As String, Optional ByVal cBack As ICallback = Nothing) As Boolean
             If Not IO.File.Exists(ShapefileName) Then Return False
-            Using r As New IO.BinaryReader(IO.File.OpenRead(ShapefileName))
-                r.BaseStream.Position = 32
-                m_Type = CType(r.ReadInt32(), ShpfileType)
-            End Using
+            Shapes.Clear()
+            Try
+                Using r As New IO.BinaryReader(IO.File.OpenRead(ShapefileName))
+                    r.BaseStream.Position = 24
+                    Dim fileEnd As Long = Math.Min(2L * BE(r.ReadInt32()), r.BaseStream.Length)
+                    r.BaseStream.Position = 32
+                    m_Type = CType(r.ReadInt32(), ShpfileType)
+                    r.BaseStream.Position = 100
+                    Do While r.BaseStream.Position + 8 <= fileEnd
+                        r.ReadInt32()
+                        Dim len As Long = 2L * BE(r.ReadInt32())
+                        Dim recEnd As Long = r.BaseStream.Position + len
+                        Shapes.Add(ReadShape(r, recEnd))
+                        r.BaseStream.Position = recEnd
+                    Loop
+                End Using
+                Dim dbf As String = IO.Path.ChangeExtension(ShapefileName, ".dbf")
+                Table = If(IO.File.Exists(dbf), DbfTable.Read(dbf), New DbfTable)
+            Catch ex As Exception When TypeOf ex Is IO.IOException OrElse TypeOf ex Is ArgumentException
+                Return False
+            End Try
             m_Filename = ShapefileName
             Return True
         End Function
 
         Public Function Close() As Boolean
+            Shapes.Clear()
+            Table = New DbfTable
+            m_Filename = ""
             Return True
         End Function
 
@@ -45,5 +102,146 @@ Namespace MapWinGIS
                 Return m_Type
             End Get
         End Property
+
+        Public ReadOnly Property NumShapes() As Integer
+            Get
+                Return Shapes.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property NumFields() As Integer
+            Get
+                Return Table.Fields.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property Field(ByVal FieldIndex As Integer) As Field
+            Get
+                If FieldIndex < 0 OrElse FieldIndex >= Table.Fields.Count Then Return Nothing
+                Return New Field With {.Def = Table.Fields(FieldIndex)}
+            End Get
+        End Property
+
+        Public ReadOnly Property Extents() As Extents
+            Get
+                Dim b As Double() = Bounds(Shapes)
+                Dim e As New Extents
+                e.SetBounds(b(0), b(1), b(4), b(2), b(3), b(5))
+                Return e
+            End Get
+        End Property
+
+        ''' <summary>Writes the shapes to ShapefileName and its .shx, and the table to its .dbf.</summary>
+        Friend Sub Write(ByVal ShapefileName As String)
+            Dim recs As List(Of Byte()) = Shapes.Select(AddressOf ShapeBytes).ToList()
+            Using shp As New IO.BinaryWriter(IO.File.Create(ShapefileName)),
+                  shx As New IO.BinaryWriter(IO.File.Create(IO.Path.ChangeExtension(ShapefileName, ".shx")))
+                WriteHeader(shp, 100 + recs.Sum(Function(r) 8 + r.Length))
+                WriteHeader(shx, 100 + 8 * recs.Count)
+                Dim offset As Integer = 100
+                For i As Integer = 0 To recs.Count - 1
+                    shx.Write(BE(offset \ 2)) : shx.Write(BE(recs(i).Length \ 2))
+                    shp.Write(BE(i + 1)) : shp.Write(BE(recs(i).Length \ 2)) : shp.Write(recs(i))
+                    offset += 8 + recs(i).Length
+                Next
+            End Using
+            Table.Write(IO.Path.ChangeExtension(ShapefileName, ".dbf"))
+        End Sub
+
+        Private Sub WriteHeader(ByVal w As IO.BinaryWriter, ByVal Length As Integer)
+            w.Write(BE(9994)) : w.Write(New Byte(19) {}) : w.Write(BE(Length \ 2))
+            w.Write(1000) : w.Write(CInt(m_Type))
+            Dim b As Double() = Bounds(Shapes)
+            For Each k As Integer In {0, 1, 2, 3, 4, 5, 6, 7}
+                w.Write(b(k))
+            Next
+        End Sub
+
+        Private Shared Function BE(ByVal v As Integer) As Integer
+            Return Net.IPAddress.HostToNetworkOrder(v)
+        End Function
+
+        Private Shared Function HasZ(ByVal t As ShpfileType) As Boolean
+            Return t > 10 AndAlso t < 20
+        End Function
+
+        ''' <summary>The Z and M lists a record of this type carries, in file order.</summary>
+        Private Shared Function Measures(ByVal s As ShpShape) As List(Of Double)()
+            If HasZ(s.ShapeType) Then Return {s.Z, s.M}
+            If s.ShapeType > 20 Then Return {s.M}
+            Return {}
+        End Function
+
+        Private Shared Function ReadShape(ByVal r As IO.BinaryReader, ByVal recEnd As Long) As ShpShape
+            Dim s As New ShpShape With {.ShapeType = CType(r.ReadInt32(), ShpfileType)}
+            Dim kind As Integer = s.ShapeType Mod 10, n As Integer = 1
+            If s.ShapeType = ShpfileType.SHP_NULLSHAPE Then Return s
+            If kind <> 1 Then
+                r.ReadBytes(32)
+                Dim nParts As Integer = If(kind = 8, 0, r.ReadInt32())
+                n = r.ReadInt32()
+                For i As Integer = 1 To nParts
+                    s.Parts.Add(r.ReadInt32())
+                Next
+            End If
+            For i As Integer = 1 To n
+                s.X.Add(r.ReadDouble()) : s.Y.Add(r.ReadDouble())
+            Next
+            ' Z types may leave out their M values; the missing ones read as 0.
+            For Each lst As List(Of Double) In Measures(s)
+                If recEnd - r.BaseStream.Position >= If(kind = 1, 0, 16) + 8 * n Then
+                    If kind <> 1 Then r.ReadBytes(16)
+                    For i As Integer = 1 To n
+                        lst.Add(r.ReadDouble())
+                    Next
+                Else
+                    lst.AddRange(New Double(n - 1) {})
+                End If
+            Next
+            Return s
+        End Function
+
+        Private Shared Function ShapeBytes(ByVal s As ShpShape) As Byte()
+            Using ms As New IO.MemoryStream, w As New IO.BinaryWriter(ms)
+                w.Write(CInt(s.ShapeType))
+                Dim kind As Integer = s.ShapeType Mod 10, n As Integer = s.X.Count
+                If s.ShapeType <> ShpfileType.SHP_NULLSHAPE Then
+                    Dim b As Double() = Bounds({s})
+                    If kind <> 1 Then
+                        For k As Integer = 0 To 3
+                            w.Write(b(k))
+                        Next
+                        If kind <> 8 Then w.Write(s.Parts.Count)
+                        w.Write(n)
+                        s.Parts.ForEach(AddressOf w.Write)
+                    End If
+                    For i As Integer = 0 To n - 1
+                        w.Write(s.X(i)) : w.Write(s.Y(i))
+                    Next
+                    For Each lst As List(Of Double) In Measures(s)
+                        Dim k As Integer = If(lst Is s.Z, 4, 6)
+                        If kind <> 1 Then w.Write(b(k)) : w.Write(b(k + 1))
+                        For i As Integer = 0 To n - 1
+                            w.Write(If(i < lst.Count, lst(i), 0.0))
+                        Next
+                    Next
+                End If
+                w.Flush()
+                Return ms.ToArray()
+            End Using
+        End Function
+
+        ''' <summary>xMin, yMin, xMax, yMax, zMin, zMax, mMin, mMax of the shapes' points (zeros when none).</summary>
+        Private Shared Function Bounds(ByVal list As IEnumerable(Of ShpShape)) As Double()
+            Dim b As Double() = {Double.MaxValue, Double.MaxValue, Double.MinValue, Double.MinValue, Double.MaxValue, Double.MinValue, Double.MaxValue, Double.MinValue}
+            For Each s As ShpShape In list
+                For Each v As Tuple(Of List(Of Double), Integer, Integer) In {Tuple.Create(s.X, 0, 2), Tuple.Create(s.Y, 1, 3), Tuple.Create(s.Z, 4, 5), Tuple.Create(s.M, 6, 7)}
+                    For Each d As Double In v.Item1
+                        b(v.Item2) = Math.Min(b(v.Item2), d) : b(v.Item3) = Math.Max(b(v.Item3), d)
+                    Next
+                Next
+            Next
+            Return b.Select(Function(d) If(Math.Abs(d) = Double.MaxValue, 0.0, d)).ToArray()
+        End Function
     End Class
 End Namespace

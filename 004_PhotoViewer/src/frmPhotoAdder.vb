@@ -250,8 +250,8 @@ Public Class frmPhotoAdder
             NewFileName = System.IO.Path.GetFileName(existingFileName)
             ' If a file of the same name is already in the image folder, nothing is copied. The
             ' record then refers to that existing file, and the user is only warned.
-            If Not System.IO.File.Exists(imageLocation + "\" + NewFileName) Then
-                System.IO.File.Copy(existingFileName, imageLocation + "\" + NewFileName)
+            If Not System.IO.File.Exists(System.IO.Path.Combine(imageLocation, NewFileName)) Then
+                System.IO.File.Copy(existingFileName, System.IO.Path.Combine(imageLocation, NewFileName))
             Else
                 MsgBox("Warning: " & Chr(13) & _
                        NewFileName & _

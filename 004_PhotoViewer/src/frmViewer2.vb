@@ -1100,7 +1100,7 @@ FinalizeInit:
             If pnlPboxScroll.Height > 0 Then
                 ' The extension is appended here, so File_Name holds the name without ".JPG".
                 ' "abc" becomes imageLocation\abc.JPG.
-                imageName = globalVariables.imageLocation & "\" & filename & ".JPG"
+                imageName = System.IO.Path.Combine(globalVariables.imageLocation, filename & ".JPG")
 
                 'Either view the whole photograph, or view at full size and use scrollbars
                 If ckboxChangePhotoView.CheckState = CheckState.Checked Then

@@ -2,7 +2,7 @@
 ' map control stand-in, listed in the main window's layer list.
 Imports MapWindow.Interfaces
 
-Public Class HostLayer
+Partial Public Class HostLayer
     Implements Layer
     Private ReadOnly m_Handle As Integer
     Private ReadOnly m_FileName As String
@@ -101,7 +101,7 @@ Friend Class HostLayers
                 Return Nothing
         End Select
         Dim h As Integer = m_Host.Map.AddLayer(obj, True)
-        Dim l As New HostLayer(h, Filename, LayerName, obj, lt)
+        Dim l As New HostLayer(h, Filename, LayerName, obj, lt) With {.Owner = m_Host}
         m_Host.LayerList.Items.Add(l)
         If m_Host.LayerList.Items.Count = 1 Then ZoomTo(obj)
         m_Host.Project.Modified = True

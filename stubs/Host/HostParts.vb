@@ -170,7 +170,7 @@ Friend Class HostToolbarButton
     End Property
 End Class
 
-Friend Class HostToolbar
+Partial Friend Class HostToolbar
     Implements Toolbar
     Private ReadOnly m_Host As MainForm
     Private ReadOnly m_Buttons As New Dictionary(Of String, HostToolbarButton)
@@ -274,7 +274,7 @@ Friend Class HostProject
     End Property
 End Class
 
-Friend Class HostView
+Partial Friend Class HostView
     Implements View
     Private ReadOnly m_Host As MainForm
     Public Sub New(ByVal Host As MainForm)

@@ -3,7 +3,7 @@
 ' control stand-in whose mouse events go to MapMouseDown/Up/Move, and a project file of its own.
 Imports MapWindow.Interfaces
 
-Public Class MainForm
+Partial Public Class MainForm
     Inherits Form
     Implements IMapWin
 
@@ -65,6 +65,8 @@ Public Class MainForm
         AddHandler Map.MouseDown, Sub(s, e) ForEachPlugin(Sub(p, ByRef h) p.MapMouseDown(ButtonCode(e.Button), ShiftCode(), e.X, e.Y, h))
         AddHandler Map.MouseUp, Sub(s, e) ForEachPlugin(Sub(p, ByRef h) p.MapMouseUp(ButtonCode(e.Button), ShiftCode(), e.X, e.Y, h))
         AddHandler Map.MouseMove, AddressOf Map_MouseMove
+        AddHandler Map.MouseDown, AddressOf Map_SelectDown
+        AddHandler Map.MouseUp, AddressOf Map_SelectUp
     End Sub
 
 #Region "Plug-ins"
@@ -177,6 +179,7 @@ Public Class MainForm
     ''' <summary>Writes the project file: the layers in order and each plug-in's settings string.</summary>
     Public Sub SaveProject(ByVal FileName As String)
         m_Project.FileName = FileName
+        IO.Directory.SetCurrentDirectory(IO.Path.GetDirectoryName(IO.Path.GetFullPath(FileName)))
         Dim doc As New Xml.XmlDocument()
         Dim root As Xml.XmlElement = doc.AppendChild(doc.CreateElement("HostProject"))
         For Each l As HostLayer In LayerList.Items
@@ -201,6 +204,7 @@ Public Class MainForm
         doc.Load(FileName)
         m_Layers.Clear()
         m_Project.FileName = FileName
+        IO.Directory.SetCurrentDirectory(IO.Path.GetDirectoryName(IO.Path.GetFullPath(FileName)))
         For Each el As Xml.XmlElement In doc.DocumentElement.SelectNodes("Layer")
             m_Layers.Add(el.GetAttribute("File"), el.GetAttribute("Name"))
         Next

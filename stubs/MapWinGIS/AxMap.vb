@@ -2,7 +2,7 @@
 ' its layers and extents, draws each layer as plain outlines and points, and converts between
 ' pixels and map coordinates. It derives from Control because Mono's AxHost throws.
 Namespace AxMapWinGIS
-    Public Class AxMap
+    Partial Public Class AxMap
         Inherits System.Windows.Forms.Control
 
         Private ReadOnly m_Layers As New Dictionary(Of Integer, Object)
@@ -90,6 +90,7 @@ Namespace AxMapWinGIS
             For Each h As Integer In m_Order
                 DrawLayer(e.Graphics, m_Layers(h))
             Next
+            PaintPoints(e.Graphics)
         End Sub
 
         ''' <summary>Draws one layer as outlines and points; layer kinds are added as their stand-ins grow.

@@ -15,5 +15,17 @@ Namespace MapWinGIS
                 Return m_Filename
             End Get
         End Property
+
+        ' A picture used as a point symbol, with its transparent colour (an RGB value as VB's RGB gives).
+        Public Picture As System.Drawing.Image
+        Public TransparencyColor As UInteger
+        Public UseTransparencyColor As Boolean
+        ''' <summary>The RGB value of the picture's pixel at (Row, Column).</summary>
+        Public ReadOnly Property Value(ByVal Row As Integer, ByVal Column As Integer) As Integer
+            Get
+                Dim c As System.Drawing.Color = CType(Picture, System.Drawing.Bitmap).GetPixel(Column, Row)
+                Return RGB(c.R, c.G, c.B)
+            End Get
+        End Property
     End Class
 End Namespace

@@ -41,6 +41,7 @@ Namespace MapWindow.Interfaces
         Function AddButton(ByVal Name As String) As ToolbarButton
         Function ButtonItem(ByVal Name As String) As ToolbarButton
         Function RemoveButton(ByVal Name As String) As Boolean
+        Function AddButton(ByVal Name As String, ByVal Picture As System.Drawing.Bitmap) As ToolbarButton
     End Interface
 
     Public Interface StatusBar
@@ -63,6 +64,12 @@ Namespace MapWindow.Interfaces
         Property Extents() As MapWinGIS.Extents
         Sub PixelToProj(ByVal PixelX As Double, ByVal PixelY As Double, ByRef ProjX As Double, ByRef ProjY As Double)
         Sub ProjToPixel(ByVal ProjX As Double, ByVal ProjY As Double, ByRef PixelX As Double, ByRef PixelY As Double)
+        ' The map's cursor mode (cmSelection lets a click or a box select shapes of the current layer) and cursor.
+        Property CursorMode() As MapWinGIS.tkCursorMode
+        Property MapCursor() As MapWinGIS.tkCursor
+        Sub LockLegend()
+        Sub UnlockLegend()
+        Sub ClearSelectedShapes()
     End Interface
 
     Public Enum eLayerType
@@ -81,6 +88,13 @@ Namespace MapWindow.Interfaces
         ReadOnly Property LayerType() As eLayerType
         Property Visible() As Boolean
         Function GetObject() As Object
+        ' Point symbol and legend icon of a shapefile layer, a tag for the plug-ins, and zooming to it.
+        Property PointType() As MapWinGIS.tkPointType
+        Property UserPointType() As MapWinGIS.Image
+        Property LineOrPointSize() As Single
+        Property Icon() As Object
+        Property Tag() As String
+        Sub ZoomTo()
     End Interface
 
     Public Interface Layers

@@ -83,6 +83,8 @@ Public Class clsMainMWI
                             fDBConnection = New frmDBConnection
                             If fDBConnection.ShowDialog() = DialogResult.OK Then
                                 SaveProjectInfo(m_MapWin.Project.FileName)
+                                ' A finished setup opens its viewer, as a later click does.
+                                If ifOpened Then ItemClicked(ItemName, Handled)
                             End If
                         Else
                             Select Case viewType

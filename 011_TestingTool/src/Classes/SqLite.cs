@@ -295,9 +295,9 @@ namespace TestingTool.Classes
             // Duplicates are detected from the list items, not by querying the Files table.
             if (listview.Items.ContainsKey(filename)) return 0;
 
-            // Column 0 stays blank. The file name goes in column 1, which RemoveMissingScripts
-            // reads back, and columns 2 and 3 start empty.
-            ListViewItem addedItem = listview.Items.Add(string.Empty);
+            // Column 0 stays blank. The file name is the item's key and goes in column 1, which
+            // RemoveMissingScripts reads back, and columns 2 and 3 start empty.
+            ListViewItem addedItem = listview.Items.Add(filename, string.Empty, -1);
             addedItem.SubItems.Add(filename);
             addedItem.SubItems.Add(string.Empty);
             addedItem.SubItems.Add(string.Empty);

@@ -1,0 +1,86 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using System.Xml.Linq;
+using TestingTool.Classes;
+using TestingTool.Forms;
+using Xunit;
+
+public class TestingToolTests : IDisposable
+{
+    private readonly string folder = Path.Combine(Path.GetTempPath(), "TestingToolTests-" + Guid.NewGuid().ToString("N"));
+    private readonly string scripts;
+
+    public TestingToolTests()
+    {
+        scripts = Path.Combine(folder, "scripts");
+        Directory.CreateDirectory(scripts);
+        File.WriteAllText(Path.Combine(scripts, "Pass.cs"), "public class T { public static void Go() { } }");
+        File.WriteAllText(Path.Combine(scripts, "Fail.cs"),
+            "public class T { public static void Go() { throw new System.Exception(\"boom\"); } }");
+    }
+
+    public void Dispose()
+    {
+        Directory.Delete(folder, true);
+    }
+
+    private SqLite OpenDatabase()
+    {
+        string results = Path.Combine(folder, "results");
+        Directory.CreateDirectory(results);
+        TestingTool.Classes.Resources.CheckResources(results, "TestingTool.db3");
+        return new SqLite(Path.Combine(results, "TestingTool.db3")) { WorkingFolder = scripts };
+    }
+
+    [Fact]
+    public void RefreshListsNewScriptsOnceAndDropsDeletedOnes()
+    {
+        SqLite sqLite = OpenDatabase();
+        var list = new ListView();
+        Assert.Equal("2 new scripts added.|No scripts removed", sqLite.RefreshScriptFiles(list));
+        Assert.Equal("No scripts added|No scripts removed", sqLite.RefreshScriptFiles(list));
+        Assert.Equal(2, list.Items.Count);
+
+        File.Delete(Path.Combine(scripts, "Fail.cs"));
+        Assert.Equal("No scripts added|1 scripts removed.", sqLite.RefreshScriptFiles(list));
+        Assert.Equal("Pass.cs", list.Items.Cast<ListViewItem>().Single().SubItems[1].Text);
+    }
+
+    [Fact]
+    public void SettingsAreWrittenThenUpdatedAndReadBack()
+    {
+        SqLite sqLite = OpenDatabase();
+        Assert.Equal("none", sqLite.ReadSetting("WorkingFolder", "none"));
+        sqLite.WriteSetting("WorkingFolder", "/a");
+        sqLite.WriteSetting("WorkingFolder", "/b");
+        Assert.Equal("/b", sqLite.ReadSetting("WorkingFolder", "none"));
+    }
+
+    [Fact]
+    public void RunRecordsPassAndFailInRowsAndResultsFile()
+    {
+        string results = Path.Combine(folder, "results");
+        using (var form = new SelectTestsForm(results))
+        {
+            form.Show();
+            form.Controls.Find("txtWorkingFolder", true)[0].Text = scripts;
+            ((Button) form.Controls.Find("btnRefresh", true)[0]).PerformClick();
+            var list = (ListView) form.Controls.Find("lvScripts", true)[0];
+            foreach (ListViewItem item in list.Items) item.Checked = true;
+            ((Button) form.Controls.Find("btnRun", true)[0]).PerformClick();
+
+            var rows = list.Items.Cast<ListViewItem>().ToDictionary(i => i.SubItems[1].Text);
+            Assert.StartsWith("Passed", rows["Pass.cs"].SubItems[2].Text);
+            Assert.StartsWith("Failed", rows["Fail.cs"].SubItems[2].Text);
+            Assert.Equal("boom", rows["Fail.cs"].SubItems[3].Text);
+        }
+        string resultsFile = Directory.GetFiles(results, "testresults-*.xml").Single();
+        var tests = XDocument.Load(resultsFile).Root.Elements("test").ToDictionary(t => (string) t.Attribute("script"));
+        Assert.Equal("Passed", (string) tests["Pass.cs"].Attribute("result"));
+        Assert.Equal("Failed", (string) tests["Fail.cs"].Attribute("result"));
+        Assert.True(File.Exists(Path.Combine(results, "testresults.xsl")));
+        Assert.True(File.Exists(Path.Combine(results, "mwLogo.png")));
+    }
+}

@@ -122,6 +122,23 @@ Namespace MapWinGIS
             End Get
         End Property
 
+        ''' <summary>The shape record at ShapeIndex; Nothing outside the list.</summary>
+        Public ReadOnly Property Shape(ByVal ShapeIndex As Integer) As Shape
+            Get
+                If ShapeIndex < 0 OrElse ShapeIndex >= Shapes.Count Then Return Nothing
+                Return New Shape With {.Rec = Shapes(ShapeIndex)}
+            End Get
+        End Property
+
+        ''' <summary>The value of a field of a shape's row; Nothing outside the table.</summary>
+        Public ReadOnly Property CellValue(ByVal FieldIndex As Integer, ByVal ShapeIndex As Integer) As Object
+            Get
+                If ShapeIndex < 0 OrElse ShapeIndex >= Table.Rows.Count OrElse FieldIndex < 0 OrElse FieldIndex >= Table.Fields.Count Then Return Nothing
+                Dim row As Object() = Table.Rows(ShapeIndex)
+                Return If(FieldIndex < row.Length, row(FieldIndex), Nothing)
+            End Get
+        End Property
+
         Public ReadOnly Property Extents() As Extents
             Get
                 Dim b As Double() = Bounds(Shapes)
@@ -243,5 +260,19 @@ Namespace MapWinGIS
             Next
             Return b.Select(Function(d) If(Math.Abs(d) = Double.MaxValue, 0.0, d)).ToArray()
         End Function
+    End Class
+
+    ''' <summary>A view of one shape record.</summary>
+    Public Class Shape
+        Friend Rec As New ShpShape
+
+        ''' <summary>The bounding box of the shape's points (zeros when it has none).</summary>
+        Public ReadOnly Property Extents() As Extents
+            Get
+                Dim e As New Extents
+                If Rec.X.Count > 0 Then e.SetBounds(Rec.X.Min(), Rec.Y.Min(), If(Rec.Z.Count > 0, Rec.Z.Min(), 0), Rec.X.Max(), Rec.Y.Max(), If(Rec.Z.Count > 0, Rec.Z.Max(), 0))
+                Return e
+            End Get
+        End Property
     End Class
 End Namespace

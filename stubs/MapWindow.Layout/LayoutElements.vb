@@ -44,7 +44,7 @@ Namespace MapWindow.Layout.Elements
         End Sub
 
         ''' <summary>The text drawn in the element's box.</summary>
-        Public Overridable Function Caption() As String
+        Protected Friend Overridable Function Caption() As String
             Return Name
         End Function
 
@@ -67,7 +67,7 @@ Namespace MapWindow.Layout.Elements
             End Set
         End Property
 
-        Public Overrides Function Caption() As String
+        Protected Friend Overrides Function Caption() As String
             Return m_Text
         End Function
     End Class
@@ -83,7 +83,7 @@ Namespace MapWindow.Layout.Elements
             End Get
         End Property
 
-        Public Overrides Function Caption() As String
+        Protected Friend Overrides Function Caption() As String
             Dim e As MapWindow.Geometries.Envelope = m_Envelope
             Return String.Format("{0}{1}X {2:G6} to {3:G6}{1}Y {4:G6} to {5:G6}", Name, vbCrLf, e.MinX, e.MaxX, e.MinY, e.MaxY)
         End Function

@@ -20,7 +20,7 @@ Public Class MwLayoutTests
         Dim t As New Timer() With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each d As Form In Application.OpenForms
-                                   If d IsNot f AndAlso d.AcceptButton IsNot Nothing AndAlso d.Visible Then
+                                   If d.Owner Is f AndAlso d.AcceptButton IsNot Nothing AndAlso d.Visible Then
                                        t.Stop()
                                        Answer(d)
                                        d.AcceptButton.PerformClick()

@@ -28,19 +28,44 @@ Namespace MapWinGIS
     Public Class Field
         Friend Def As New DbfField("", "C"c, 10, 0)
 
-        Public ReadOnly Property Name() As String
+        Public Property Name() As String
             Get
                 Return Def.Name
             End Get
+            Set(ByVal value As String)
+                Def.Name = value
+            End Set
         End Property
 
-        ''' <summary>C, L and D read as text, N without decimals as integer, other N and F as double.</summary>
-        Public ReadOnly Property Type() As FieldType
+        ''' <summary>C, L and D read as text, N without decimals as integer, other N and F as double.
+        ''' Setting it makes the column C for text, else N.</summary>
+        Public Property Type() As FieldType
             Get
                 If Def.Type = "N"c AndAlso Def.Decimals = 0 Then Return FieldType.INTEGER_FIELD
                 If Def.Type = "N"c OrElse Def.Type = "F"c Then Return FieldType.DOUBLE_FIELD
                 Return FieldType.STRING_FIELD
             End Get
+            Set(ByVal value As FieldType)
+                Def.Type = If(value = FieldType.STRING_FIELD, "C"c, "N"c)
+            End Set
+        End Property
+
+        Public Property Width() As Integer
+            Get
+                Return Def.Length
+            End Get
+            Set(ByVal value As Integer)
+                Def.Length = value
+            End Set
+        End Property
+
+        Public Property Precision() As Integer
+            Get
+                Return Def.Decimals
+            End Get
+            Set(ByVal value As Integer)
+                Def.Decimals = value
+            End Set
         End Property
     End Class
 
@@ -243,5 +268,101 @@ Namespace MapWinGIS
             Next
             Return b.Select(Function(d) If(Math.Abs(d) = Double.MaxValue, 0.0, d)).ToArray()
         End Function
+#Region "Editing the table, shapes and projection (008)"
+        Private m_EditingTable As Boolean
+
+        Public Function StartEditingTable(Optional ByVal cBack As ICallback = Nothing) As Boolean
+            m_EditingTable = m_Filename <> ""
+            Return m_EditingTable
+        End Function
+
+        ''' <summary>Inserts the field at FieldIndex (at the end when out of range) and returns that index in FieldIndex.</summary>
+        Public Function EditInsertField(ByVal NewField As Field, ByRef FieldIndex As Integer, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            If Not m_EditingTable Then Return False
+            If FieldIndex < 0 OrElse FieldIndex > Table.Fields.Count Then FieldIndex = Table.Fields.Count
+            Table.Fields.Insert(FieldIndex, NewField.Def)
+            For r As Integer = 0 To Table.Rows.Count - 1
+                Dim row As List(Of Object) = Table.Rows(r).ToList()
+                row.Insert(Math.Min(FieldIndex, row.Count), Nothing)
+                Table.Rows(r) = row.ToArray()
+            Next
+            Return True
+        End Function
+
+        Public Function EditCellValue(ByVal FieldIndex As Integer, ByVal ShapeIndex As Integer, ByVal NewVal As Object) As Boolean
+            If Not m_EditingTable OrElse FieldIndex < 0 OrElse FieldIndex >= Table.Fields.Count OrElse ShapeIndex < 0 OrElse ShapeIndex >= Shapes.Count Then Return False
+            Do While Table.Rows.Count <= ShapeIndex
+                Table.Rows.Add(New Object(Table.Fields.Count - 1) {})
+            Loop
+            Dim row As Object() = Table.Rows(ShapeIndex)
+            If row.Length < Table.Fields.Count Then ReDim Preserve row(Table.Fields.Count - 1)
+            row(FieldIndex) = NewVal
+            Table.Rows(ShapeIndex) = row
+            Return True
+        End Function
+
+        ''' <summary>Writes the table to the .dbf, or reads it back from there when ApplyChanges is False.</summary>
+        Public Function StopEditingTable(Optional ByVal ApplyChanges As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            If Not m_EditingTable Then Return False
+            m_EditingTable = False
+            Dim dbf As String = IO.Path.ChangeExtension(m_Filename, ".dbf")
+            If ApplyChanges Then
+                Table.Write(dbf)
+            Else
+                Table = If(IO.File.Exists(dbf), DbfTable.Read(dbf), New DbfTable)
+            End If
+            Return True
+        End Function
+
+        Public ReadOnly Property Shape(ByVal ShapeIndex As Integer) As Shape
+            Get
+                If ShapeIndex < 0 OrElse ShapeIndex >= Shapes.Count Then Return Nothing
+                Return New Shape With {.S = Shapes(ShapeIndex)}
+            End Get
+        End Property
+
+        ''' <summary>The text of the .prj file beside the shapefile (its WKT); "" when there is none.</summary>
+        Public ReadOnly Property Projection() As String
+            Get
+                Dim prj As String = IO.Path.ChangeExtension(m_Filename, ".prj")
+                Return If(m_Filename <> "" AndAlso IO.File.Exists(prj), IO.File.ReadAllText(prj), "")
+            End Get
+        End Property
+#End Region
+    End Class
+
+    ''' <summary>One shape of a shapefile: its parts and points.</summary>
+    Public Class Shape
+        Friend S As New ShpShape
+
+        Public ReadOnly Property numPoints() As Integer
+            Get
+                Return S.X.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property NumParts() As Integer
+            Get
+                Return S.Parts.Count
+            End Get
+        End Property
+
+        ''' <summary>The index of the part's first point.</summary>
+        Public ReadOnly Property Part(ByVal PartIndex As Integer) As Integer
+            Get
+                Return S.Parts(PartIndex)
+            End Get
+        End Property
+
+        Public ReadOnly Property Point(ByVal PointIndex As Integer) As Point
+            Get
+                Return New Point With {.x = S.X(PointIndex), .y = S.Y(PointIndex)}
+            End Get
+        End Property
+    End Class
+
+    Public Class Point
+        Public Property x() As Double
+        Public Property y() As Double
     End Class
 End Namespace

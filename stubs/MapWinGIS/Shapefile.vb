@@ -268,6 +268,7 @@ Namespace MapWinGIS
             Next
             Return b.Select(Function(d) If(Math.Abs(d) = Double.MaxValue, 0.0, d)).ToArray()
         End Function
+
 #Region "Editing the table, shapes and projection (008)"
         Private m_EditingTable As Boolean
 

@@ -15,19 +15,28 @@ namespace VnRPToolkit
     {
         #region Map_window_necessary_Stuff
 
-        public string get_Author()
+        public string Author
         {
-            return "Torvivia";
+            get
+            {
+                return "Torvivia";
+            }
         }
-        public string get_BuildDate()
+        public string BuildDate
         {
-            // The build date is the DLL's last write time on disk, so it changes when the file is
-            // copied or touched.
-            return (new FileInfo(GetType().Assembly.Location)).LastWriteTime.ToString();
+            get
+            {
+                // The build date is the DLL's last write time on disk, so it changes when the file is
+                // copied or touched.
+                return (new FileInfo(GetType().Assembly.Location)).LastWriteTime.ToString();
+            }
         }
-        public string get_Description()
+        public string Description
         {
-            return "Raster tools for Fuzzy logic analysis";
+            get
+            {
+                return "Raster tools for Fuzzy logic analysis";
+            }
         }
         [CLSCompliant(false)]
         public void Initialize(MapWindow.Interfaces.IMapWin MapWin, int ParentHandle)
@@ -113,9 +122,12 @@ namespace VnRPToolkit
         public void Message(string msg, ref bool Handled)
         {
         }
-        public string get_Name()
+        public string Name
         {
-            return "Reddys VnRPToolkit";
+            get
+            {
+                return "Reddys VnRPToolkit";
+            }
         }
         public void ProjectLoading(string ProjectFile, string SettingsString)
         {
@@ -123,9 +135,12 @@ namespace VnRPToolkit
         public void ProjectSaving(string ProjectFile, ref string SettingsString)
         {
         }
-        public string get_SerialNumber()
+        public string SerialNumber
         {
-            return "";
+            get
+            {
+                return "";
+            }
         }
         [CLSCompliant(false)]
         public void ShapesSelected(int Handle, MapWindow.Interfaces.SelectInfo SelectInfo)
@@ -136,13 +151,16 @@ namespace VnRPToolkit
             // This assumes Initialize ran first; otherwise g_MWMenus is null and this call throws.
             mPublics.g_MWMenus.DestroyMenus();
         }
-        public string get_Version()
+        public string Version
         {
-            string lstrSubRevision;
-            string lstrMainRevision = FileVersionInfo.GetVersionInfo((System.Reflection.Assembly.GetExecutingAssembly().Location)).FileMajorPart.ToString(); ;
-            string lstrMinorRevision = FileVersionInfo.GetVersionInfo((System.Reflection.Assembly.GetExecutingAssembly().Location)).FileMinorPart.ToString();
-            lstrSubRevision = FileVersionInfo.GetVersionInfo((System.Reflection.Assembly.GetExecutingAssembly().Location)).FileBuildPart.ToString();
-            return lstrMainRevision + "." + lstrMinorRevision + "." + lstrSubRevision;
+            get
+            {
+                string lstrSubRevision;
+                string lstrMainRevision = FileVersionInfo.GetVersionInfo((System.Reflection.Assembly.GetExecutingAssembly().Location)).FileMajorPart.ToString(); ;
+                string lstrMinorRevision = FileVersionInfo.GetVersionInfo((System.Reflection.Assembly.GetExecutingAssembly().Location)).FileMinorPart.ToString();
+                lstrSubRevision = FileVersionInfo.GetVersionInfo((System.Reflection.Assembly.GetExecutingAssembly().Location)).FileBuildPart.ToString();
+                return lstrMainRevision + "." + lstrMinorRevision + "." + lstrSubRevision;
+            }
         }
 
         #endregion

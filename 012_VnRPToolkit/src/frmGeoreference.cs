@@ -31,7 +31,7 @@ namespace VnRPToolkit
             Label lblImage = new Label { Text = "Raster image:", Location = new System.Drawing.Point(8, 11), AutoSize = true };
             txtImage = new TextBox { Name = "txtImage", Location = new System.Drawing.Point(95, 8), Width = 300, Anchor = AnchorStyles.Top | AnchorStyles.Left | AnchorStyles.Right };
             btnBrowse = new Button { Name = "btnBrowse", Text = "...", Location = new System.Drawing.Point(400, 7), Width = 32, Anchor = AnchorStyles.Top | AnchorStyles.Right };
-            Label lblHelp = new Label { Text = "Type each point's column and row on the image, then click its place on the map.", Location = new System.Drawing.Point(8, 38), AutoSize = true };
+            Label lblHelp = new Label { Text = "Type column and row on the image, then click the place on the map.", Location = new System.Drawing.Point(8, 38), AutoSize = true };
             colColumn = new DataGridViewTextBoxColumn { HeaderText = "Column" };
             colRow = new DataGridViewTextBoxColumn { HeaderText = "Row" };
             colX = new DataGridViewTextBoxColumn { HeaderText = "Map X", ReadOnly = true };

@@ -34,6 +34,12 @@ Namespace MapWinGIS
             End Get
         End Property
 
+        Public ReadOnly Property Width() As Integer
+            Get
+                Return Def.Length
+            End Get
+        End Property
+
         ''' <summary>C, L and D read as text, N without decimals as integer, other N and F as double.</summary>
         Public ReadOnly Property Type() As FieldType
             Get
@@ -119,6 +125,23 @@ Namespace MapWinGIS
             Get
                 If FieldIndex < 0 OrElse FieldIndex >= Table.Fields.Count Then Return Nothing
                 Return New Field With {.Def = Table.Fields(FieldIndex)}
+            End Get
+        End Property
+
+        ''' <summary>The shape record at ShapeIndex; Nothing outside the list.</summary>
+        Public ReadOnly Property Shape(ByVal ShapeIndex As Integer) As Shape
+            Get
+                If ShapeIndex < 0 OrElse ShapeIndex >= Shapes.Count Then Return Nothing
+                Return New Shape With {.Rec = Shapes(ShapeIndex)}
+            End Get
+        End Property
+
+        ''' <summary>The value of a field of a shape's row; Nothing outside the table.</summary>
+        Public ReadOnly Property CellValue(ByVal FieldIndex As Integer, ByVal ShapeIndex As Integer) As Object
+            Get
+                If ShapeIndex < 0 OrElse ShapeIndex >= Table.Rows.Count OrElse FieldIndex < 0 OrElse FieldIndex >= Table.Fields.Count Then Return Nothing
+                Dim row As Object() = Table.Rows(ShapeIndex)
+                Return If(FieldIndex < row.Length, row(FieldIndex), Nothing)
             End Get
         End Property
 
@@ -243,5 +266,46 @@ Namespace MapWinGIS
             Next
             Return b.Select(Function(d) If(Math.Abs(d) = Double.MaxValue, 0.0, d)).ToArray()
         End Function
+    End Class
+
+    ''' <summary>The creatable class of the shapefile, as the parts name it.</summary>
+    Public Class ShapefileClass
+        Inherits Shapefile
+    End Class
+
+    Public Class Point
+        Public x, y, Z, M As Double
+    End Class
+
+    ''' <summary>A view of one shape record: its parts (index of each part's first point) and points.</summary>
+    Public Class Shape
+        Friend Rec As New ShpShape
+
+        Public ReadOnly Property numPoints() As Integer
+            Get
+                Return Rec.X.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property NumParts() As Integer
+            Get
+                Return Rec.Parts.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property Part(ByVal PartIndex As Integer) As Integer
+            Get
+                Return Rec.Parts(PartIndex)
+            End Get
+        End Property
+
+        ''' <summary>The point at PointIndex (Z and M 0 where the type has none); Nothing outside the shape.</summary>
+        Public ReadOnly Property Point(ByVal PointIndex As Integer) As Point
+            Get
+                If PointIndex < 0 OrElse PointIndex >= Rec.X.Count Then Return Nothing
+                Return New Point With {.x = Rec.X(PointIndex), .y = Rec.Y(PointIndex),
+                    .Z = If(PointIndex < Rec.Z.Count, Rec.Z(PointIndex), 0.0), .M = If(PointIndex < Rec.M.Count, Rec.M(PointIndex), 0.0)}
+            End Get
+        End Property
     End Class
 End Namespace

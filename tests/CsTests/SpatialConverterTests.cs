@@ -1,0 +1,110 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using SpatialConverter;
+using SpatialConverter.Classes;
+using SpatialConverter.Forms;
+using Xunit;
+
+public class SpatialConverterTests : IDisposable
+{
+    // Copies of data/samples.shp (points; fields MWShapeID, ID, Name, Count, Depth) and data/polygons.shp
+    // (a square, and two triangles as one shape; fields MWShapeID, Name, GROUP) in a folder of their own.
+    readonly string dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+
+    public SpatialConverterTests()
+    {
+        Directory.CreateDirectory(dir);
+        foreach (string f in Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data")))
+            File.Copy(f, Path.Combine(dir, Path.GetFileName(f)));
+    }
+
+    public void Dispose() => Directory.Delete(dir, true);
+
+    static object Member(object form, string name) =>
+        typeof(ReadShapeFileTemplate).GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+
+    /// <summary>Opens the export form with the host's menu item and runs it as its Export button does,
+    /// with the result file that the file dialog would give.</summary>
+    void Export(string menuItem, string input, string output)
+    {
+        var host = new Host.MainForm();
+        host.StartPlugin(new SpatialConverterPlugin());
+        host.ItemClicked(menuItem);
+        var form = Application.OpenForms.OfType<ReadShapeFileTemplate>().Single();
+        try
+        {
+            ((TextBox)Member(form, "InputTextbox")).Text = Path.Combine(dir, input);
+            typeof(ReadShapeFileTemplate).GetField("ExportLocation", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(form, Path.Combine(dir, output));
+            form.GetType().GetMethod("StartExport", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, null);
+            Assert.False(((Form)Member(form, "FrmProgress")).Visible);
+        }
+        finally
+        {
+            form.Close();
+            host.Close();
+        }
+    }
+
+    static string[][] Rows(DataTable t) =>
+        t.Rows.Cast<DataRow>().Select(r => r.ItemArray.Select(v => Convert.ToString(v)).ToArray()).ToArray();
+
+    [Fact]
+    public void PointShapefileExportedToDbfReadsBackWithCoordinatesAndAttributes()
+    {
+        Export("mnuExportDBF", "samples.shp", "points.dbf");
+        Assert.Equal(new[] {
+            new[] { "x", "y", "ID", "Name", "Count", "Depth" },
+            new[] { "10.5", "20.25", "1", "north well", "3", "12.5" },
+            new[] { "11", "21", "2", "south well", "7", "4.125" } },
+            Rows(ClsImportDBF.GetDBFData(Path.Combine(dir, "points.dbf"))));
+    }
+
+    [Fact]
+    public void PolygonExportedToDbfGivesOneRowPerVertexWithIdAndPartId()
+    {
+        Export("mnuExportDBF", "polygons.shp", "rings.dbf");
+        string[][] rows = Rows(ClsImportDBF.GetDBFData(Path.Combine(dir, "rings.dbf")));
+        // GROUP is renamed, and the attributes stand on each shape's first vertex only.
+        Assert.Equal(new[] { "x", "y", "Id", "PartId", "Name", "GROUP1" }, rows[0]);
+        Assert.Equal(1 + 5 + 8, rows.Length);
+        Assert.Equal(new[] { "0", "0", "0", "0", "it's", "a" }, rows[1]);
+        Assert.Equal(new[] { "0", "10", "0", "0", "", "" }, rows[2]);
+        Assert.Equal(new[] { "20", "0", "1", "0", "two", "b" }, rows[6]);
+        Assert.Equal(new[] { "25", "0", "1", "0", "", "" }, rows[8]);
+        Assert.Equal(new[] { "30", "0", "1", "1", "", "" }, rows[10]);
+        Assert.Equal(new[] { "30", "0", "1", "1", "", "" }, rows[13]);
+    }
+
+    [Fact]
+    public void XlsExportReadsBackWithGetWorkbooksAndGetWorkbookData()
+    {
+        Export("mnuExportXLS", "samples.shp", "points.xls");
+        string xls = Path.Combine(dir, "points.xls");
+        Assert.Equal(new object[] { "points.xls" }, ClsImportXLS.GetWorkbooks(xls).ToArray());
+        Assert.Equal(new[] {
+            new[] { "x", "y", "ID", "Name", "Count", "Depth" },
+            new[] { "10.5", "20.25", "1", "north well", "3", "12.5" },
+            new[] { "11", "21", "2", "south well", "7", "4.125" } },
+            Rows(ClsImportXLS.GetWorkbookData(xls, "points.xls")));
+    }
+
+    [Fact]
+    public void ImportsRejectMissingFilesUnsafeNamesAndUnknownSheets()
+    {
+        Assert.Throws<FileNotFoundException>(() => ClsImportDBF.GetDBFData(Path.Combine(dir, "missing.dbf")));
+        Directory.CreateDirectory(Path.Combine(dir, "a b"));
+        File.Copy(Path.Combine(dir, "samples.dbf"), Path.Combine(dir, "a b", "samples.dbf"));
+        Assert.Throws<FileLoadException>(() => ClsImportDBF.GetDBFData(Path.Combine(dir, "a b", "samples.dbf")));
+        File.Copy(Path.Combine(dir, "samples.dbf"), Path.Combine(dir, "s[1].dbf"));
+        Assert.Throws<FileLoadException>(() => ClsImportDBF.GetDBFData(Path.Combine(dir, "s[1].dbf")));
+
+        Assert.Throws<FileNotFoundException>(() => ClsImportXLS.GetWorkbooks(Path.Combine(dir, "missing.xls")));
+        Export("mnuExportXLS", "samples.shp", "points.xls");
+        var e = Assert.Throws<Exception>(() => ClsImportXLS.GetWorkbookData(Path.Combine(dir, "points.xls"), "Sheet9"));
+        Assert.StartsWith("OleDbException: ", e.Message);
+    }
+}

@@ -322,6 +322,15 @@ Namespace MapWinGIS
             End Get
         End Property
 
+        ''' <summary>The value of a field of a shape's row; Nothing outside the table.</summary>
+        Public ReadOnly Property CellValue(ByVal FieldIndex As Integer, ByVal ShapeIndex As Integer) As Object
+            Get
+                If ShapeIndex < 0 OrElse ShapeIndex >= Table.Rows.Count OrElse FieldIndex < 0 OrElse FieldIndex >= Table.Fields.Count Then Return Nothing
+                Dim row As Object() = Table.Rows(ShapeIndex)
+                Return If(FieldIndex < row.Length, row(FieldIndex), Nothing)
+            End Get
+        End Property
+
         ''' <summary>The text of the .prj file beside the shapefile (its WKT); "" when there is none.</summary>
         Public ReadOnly Property Projection() As String
             Get
@@ -357,7 +366,8 @@ Namespace MapWinGIS
 
         Public ReadOnly Property Point(ByVal PointIndex As Integer) As Point
             Get
-                Return New Point With {.x = S.X(PointIndex), .y = S.Y(PointIndex)}
+                Return New Point With {.x = S.X(PointIndex), .y = S.Y(PointIndex),
+                    .Z = If(PointIndex < S.Z.Count, S.Z(PointIndex), 0.0), .M = If(PointIndex < S.M.Count, S.M(PointIndex), 0.0)}
             End Get
         End Property
     End Class
@@ -365,5 +375,12 @@ Namespace MapWinGIS
     Public Class Point
         Public Property x() As Double
         Public Property y() As Double
+        Public Property Z() As Double
+        Public Property M() As Double
+    End Class
+
+    ''' <summary>The creatable class of the shapefile, as the parts name it.</summary>
+    Public Class ShapefileClass
+        Inherits Shapefile
     End Class
 End Namespace

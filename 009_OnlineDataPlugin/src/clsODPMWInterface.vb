@@ -114,6 +114,8 @@ Public Class clsODPMWInterface
         ' Old temp files are cleared before this session creates any of its own.
         ClearOldTempFiles()
         m_MapWin = MapWin
+        AddedItems = New ArrayList
+        ConfigOpts = New ConfigurableOptions
         m_MWForm = CType(System.Windows.Forms.Control.FromHandle(New System.IntPtr(ParentHandle)), System.Windows.Forms.Form)
         ' The panel is inserted two places before the last existing panel and stretches to fill
         ' free space.

@@ -1,6 +1,6 @@
 Imports System.Globalization.CultureInfo
 
-Public Class frmConfigOpts
+Partial Public Class frmConfigOpts
 
     Private m_MainPlugin As clsODPMWInterface
 

@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 Imports System.Reflection
 
-Public Class frmErrorLog
+Partial Public Class frmErrorLog
     Dim m_e As Exception = Nothing
     Public Sub Add(ByVal m_e As Exception)
 

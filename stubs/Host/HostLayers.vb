@@ -2,7 +2,7 @@
 ' map control stand-in, listed in the main window's layer list.
 Imports MapWindow.Interfaces
 
-Public Class HostLayer
+Partial Public Class HostLayer
     Implements Layer
     Private ReadOnly m_Handle As Integer
     Private ReadOnly m_FileName As String
@@ -53,7 +53,7 @@ Public Class HostLayer
     End Function
 End Class
 
-Friend Class HostLayers
+Partial Friend Class HostLayers
     Implements Layers
     Private ReadOnly m_Host As MainForm
     Private m_Current As Integer = -1
@@ -101,7 +101,8 @@ Friend Class HostLayers
                 Return Nothing
         End Select
         Dim h As Integer = m_Host.Map.AddLayer(obj, True)
-        Dim l As New HostLayer(h, Filename, LayerName, obj, lt)
+        Dim l As New HostLayer(h, Filename, LayerName, obj, lt) With {.Owner = Me}
+        m_Groups.Place(h, Integer.MaxValue, -1)
         m_Host.LayerList.Items.Add(l)
         If m_Host.LayerList.Items.Count = 1 Then ZoomTo(obj)
         m_Host.Project.Modified = True
@@ -125,6 +126,7 @@ Friend Class HostLayers
         Dim l As HostLayer = Item(LayerHandle)
         If l Is Nothing Then Return False
         m_Host.LayerList.Items.Remove(l)
+        m_Groups.Drop(LayerHandle)
         m_Host.Map.RemoveLayer(LayerHandle)
         If m_Current = LayerHandle Then m_Current = If(m_Host.LayerList.Items.Count > 0, All.Last().Handle, -1)
         m_Host.Project.Modified = True
@@ -136,6 +138,7 @@ Friend Class HostLayers
 
     Public Sub Clear() Implements Layers.Clear
         m_Host.LayerList.Items.Clear()
+        m_Groups.Empty()
         m_Host.Map.RemoveAllLayers()
         m_Current = -1
         For Each p As IPlugin In m_Host.PluginList.ToArray()

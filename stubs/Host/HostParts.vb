@@ -204,7 +204,7 @@ Friend Class HostToolbar
     End Function
 End Class
 
-Friend Class HostStatusBar
+Partial Friend Class HostStatusBar
     Implements MapWindow.Interfaces.StatusBar
     Private ReadOnly m_Host As MainForm
     Private m_Show As Boolean
@@ -252,7 +252,7 @@ Friend Class HostPlugins
     End Sub
 End Class
 
-Friend Class HostProject
+Partial Friend Class HostProject
     Implements Project
     Private m_FileName As String = ""
     Private m_Modified As Boolean
@@ -274,7 +274,7 @@ Friend Class HostProject
     End Property
 End Class
 
-Friend Class HostView
+Partial Friend Class HostView
     Implements View
     Private ReadOnly m_Host As MainForm
     Public Sub New(ByVal Host As MainForm)
@@ -285,6 +285,7 @@ Friend Class HostView
             Return m_Host.Map.Extents
         End Get
         Set(ByVal value As MapWinGIS.Extents)
+            RecordExtents()
             m_Host.Map.Extents = value
             m_Host.ExtentsChanged()
         End Set

@@ -3,7 +3,7 @@
 ' control stand-in whose mouse events go to MapMouseDown/Up/Move, and a project file of its own.
 Imports MapWindow.Interfaces
 
-Public Class MainForm
+Partial Public Class MainForm
     Inherits Form
     Implements IMapWin
 

@@ -51,7 +51,7 @@ Namespace MapWinGIS
         Public ReadOnly X, Y, Z, M As New List(Of Double)
     End Class
 
-    Public Class Shapefile
+    Partial Public Class Shapefile
         Private m_Filename As String = ""
         Private m_Type As ShpfileType = ShpfileType.SHP_NULLSHAPE
         Friend ReadOnly Shapes As New List(Of ShpShape)

@@ -1,7 +1,7 @@
 ' Stand-in for the host application's object model (MapWindow.Interfaces.IMapWin and its parts),
 ' with the members that the plug-ins call. stubs/Host implements it.
 Namespace MapWindow.Interfaces
-    Public Interface IMapWin
+    Partial Public Interface IMapWin
         ReadOnly Property Menus() As Menus
         ReadOnly Property Toolbar() As Toolbar
         ReadOnly Property StatusBar() As StatusBar
@@ -43,7 +43,7 @@ Namespace MapWindow.Interfaces
         Function RemoveButton(ByVal Name As String) As Boolean
     End Interface
 
-    Public Interface StatusBar
+    Partial Public Interface StatusBar
         Property ShowProgressBar() As Boolean
         Property ProgressBarValue() As Integer
         Default ReadOnly Property Item(ByVal Index As Integer) As System.Windows.Forms.StatusBarPanel
@@ -54,12 +54,12 @@ Namespace MapWindow.Interfaces
         Sub BroadcastMessage(ByVal Message As String)
     End Interface
 
-    Public Interface Project
+    Partial Public Interface Project
         Property FileName() As String
         Property Modified() As Boolean
     End Interface
 
-    Public Interface View
+    Partial Public Interface View
         Property Extents() As MapWinGIS.Extents
         Sub PixelToProj(ByVal PixelX As Double, ByVal PixelY As Double, ByRef ProjX As Double, ByRef ProjY As Double)
         Sub ProjToPixel(ByVal ProjX As Double, ByVal ProjY As Double, ByRef PixelX As Double, ByRef PixelY As Double)
@@ -74,7 +74,7 @@ Namespace MapWindow.Interfaces
         Grid = 4
     End Enum
 
-    Public Interface Layer
+    Partial Public Interface Layer
         ReadOnly Property Handle() As Integer
         Property Name() As String
         ReadOnly Property FileName() As String
@@ -83,7 +83,7 @@ Namespace MapWindow.Interfaces
         Function GetObject() As Object
     End Interface
 
-    Public Interface Layers
+    Partial Public Interface Layers
         Function Add(ByVal Filename As String) As Layer
         Function Add(ByVal Filename As String, ByVal LayerName As String) As Layer
         Function Remove(ByVal LayerHandle As Integer) As Boolean
@@ -110,7 +110,7 @@ Namespace MapWindow.Interfaces
         End Property
     End Class
 
-    Public Class SelectedShape
+    Partial Public Class SelectedShape
         Public ShapeIndex As Integer
         Public Sub New(ByVal Index As Integer)
             ShapeIndex = Index

@@ -1132,8 +1132,8 @@ Public Class clsODPMWInterface
 
             Dim rootElement As XmlElement = CType(myDoc.GetElementsByTagName("OnlineDataSources")(0), XmlElement)
 
-            If Not rootElement Is Nothing AndAlso rootElement.Attributes.Item("OriginalProjection") IsNot Nothing AndAlso Not (rootElement.Attributes.Item("OriginalProjection").InnerText = "") Then
-                originalProjection = rootElement.Attributes.Item("OriginalProjection").InnerText
+            If Not rootElement Is Nothing AndAlso rootElement.Attributes("OriginalProjection") IsNot Nothing AndAlso Not (rootElement.Attributes("OriginalProjection").InnerText = "") Then
+                originalProjection = rootElement.Attributes("OriginalProjection").InnerText
             End If
             For Each element As XmlNode In rootElement.ChildNodes
                 If element.Name = "OnlineLayer" Then

@@ -416,7 +416,7 @@ Public Class clsODPMWInterface
         o.lblSubMessage.Text = "Mapviewer is going back to the original coordinate system with the removal of all online layers on the view."
         o.Show()
         o.PbaReprojectionStatus.Minimum = 0
-        o.PbaReprojectionStatus.Maximum = m_MapWin.Layers.NumLayers - 1
+        o.PbaReprojectionStatus.Maximum = Math.Max(0, m_MapWin.Layers.NumLayers - 1)
         o.Refresh()
 
         For cntr As Integer = 0 To m_MapWin.Layers.NumLayers - 1

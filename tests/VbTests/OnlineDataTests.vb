@@ -202,4 +202,23 @@ Public Class OnlineDataTests
         Assert.Equal("False", back.ProjectLoading_CustomizationsNode.Attributes("Visible").InnerText)
         host2.Close()
     End Sub
+
+    <Fact> Public Sub RemovingAnOnlineLayerRemovesItsHiddenLayersAndTempFilesAndResetsTheProjection()
+        Dim plugin As clsODPMWInterface = Nothing
+        Dim host As Host.MainForm = HostWithPlugin(plugin)
+        Dim dir As String = TempDir()
+        Dim shown As MapWindow.Interfaces.Layer = host.Layers.Add(Bitmap(dir, "shown.bmp"), "Lakes")
+        Dim hidden As MapWindow.Interfaces.Layer = host.Layers.Add(Bitmap(dir, "hidden.bmp"), "Lakes data")
+        Dim item As New clsLoadedItem With {.FriendlyName = "Lakes", .mwLayerHandle = shown.Handle, .NewestTempFile = hidden.FileName}
+        item.InvisibleLayersList.Add(hidden.Handle)
+        plugin.AddedItems.Add(item)
+        host.Project.ProjectProjection = "+proj=merc +a=6378137 +b=6378137 +nadgrids=@null"
+        host.Layers.Remove(shown.Handle)
+        Assert.Empty(plugin.AddedItems)
+        Assert.Equal(0, host.Layers.NumLayers)
+        Assert.False(IO.File.Exists(hidden.FileName))
+        Assert.Equal("", host.Project.ProjectProjection)
+        Assert.Equal(0, host.Layers.Groups.Count)
+        host.Close()
+    End Sub
 End Class

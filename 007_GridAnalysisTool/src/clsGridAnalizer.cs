@@ -205,9 +205,9 @@ namespace GridAnalysisTool
                 // 0 the division yields NaN or infinity rather than throwing.
                 istPerc = Math.Round((istVal[n] / Convert.ToDouble(numOfValues)) * 100);
                 lenght = (istLabel[n].Length / 8) + 1;
-                // Each label is padded with the tabs it lacks against the widest label; a label
-                // already that wide gets 0 tabs.
-                lenght = maxLenght - lenght;
+                // Each label gets one tab to its next tab stop, then the stops it lacks against the
+                // widest label, so every row's columns line up with the header's.
+                lenght = maxLenght - lenght + 1;
                 sb.AppendLine(addTab(istLabel[n], lenght) + addTab(minVal[n].ToString(), 1) + addTab(maxVal[n].ToString(), 1) + addTab(istVal[n].ToString(), 1) + addTab(istArea.ToString(), 1) + addTab(istPerc.ToString(), 1));//add classification
             }
             return sb.ToString();

@@ -81,6 +81,9 @@ Namespace MapWindow.Interfaces
         ReadOnly Property LayerType() As eLayerType
         Property Visible() As Boolean
         Function GetObject() As Object
+        ReadOnly Property GetGridObject() As MapWinGIS.Grid
+        ReadOnly Property Extents() As MapWinGIS.Extents
+        ReadOnly Property ColoringScheme() As Object
     End Interface
 
     Public Interface Layers

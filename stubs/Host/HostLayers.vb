@@ -10,6 +10,7 @@ Public Class HostLayer
     Private ReadOnly m_Type As eLayerType
     Private m_Name As String
     Private m_Visible As Boolean = True
+    Private m_Scheme As MapWinGIS.GridColorScheme
 
     Public Sub New(ByVal Handle As Integer, ByVal FileName As String, ByVal Name As String, ByVal Obj As Object, ByVal LayerType As eLayerType)
         m_Handle = Handle : m_FileName = FileName : m_Name = Name : m_Object = Obj : m_Type = LayerType
@@ -48,6 +49,35 @@ Public Class HostLayer
     Public Function GetObject() As Object Implements Layer.GetObject
         Return m_Object
     End Function
+    Public ReadOnly Property GetGridObject() As MapWinGIS.Grid Implements Layer.GetGridObject
+        Get
+            Return TryCast(m_Object, MapWinGIS.Grid)
+        End Get
+    End Property
+    ''' <summary>The layer object's extents; Nothing for an image.</summary>
+    Public ReadOnly Property Extents() As MapWinGIS.Extents Implements Layer.Extents
+        Get
+            Try
+                Return m_Object.Extents
+            Catch ex As MissingMemberException
+                Return Nothing
+            End Try
+        End Get
+    End Property
+    ''' <summary>A grid layer's GridColorScheme: five equal classes from the grid's minimum to its maximum, dark to light.</summary>
+    Public ReadOnly Property ColoringScheme() As Object Implements Layer.ColoringScheme
+        Get
+            If m_Scheme IsNot Nothing OrElse m_Type <> eLayerType.Grid Then Return m_Scheme
+            Dim g As MapWinGIS.Grid = GetGridObject, lo As Double = g.Minimum, w As Double = (g.Maximum - g.Minimum) / 5
+            m_Scheme = New MapWinGIS.GridColorScheme
+            For i As Integer = 0 To 4
+                Dim c1 As Integer = 40 + 38 * i, c2 As Integer = c1 + 38
+                m_Scheme.InsertBreak(New MapWinGIS.GridColorBreak With {.LowValue = lo + i * w, .HighValue = If(i = 4, g.Maximum, lo + (i + 1) * w),
+                    .LowColor = CUInt(ColorTranslator.ToOle(Color.FromArgb(c1, c1, c1))), .HighColor = CUInt(ColorTranslator.ToOle(Color.FromArgb(c2, c2, c2)))})
+            Next
+            Return m_Scheme
+        End Get
+    End Property
     Public Overrides Function ToString() As String
         Return m_Name
     End Function

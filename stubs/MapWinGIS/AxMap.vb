@@ -85,10 +85,32 @@ Namespace AxMapWinGIS
             PixelY = (m_Extents.yMax - ProjY) / s
         End Sub
 
+        ''' <summary>Draws a grid layer plainly: each cell a grey from dark (minimum) to light (maximum), nodata cells left out.</summary>
+        Private Sub DrawGrid(ByVal g As System.Drawing.Graphics, ByVal grd As MapWinGIS.Grid)
+            If grd Is Nothing OrElse grd.Header.NumberCols < 1 OrElse grd.Header.NumberRows < 1 Then Return
+            Dim h As MapWinGIS.GridHeader = grd.Header, lo As Double = grd.Minimum, span As Double = grd.Maximum - lo
+            Using bmp As New System.Drawing.Bitmap(h.NumberCols, h.NumberRows)
+                For r As Integer = 0 To h.NumberRows - 1
+                    For c As Integer = 0 To h.NumberCols - 1
+                        Dim v As Double = grd.Value(c, r)
+                        Dim k As Integer = 40 + CInt(If(span > 0, 190 * (v - lo) / span, 0))
+                        If v <> h.NodataValue Then bmp.SetPixel(c, r, System.Drawing.Color.FromArgb(k, k, k))
+                    Next
+                Next
+                Dim ext As MapWinGIS.Extents = grd.Extents, x0, y0, x1, y1 As Double
+                ProjToPixel(ext.xMin, ext.yMax, x0, y0)
+                ProjToPixel(ext.xMax, ext.yMin, x1, y1)
+                g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.NearestNeighbor
+                g.PixelOffsetMode = System.Drawing.Drawing2D.PixelOffsetMode.Half
+                g.DrawImage(bmp, New System.Drawing.RectangleF(CSng(x0), CSng(y0), CSng(x1 - x0), CSng(y1 - y0)))
+            End Using
+        End Sub
+
         Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
             MyBase.OnPaint(e)
             For Each h As Integer In m_Order
                 DrawLayer(e.Graphics, m_Layers(h))
+                DrawGrid(e.Graphics, TryCast(m_Layers(h), MapWinGIS.Grid))
             Next
         End Sub
 

@@ -143,14 +143,34 @@ Namespace MapWinGIS
             End Get
         End Property
 
-        ''' <summary>The largest cell value that is not nodata.</summary>
+        ''' <summary>The largest cell value that is not nodata (nodata when there is none).</summary>
         Public ReadOnly Property Maximum() As Double
             Get
-                Dim m As Double = m_Header.NodataValue
-                For Each v As Single In m_Cells
-                    If v <> m_Header.NodataValue AndAlso (m = m_Header.NodataValue OrElse v > m) Then m = v
-                Next
-                Return m
+                Return Extreme(1)
+            End Get
+        End Property
+
+        ''' <summary>The smallest cell value that is not nodata (nodata when there is none).</summary>
+        Public ReadOnly Property Minimum() As Double
+            Get
+                Return Extreme(-1)
+            End Get
+        End Property
+
+        Private Function Extreme(ByVal Sign As Integer) As Double
+            Dim m As Double = m_Header.NodataValue
+            For Each v As Single In If(m_Cells, New Single() {})
+                If v <> m_Header.NodataValue AndAlso (m = m_Header.NodataValue OrElse Sign * (v - m) > 0) Then m = v
+            Next
+            Return m
+        End Function
+
+        ''' <summary>The box covered by the cells, from the outer edges of the border cells.</summary>
+        Public ReadOnly Property Extents() As Extents
+            Get
+                Dim h As GridHeader = m_Header, e As New Extents
+                e.SetBounds(h.XllCenter - h.dX / 2, h.YllCenter - h.dY / 2, 0, h.XllCenter + (h.NumberCols - 0.5) * h.dX, h.YllCenter + (h.NumberRows - 0.5) * h.dY, 0)
+                Return e
             End Get
         End Property
 

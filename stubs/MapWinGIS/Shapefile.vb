@@ -28,19 +28,44 @@ Namespace MapWinGIS
     Public Class Field
         Friend Def As New DbfField("", "C"c, 10, 0)
 
-        Public ReadOnly Property Name() As String
+        Public Property Name() As String
             Get
                 Return Def.Name
             End Get
+            Set(ByVal value As String)
+                Def.Name = value
+            End Set
         End Property
 
-        ''' <summary>C, L and D read as text, N without decimals as integer, other N and F as double.</summary>
-        Public ReadOnly Property Type() As FieldType
+        ''' <summary>C, L and D read as text, N without decimals as integer, other N and F as double.
+        ''' A string field is written as C, an integer as N, a double as F.</summary>
+        Public Property Type() As FieldType
             Get
                 If Def.Type = "N"c AndAlso Def.Decimals = 0 Then Return FieldType.INTEGER_FIELD
                 If Def.Type = "N"c OrElse Def.Type = "F"c Then Return FieldType.DOUBLE_FIELD
                 Return FieldType.STRING_FIELD
             End Get
+            Set(ByVal value As FieldType)
+                Def.Type = "CNF"(value)
+            End Set
+        End Property
+
+        Public Property Width() As Integer
+            Get
+                Return Def.Length
+            End Get
+            Set(ByVal value As Integer)
+                Def.Length = value
+            End Set
+        End Property
+
+        Public Property Precision() As Integer
+            Get
+                Return Def.Decimals
+            End Get
+            Set(ByVal value As Integer)
+                Def.Decimals = value
+            End Set
         End Property
     End Class
 
@@ -243,5 +268,68 @@ Namespace MapWinGIS
             Next
             Return b.Select(Function(d) If(Math.Abs(d) = Double.MaxValue, 0.0, d)).ToArray()
         End Function
+        ' --- Editing: the table and the shapes change in memory and are written back when editing stops.
+
+        Public ReadOnly Property Shape(ByVal ShapeIndex As Integer) As Shape
+            Get
+                If ShapeIndex < 0 OrElse ShapeIndex >= Shapes.Count Then Return Nothing
+                Return New Shape With {.Rec = Shapes(ShapeIndex)}
+            End Get
+        End Property
+
+        Public Function StartEditingTable(Optional ByVal cBack As ICallback = Nothing) As Boolean
+            Return m_Filename <> ""
+        End Function
+
+        Public Function StartEditingShapes(Optional ByVal StartEditTable As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            Return m_Filename <> ""
+        End Function
+
+        ''' <summary>Inserts the field at FieldIndex (at most NumFields), with an empty value in every row.</summary>
+        Public Function EditInsertField(ByVal NewField As Field, ByRef FieldIndex As Integer, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            If m_Filename = "" OrElse NewField Is Nothing Then Return False
+            FieldIndex = Math.Max(0, Math.Min(FieldIndex, Table.Fields.Count))
+            Table.Fields.Insert(FieldIndex, NewField.Def)
+            For i As Integer = 0 To Table.Rows.Count - 1
+                Dim row As New List(Of Object)(Table.Rows(i))
+                row.Insert(Math.Min(FieldIndex, row.Count), Nothing)
+                Table.Rows(i) = row.ToArray()
+            Next
+            Return True
+        End Function
+
+        Public Function EditCellValue(ByVal FieldIndex As Integer, ByVal ShapeIndex As Integer, ByVal NewVal As Object) As Boolean
+            If ShapeIndex < 0 OrElse ShapeIndex >= Table.Rows.Count OrElse FieldIndex < 0 OrElse FieldIndex >= Table.Fields.Count Then Return False
+            Table.Rows(ShapeIndex)(FieldIndex) = NewVal
+            Return True
+        End Function
+
+        Public Function StopEditingTable(Optional ByVal ApplyChanges As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            If m_Filename = "" Then Return False
+            If ApplyChanges Then Table.Write(IO.Path.ChangeExtension(m_Filename, ".dbf"))
+            Return True
+        End Function
+
+        Public Function StopEditingShapes(Optional ByVal ApplyChanges As Boolean = True, Optional ByVal StopEditTable As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            If m_Filename = "" Then Return False
+            If ApplyChanges Then Write(m_Filename)
+            Return True
+        End Function
+    End Class
+
+    ''' <summary>A shape of a shapefile: its points are read from its record.</summary>
+    Public Class Shape
+        Friend Rec As New ShpShape
+        Public ReadOnly Property Point(ByVal PointIndex As Integer) As Point
+            Get
+                If PointIndex < 0 OrElse PointIndex >= Rec.X.Count Then Return Nothing
+                Return New Point With {.x = Rec.X(PointIndex), .y = Rec.Y(PointIndex),
+                    .Z = If(PointIndex < Rec.Z.Count, Rec.Z(PointIndex), 0), .M = If(PointIndex < Rec.M.Count, Rec.M(PointIndex), 0)}
+            End Get
+        End Property
+    End Class
+
+    Public Class Point
+        Public x, y, Z, M As Double
     End Class
 End Namespace

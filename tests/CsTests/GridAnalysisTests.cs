@@ -110,6 +110,31 @@ public class GridAnalysisTests : IDisposable
     }
 
     [Fact]
+    public void GridValuesWrittenToAFieldOfThePoints()
+    {
+        foreach (string ext in new[] { ".shp", ".shx", ".dbf" })
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "samples" + ext), Path.Combine(dir, "samples" + ext));
+        string shp = Path.Combine(dir, "samples.shp");
+        // Points (10.5, 20.25) and (11, 21) fall in the bottom row's second cell and the top row's third.
+        File.WriteAllText(Path.Combine(dir, "g.asc"), "ncols 3\nnrows 3\nxllcorner 9.9\nyllcorner 19.9\ncellsize 0.5\n1 2 3\n4 5 6\n7 8 9\n");
+        var sf = new Shapefile();
+        Assert.True(sf.Open(shp));
+        int fields = sf.NumFields;
+        new Statistics().pixelByPoint(sf, Open(Path.Combine(dir, "g.asc")), "GRIDVAL");
+        // A second run with the same field name writes into the field the first one added.
+        File.WriteAllText(Path.Combine(dir, "g.asc"), "ncols 3\nnrows 3\nxllcorner 9.9\nyllcorner 19.9\ncellsize 0.5\n1 2 30.5\n4 5 6\n7 80 9\n");
+        new Statistics().pixelByPoint(sf, Open(Path.Combine(dir, "g.asc")), "GRIDVAL");
+
+        sf = new Shapefile();
+        Assert.True(sf.Open(shp));
+        Assert.Equal(fields + 1, sf.NumFields);
+        Assert.Equal("GRIDVAL", sf.get_Field(fields).Name);
+        Assert.Equal(FieldType.DOUBLE_FIELD, sf.get_Field(fields).Type);
+        Assert.Equal(new object[] { 80.0, 30.5 }, DbfTable.Read(Path.Combine(dir, "samples.dbf")).Rows.Select(r => r[fields]));
+        Assert.Equal(2, sf.NumShapes);
+    }
+
+    [Fact]
     public void ScatterPairsCellsOfGridsWithTheSameHeader()
     {
         Grid g1 = Open(Asc("a", 10, "1 2", "-9999 4")), g2 = Open(Asc("b", 10, "5 -9999", "7 8")), g3 = Open(Asc("c", 20, "1 2", "3 4"));

@@ -6,11 +6,11 @@ Imports System.Runtime.InteropServices
 
 Namespace MapWinGIS
     Public Enum GridDataType
-        FloatDataType = 2
+        FloatDataType
     End Enum
 
     Public Enum GridFileType
-        UseExtension = 4
+        UseExtension
     End Enum
 
     Public Class GridHeader

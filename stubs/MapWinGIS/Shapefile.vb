@@ -38,7 +38,7 @@ Namespace MapWinGIS
         End Property
 
         ''' <summary>C, L and D read as text, N without decimals as integer, other N and F as double.
-        ''' A string field is written as C, an integer as N, a double as F.</summary>
+        ''' Setting it makes the column C for text, else N.</summary>
         Public Property Type() As FieldType
             Get
                 If Def.Type = "N"c AndAlso Def.Decimals = 0 Then Return FieldType.INTEGER_FIELD
@@ -46,7 +46,7 @@ Namespace MapWinGIS
                 Return FieldType.STRING_FIELD
             End Get
             Set(ByVal value As FieldType)
-                Def.Type = "CNF"(value)
+                Def.Type = If(value = FieldType.STRING_FIELD, "C"c, "N"c)
             End Set
         End Property
 
@@ -76,7 +76,7 @@ Namespace MapWinGIS
         Public ReadOnly X, Y, Z, M As New List(Of Double)
     End Class
 
-    Public Class Shapefile
+    Partial Public Class Shapefile
         Private m_Filename As String = ""
         Private m_Type As ShpfileType = ShpfileType.SHP_NULLSHAPE
         Friend ReadOnly Shapes As New List(Of ShpShape)
@@ -268,68 +268,133 @@ Namespace MapWinGIS
             Next
             Return b.Select(Function(d) If(Math.Abs(d) = Double.MaxValue, 0.0, d)).ToArray()
         End Function
-        ' --- Editing: the table and the shapes change in memory and are written back when editing stops.
 
-        Public ReadOnly Property Shape(ByVal ShapeIndex As Integer) As Shape
-            Get
-                If ShapeIndex < 0 OrElse ShapeIndex >= Shapes.Count Then Return Nothing
-                Return New Shape With {.Rec = Shapes(ShapeIndex)}
-            End Get
-        End Property
+#Region "Editing the table, shapes and projection (008)"
+        Private m_EditingTable As Boolean
 
         Public Function StartEditingTable(Optional ByVal cBack As ICallback = Nothing) As Boolean
-            Return m_Filename <> ""
+            m_EditingTable = m_Filename <> ""
+            Return m_EditingTable
         End Function
 
-        Public Function StartEditingShapes(Optional ByVal StartEditTable As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
-            Return m_Filename <> ""
-        End Function
-
-        ''' <summary>Inserts the field at FieldIndex (at most NumFields), with an empty value in every row.</summary>
+        ''' <summary>Inserts the field at FieldIndex (at the end when out of range) and returns that index in FieldIndex.</summary>
         Public Function EditInsertField(ByVal NewField As Field, ByRef FieldIndex As Integer, Optional ByVal cBack As ICallback = Nothing) As Boolean
-            If m_Filename = "" OrElse NewField Is Nothing Then Return False
-            FieldIndex = Math.Max(0, Math.Min(FieldIndex, Table.Fields.Count))
+            If Not m_EditingTable Then Return False
+            If FieldIndex < 0 OrElse FieldIndex > Table.Fields.Count Then FieldIndex = Table.Fields.Count
             Table.Fields.Insert(FieldIndex, NewField.Def)
-            For i As Integer = 0 To Table.Rows.Count - 1
-                Dim row As New List(Of Object)(Table.Rows(i))
+            For r As Integer = 0 To Table.Rows.Count - 1
+                Dim row As List(Of Object) = Table.Rows(r).ToList()
                 row.Insert(Math.Min(FieldIndex, row.Count), Nothing)
-                Table.Rows(i) = row.ToArray()
+                Table.Rows(r) = row.ToArray()
             Next
             Return True
         End Function
 
         Public Function EditCellValue(ByVal FieldIndex As Integer, ByVal ShapeIndex As Integer, ByVal NewVal As Object) As Boolean
-            If ShapeIndex < 0 OrElse ShapeIndex >= Table.Rows.Count OrElse FieldIndex < 0 OrElse FieldIndex >= Table.Fields.Count Then Return False
-            Table.Rows(ShapeIndex)(FieldIndex) = NewVal
+            If Not m_EditingTable OrElse FieldIndex < 0 OrElse FieldIndex >= Table.Fields.Count OrElse ShapeIndex < 0 OrElse ShapeIndex >= Shapes.Count Then Return False
+            Do While Table.Rows.Count <= ShapeIndex
+                Table.Rows.Add(New Object(Table.Fields.Count - 1) {})
+            Loop
+            Dim row As Object() = Table.Rows(ShapeIndex)
+            If row.Length < Table.Fields.Count Then ReDim Preserve row(Table.Fields.Count - 1)
+            row(FieldIndex) = NewVal
+            Table.Rows(ShapeIndex) = row
             Return True
         End Function
 
+        ''' <summary>Writes the table to the .dbf, or reads it back from there when ApplyChanges is False.</summary>
         Public Function StopEditingTable(Optional ByVal ApplyChanges As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
-            If m_Filename = "" Then Return False
-            If ApplyChanges Then Table.Write(IO.Path.ChangeExtension(m_Filename, ".dbf"))
+            If Not m_EditingTable Then Return False
+            m_EditingTable = False
+            Dim dbf As String = IO.Path.ChangeExtension(m_Filename, ".dbf")
+            If ApplyChanges Then
+                Table.Write(dbf)
+            Else
+                Table = If(IO.File.Exists(dbf), DbfTable.Read(dbf), New DbfTable)
+            End If
             Return True
         End Function
 
+        Public ReadOnly Property Shape(ByVal ShapeIndex As Integer) As Shape
+            Get
+                If ShapeIndex < 0 OrElse ShapeIndex >= Shapes.Count Then Return Nothing
+                Return New Shape With {.S = Shapes(ShapeIndex)}
+            End Get
+        End Property
+
+        ''' <summary>The value of a field of a shape's row; Nothing outside the table.</summary>
+        Public ReadOnly Property CellValue(ByVal FieldIndex As Integer, ByVal ShapeIndex As Integer) As Object
+            Get
+                If ShapeIndex < 0 OrElse ShapeIndex >= Table.Rows.Count OrElse FieldIndex < 0 OrElse FieldIndex >= Table.Fields.Count Then Return Nothing
+                Dim row As Object() = Table.Rows(ShapeIndex)
+                Return If(FieldIndex < row.Length, row(FieldIndex), Nothing)
+            End Get
+        End Property
+
+        ''' <summary>The text of the .prj file beside the shapefile (its WKT); "" when there is none.</summary>
+        Public ReadOnly Property Projection() As String
+            Get
+                Dim prj As String = IO.Path.ChangeExtension(m_Filename, ".prj")
+                Return If(m_Filename <> "" AndAlso IO.File.Exists(prj), IO.File.ReadAllText(prj), "")
+            End Get
+        End Property
+#End Region
+
+        ' For 007: shape editing, which here edits the table too and writes everything back.
+        Public Function StartEditingShapes(Optional ByVal StartEditTable As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            If StartEditTable Then StartEditingTable()
+            Return m_Filename <> ""
+        End Function
+
+        ''' <summary>Writes the shapes, the .shx and the table when ApplyChanges; StopEditTable ends table editing.</summary>
         Public Function StopEditingShapes(Optional ByVal ApplyChanges As Boolean = True, Optional ByVal StopEditTable As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
             If m_Filename = "" Then Return False
             If ApplyChanges Then Write(m_Filename)
+            If StopEditTable Then m_EditingTable = False
             Return True
         End Function
     End Class
 
-    ''' <summary>A shape of a shapefile: its points are read from its record.</summary>
+    ''' <summary>One shape of a shapefile: its parts and points.</summary>
     Public Class Shape
-        Friend Rec As New ShpShape
+        Friend S As New ShpShape
+
+        Public ReadOnly Property numPoints() As Integer
+            Get
+                Return S.X.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property NumParts() As Integer
+            Get
+                Return S.Parts.Count
+            End Get
+        End Property
+
+        ''' <summary>The index of the part's first point.</summary>
+        Public ReadOnly Property Part(ByVal PartIndex As Integer) As Integer
+            Get
+                Return S.Parts(PartIndex)
+            End Get
+        End Property
+
         Public ReadOnly Property Point(ByVal PointIndex As Integer) As Point
             Get
-                If PointIndex < 0 OrElse PointIndex >= Rec.X.Count Then Return Nothing
-                Return New Point With {.x = Rec.X(PointIndex), .y = Rec.Y(PointIndex),
-                    .Z = If(PointIndex < Rec.Z.Count, Rec.Z(PointIndex), 0), .M = If(PointIndex < Rec.M.Count, Rec.M(PointIndex), 0)}
+                Return New Point With {.x = S.X(PointIndex), .y = S.Y(PointIndex),
+                    .Z = If(PointIndex < S.Z.Count, S.Z(PointIndex), 0.0), .M = If(PointIndex < S.M.Count, S.M(PointIndex), 0.0)}
             End Get
         End Property
     End Class
 
     Public Class Point
-        Public x, y, Z, M As Double
+        Public Property x() As Double
+        Public Property y() As Double
+        Public Property Z() As Double
+        Public Property M() As Double
+    End Class
+
+    ''' <summary>The creatable class of the shapefile, as the parts name it.</summary>
+    Public Class ShapefileClass
+        Inherits Shapefile
     End Class
 End Namespace

@@ -48,6 +48,11 @@ Partial Public Class HostLayer
     Public Function GetObject() As Object Implements Layer.GetObject
         Return m_Object
     End Function
+    Public ReadOnly Property GetGridObject() As MapWinGIS.Grid Implements Layer.GetGridObject
+        Get
+            Return TryCast(m_Object, MapWinGIS.Grid)
+        End Get
+    End Property
     Public Overrides Function ToString() As String
         Return m_Name
     End Function
@@ -74,7 +79,7 @@ Partial Friend Class HostLayers
 
     ''' <summary>Opens the file by its extension (.shp, .asc or an image), adds it to the map and tells the plug-ins.</summary>
     Public Function Add(ByVal Filename As String, ByVal LayerName As String) As Layer Implements Layers.Add
-        Dim obj As Object = Nothing
+        Dim obj As Object = Nothing, scheme As Object = Nothing
         Dim lt As eLayerType = eLayerType.Invalid
         Select Case IO.Path.GetExtension(Filename).ToLowerInvariant()
             Case ".shp"
@@ -93,6 +98,7 @@ Partial Friend Class HostLayers
                 Dim g As New MapWinGIS.Grid()
                 If Not g.Open(Filename) Then Return Nothing
                 obj = g : lt = eLayerType.Grid
+                scheme = EqualClasses(g)
             Case ".bmp", ".jpg", ".jpeg", ".png", ".gif", ".tif", ".tiff"
                 Dim im As New MapWinGIS.Image()
                 If Not im.Open(Filename) Then Return Nothing
@@ -101,7 +107,7 @@ Partial Friend Class HostLayers
                 Return Nothing
         End Select
         Dim h As Integer = m_Host.Map.AddLayer(obj, True)
-        Dim l As New HostLayer(h, Filename, LayerName, obj, lt) With {.Owner = Me}
+        Dim l As New HostLayer(h, Filename, LayerName, obj, lt) With {.Owner = Me, .ColoringScheme = scheme}
         m_Groups.Place(h, Integer.MaxValue, -1)
         m_Host.LayerList.Items.Add(l)
         If m_Host.LayerList.Items.Count = 1 Then ZoomTo(obj)
@@ -111,6 +117,17 @@ Partial Friend Class HostLayers
             p.LayersAdded(New Layer() {l})
         Next
         Return l
+    End Function
+
+    ''' <summary>A plain colour scheme of a grid: five equal classes from its minimum to its maximum, dark to light.</summary>
+    Private Shared Function EqualClasses(ByVal g As MapWinGIS.Grid) As MapWinGIS.GridColorScheme
+        Dim s As New MapWinGIS.GridColorScheme, lo As Double = g.Minimum, w As Double = (g.Maximum - g.Minimum) / 5
+        For i As Integer = 0 To 4
+            Dim c1 As Integer = 40 + 38 * i, c2 As Integer = c1 + 38
+            s.InsertBreak(New MapWinGIS.GridColorBreak With {.LowValue = lo + i * w, .HighValue = If(i = 4, g.Maximum, lo + (i + 1) * w),
+                .LowColor = CUInt(ColorTranslator.ToOle(Color.FromArgb(c1, c1, c1))), .HighColor = CUInt(ColorTranslator.ToOle(Color.FromArgb(c2, c2, c2)))})
+        Next
+        Return s
     End Function
 
     ''' <summary>Sets the view to the extents of a layer object that has them, with a small margin.</summary>

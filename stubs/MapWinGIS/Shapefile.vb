@@ -339,6 +339,20 @@ Namespace MapWinGIS
             End Get
         End Property
 #End Region
+
+        ' For 007: shape editing, which here edits the table too and writes everything back.
+        Public Function StartEditingShapes(Optional ByVal StartEditTable As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            If StartEditTable Then StartEditingTable()
+            Return m_Filename <> ""
+        End Function
+
+        ''' <summary>Writes the shapes, the .shx and the table when ApplyChanges; StopEditTable ends table editing.</summary>
+        Public Function StopEditingShapes(Optional ByVal ApplyChanges As Boolean = True, Optional ByVal StopEditTable As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            If m_Filename = "" Then Return False
+            If ApplyChanges Then Write(m_Filename)
+            If StopEditTable Then m_EditingTable = False
+            Return True
+        End Function
     End Class
 
     ''' <summary>One shape of a shapefile: its parts and points.</summary>

@@ -114,6 +114,8 @@ Public Class clsODPMWInterface
         ' Old temp files are cleared before this session creates any of its own.
         ClearOldTempFiles()
         m_MapWin = MapWin
+        AddedItems = New ArrayList
+        ConfigOpts = New ConfigurableOptions
         m_MWForm = CType(System.Windows.Forms.Control.FromHandle(New System.IntPtr(ParentHandle)), System.Windows.Forms.Form)
         ' The panel is inserted two places before the last existing panel and stretches to fill
         ' free space.
@@ -414,7 +416,7 @@ Public Class clsODPMWInterface
         o.lblSubMessage.Text = "Mapviewer is going back to the original coordinate system with the removal of all online layers on the view."
         o.Show()
         o.PbaReprojectionStatus.Minimum = 0
-        o.PbaReprojectionStatus.Maximum = m_MapWin.Layers.NumLayers - 1
+        o.PbaReprojectionStatus.Maximum = Math.Max(0, m_MapWin.Layers.NumLayers - 1)
         o.Refresh()
 
         For cntr As Integer = 0 To m_MapWin.Layers.NumLayers - 1
@@ -1130,8 +1132,8 @@ Public Class clsODPMWInterface
 
             Dim rootElement As XmlElement = CType(myDoc.GetElementsByTagName("OnlineDataSources")(0), XmlElement)
 
-            If Not rootElement Is Nothing AndAlso rootElement.Attributes.Item("OriginalProjection") IsNot Nothing AndAlso Not (rootElement.Attributes.Item("OriginalProjection").InnerText = "") Then
-                originalProjection = rootElement.Attributes.Item("OriginalProjection").InnerText
+            If Not rootElement Is Nothing AndAlso rootElement.Attributes("OriginalProjection") IsNot Nothing AndAlso Not (rootElement.Attributes("OriginalProjection").InnerText = "") Then
+                originalProjection = rootElement.Attributes("OriginalProjection").InnerText
             End If
             For Each element As XmlNode In rootElement.ChildNodes
                 If element.Name = "OnlineLayer" Then

@@ -48,12 +48,17 @@ Partial Public Class HostLayer
     Public Function GetObject() As Object Implements Layer.GetObject
         Return m_Object
     End Function
+    Public ReadOnly Property GetGridObject() As MapWinGIS.Grid Implements Layer.GetGridObject
+        Get
+            Return TryCast(m_Object, MapWinGIS.Grid)
+        End Get
+    End Property
     Public Overrides Function ToString() As String
         Return m_Name
     End Function
 End Class
 
-Friend Class HostLayers
+Partial Friend Class HostLayers
     Implements Layers
     Private ReadOnly m_Host As MainForm
     Private m_Current As Integer = -1
@@ -74,7 +79,7 @@ Friend Class HostLayers
 
     ''' <summary>Opens the file by its extension (.shp, .asc or an image), adds it to the map and tells the plug-ins.</summary>
     Public Function Add(ByVal Filename As String, ByVal LayerName As String) As Layer Implements Layers.Add
-        Dim obj As Object = Nothing
+        Dim obj As Object = Nothing, scheme As Object = Nothing
         Dim lt As eLayerType = eLayerType.Invalid
         Select Case IO.Path.GetExtension(Filename).ToLowerInvariant()
             Case ".shp"
@@ -93,6 +98,7 @@ Friend Class HostLayers
                 Dim g As New MapWinGIS.Grid()
                 If Not g.Open(Filename) Then Return Nothing
                 obj = g : lt = eLayerType.Grid
+                scheme = EqualClasses(g)
             Case ".bmp", ".jpg", ".jpeg", ".png", ".gif", ".tif", ".tiff"
                 Dim im As New MapWinGIS.Image()
                 If Not im.Open(Filename) Then Return Nothing
@@ -101,7 +107,8 @@ Friend Class HostLayers
                 Return Nothing
         End Select
         Dim h As Integer = m_Host.Map.AddLayer(obj, True)
-        Dim l As New HostLayer(h, Filename, LayerName, obj, lt) With {.Owner = m_Host}
+        Dim l As New HostLayer(h, Filename, LayerName, obj, lt) With {.Owner = Me, .ColoringScheme = scheme}
+        m_Groups.Place(h, Integer.MaxValue, -1)
         m_Host.LayerList.Items.Add(l)
         If m_Host.LayerList.Items.Count = 1 Then ZoomTo(obj)
         m_Host.Project.Modified = True
@@ -112,11 +119,28 @@ Friend Class HostLayers
         Return l
     End Function
 
-    ''' <summary>Sets the view to the extents of a layer object that has them.</summary>
+    ''' <summary>A plain colour scheme of a grid: five equal classes from its minimum to its maximum, dark to light.</summary>
+    Private Shared Function EqualClasses(ByVal g As MapWinGIS.Grid) As MapWinGIS.GridColorScheme
+        Dim s As New MapWinGIS.GridColorScheme, lo As Double = g.Minimum, w As Double = (g.Maximum - g.Minimum) / 5
+        For i As Integer = 0 To 4
+            Dim c1 As Integer = 40 + 38 * i, c2 As Integer = c1 + 38
+            s.InsertBreak(New MapWinGIS.GridColorBreak With {.LowValue = lo + i * w, .HighValue = If(i = 4, g.Maximum, lo + (i + 1) * w),
+                .LowColor = CUInt(ColorTranslator.ToOle(Color.FromArgb(c1, c1, c1))), .HighColor = CUInt(ColorTranslator.ToOle(Color.FromArgb(c2, c2, c2)))})
+        Next
+        Return s
+    End Function
+
+    ''' <summary>Sets the view to the extents of a layer object that has them, with a small margin.</summary>
     Private Sub ZoomTo(ByVal Obj As Object)
         Try
-            Dim ext As Object = Obj.Extents
-            If ext IsNot Nothing Then m_Host.View.Extents = ext
+            Dim ext As MapWinGIS.Extents = Obj.Extents
+            If ext Is Nothing Then Return
+            Dim dx As Double = (ext.xMax - ext.xMin) * 0.05, dy As Double = (ext.yMax - ext.yMin) * 0.05
+            If dx = 0 Then dx = 1
+            If dy = 0 Then dy = 1
+            Dim padded As New MapWinGIS.Extents()
+            padded.SetBounds(ext.xMin - dx, ext.yMin - dy, 0, ext.xMax + dx, ext.yMax + dy, 0)
+            m_Host.View.Extents = padded
         Catch ex As MissingMemberException
         End Try
     End Sub
@@ -125,6 +149,7 @@ Friend Class HostLayers
         Dim l As HostLayer = Item(LayerHandle)
         If l Is Nothing Then Return False
         m_Host.LayerList.Items.Remove(l)
+        m_Groups.Drop(LayerHandle)
         m_Host.Map.RemoveLayer(LayerHandle)
         If m_Current = LayerHandle Then m_Current = If(m_Host.LayerList.Items.Count > 0, All.Last().Handle, -1)
         m_Host.Project.Modified = True
@@ -136,6 +161,7 @@ Friend Class HostLayers
 
     Public Sub Clear() Implements Layers.Clear
         m_Host.LayerList.Items.Clear()
+        m_Groups.Empty()
         m_Host.Map.RemoveAllLayers()
         m_Current = -1
         For Each p As IPlugin In m_Host.PluginList.ToArray()

@@ -1,4 +1,4 @@
-' Stand-in for the host map application's selection tool, legend locking and layer symbols: in the
+' Stand-in for the host map application's selection tool, cursor and layer symbols: in the
 ' selection cursor mode a click (or a dragged box) on the map selects the current shapefile layer's
 ' shapes there and hands them to the plug-ins' ShapesSelected.
 Imports MapWindow.Interfaces
@@ -56,12 +56,6 @@ Partial Friend Class HostView
             m_Host.Map.Cursor = If(value = MapWinGIS.tkCursor.crsrCross, Cursors.Cross, If(value = MapWinGIS.tkCursor.crsrWait, Cursors.WaitCursor, Cursors.Default))
         End Set
     End Property
-    Public Sub LockLegend() Implements View.LockLegend
-        m_Host.LayerList.BeginUpdate()
-    End Sub
-    Public Sub UnlockLegend() Implements View.UnlockLegend
-        m_Host.LayerList.EndUpdate()
-    End Sub
     Public Sub ClearSelectedShapes() Implements View.ClearSelectedShapes
         m_Host.Status.Panels(0).Text = ""
     End Sub
@@ -76,15 +70,18 @@ Partial Friend Class HostToolbar
 End Class
 
 Partial Public Class HostLayer
-    Friend Owner As MainForm
     Public Property PointType() As MapWinGIS.tkPointType Implements Layer.PointType
-    Public Property UserPointType() As MapWinGIS.Image Implements Layer.UserPointType
-    Public Property LineOrPointSize() As Single = 1 Implements Layer.LineOrPointSize
-    Public Property Icon() As Object Implements Layer.Icon
     Public Property Tag() As String = "" Implements Layer.Tag
 
     Public Sub ZoomTo() Implements Layer.ZoomTo
-        Dim sf As MapWinGIS.Shapefile = TryCast(m_Object, MapWinGIS.Shapefile)
-        If sf IsNot Nothing AndAlso Owner IsNot Nothing Then Owner.View.Extents = sf.Extents
+        Owner.Host.View.Extents = Extents
     End Sub
+End Class
+
+Partial Friend Class HostLayers
+    Friend ReadOnly Property Host() As MainForm
+        Get
+            Return m_Host
+        End Get
+    End Property
 End Class

@@ -27,5 +27,9 @@ Namespace MapWinGIS
                 Return RGB(c.R, c.G, c.B)
             End Get
         End Property
+        ''' <summary>As a layer's point symbol the image is its picture.</summary>
+        Public Shared Widening Operator CType(ByVal Image As Image) As System.Drawing.Image
+            Return If(Image Is Nothing, Nothing, Image.Picture)
+        End Operator
     End Class
 End Namespace

@@ -1,7 +1,7 @@
 ' Stand-in for the host application's object model (MapWindow.Interfaces.IMapWin and its parts),
 ' with the members that the plug-ins call. stubs/Host implements it.
 Namespace MapWindow.Interfaces
-    Public Interface IMapWin
+    Partial Public Interface IMapWin
         ReadOnly Property Menus() As Menus
         ReadOnly Property Toolbar() As Toolbar
         ReadOnly Property StatusBar() As StatusBar
@@ -44,7 +44,7 @@ Namespace MapWindow.Interfaces
         Function AddButton(ByVal Name As String, ByVal Picture As System.Drawing.Bitmap) As ToolbarButton
     End Interface
 
-    Public Interface StatusBar
+    Partial Public Interface StatusBar
         Property ShowProgressBar() As Boolean
         Property ProgressBarValue() As Integer
         Default ReadOnly Property Item(ByVal Index As Integer) As System.Windows.Forms.StatusBarPanel
@@ -55,20 +55,18 @@ Namespace MapWindow.Interfaces
         Sub BroadcastMessage(ByVal Message As String)
     End Interface
 
-    Public Interface Project
+    Partial Public Interface Project
         Property FileName() As String
         Property Modified() As Boolean
     End Interface
 
-    Public Interface View
+    Partial Public Interface View
         Property Extents() As MapWinGIS.Extents
         Sub PixelToProj(ByVal PixelX As Double, ByVal PixelY As Double, ByRef ProjX As Double, ByRef ProjY As Double)
         Sub ProjToPixel(ByVal ProjX As Double, ByVal ProjY As Double, ByRef PixelX As Double, ByRef PixelY As Double)
         ' The map's cursor mode (cmSelection lets a click or a box select shapes of the current layer) and cursor.
         Property CursorMode() As MapWinGIS.tkCursorMode
         Property MapCursor() As MapWinGIS.tkCursor
-        Sub LockLegend()
-        Sub UnlockLegend()
         Sub ClearSelectedShapes()
     End Interface
 
@@ -81,23 +79,21 @@ Namespace MapWindow.Interfaces
         Grid = 4
     End Enum
 
-    Public Interface Layer
+    Partial Public Interface Layer
         ReadOnly Property Handle() As Integer
         Property Name() As String
         ReadOnly Property FileName() As String
         ReadOnly Property LayerType() As eLayerType
         Property Visible() As Boolean
         Function GetObject() As Object
-        ' Point symbol and legend icon of a shapefile layer, a tag for the plug-ins, and zooming to it.
+        ReadOnly Property GetGridObject() As MapWinGIS.Grid
+        ' Point symbol of a shapefile layer, a tag for the plug-ins, and zooming to the layer.
         Property PointType() As MapWinGIS.tkPointType
-        Property UserPointType() As MapWinGIS.Image
-        Property LineOrPointSize() As Single
-        Property Icon() As Object
         Property Tag() As String
         Sub ZoomTo()
     End Interface
 
-    Public Interface Layers
+    Partial Public Interface Layers
         Function Add(ByVal Filename As String) As Layer
         Function Add(ByVal Filename As String, ByVal LayerName As String) As Layer
         Function Remove(ByVal LayerHandle As Integer) As Boolean
@@ -124,7 +120,7 @@ Namespace MapWindow.Interfaces
         End Property
     End Class
 
-    Public Class SelectedShape
+    Partial Public Class SelectedShape
         Public ShapeIndex As Integer
         Public Sub New(ByVal Index As Integer)
             ShapeIndex = Index

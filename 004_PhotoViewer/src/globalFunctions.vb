@@ -336,12 +336,12 @@ MatchFound:
             ' Example: file C:\data\photos\a.jpg and project C:\data\proj\p.mwprj match at
             ' "c:\data" with j = 2. That gives one "..\" and the result "..\photos\a.jpg".
             For k As Integer = 1 To j - 1
-                RelPath = RelPath & "..\"
+                RelPath = RelPath & ".." & Path.DirectorySeparatorChar
             Next
             Dim Index As Integer
             ' A drive root such as "c:\" already ends in a separator, so no extra character is
             ' skipped.
-            If FilePath(i).EndsWith("\") Then
+            If FilePath(i).EndsWith(Path.DirectorySeparatorChar) Then
                 Index = 0
             Else
                 Index = 1

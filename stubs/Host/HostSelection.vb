@@ -74,14 +74,12 @@ Partial Public Class HostLayer
     Public Property Tag() As String = "" Implements Layer.Tag
 
     Public Sub ZoomTo() Implements Layer.ZoomTo
-        Owner.Host.View.Extents = Extents
+        Owner.ZoomToLayer(Me)
     End Sub
 End Class
 
 Partial Friend Class HostLayers
-    Friend ReadOnly Property Host() As MainForm
-        Get
-            Return m_Host
-        End Get
-    End Property
+    Friend Sub ZoomToLayer(ByVal l As HostLayer)
+        ZoomTo(l.GetObject())
+    End Sub
 End Class

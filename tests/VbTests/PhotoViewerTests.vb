@@ -125,7 +125,8 @@ Public Class PhotoViewerTests
     ''' <summary>Saves the project, opens it in a new host, where the button opens the viewer directly
     ''' and selecting a point on the photo layer jumps the viewer to its unit and photo.</summary>
     Private Shared Sub SaveReopenAndSelect(ByVal host As Host.MainForm, ByVal Dir As String)
-        Dim project As String = IO.Path.Combine(Dir, "demo.hostprj")
+        ' In a folder of its own, so that the settings hold paths relative to it.
+        Dim project As String = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(Dir, "projects")).FullName, "demo.hostprj")
         host.SaveProject(project)
         host.Close()
         Dim again As Host.MainForm = NewHost()
@@ -138,7 +139,7 @@ Public Class PhotoViewerTests
         ' Saving again replaces the part's settings in the project's plug-in file.
         again.SaveProject(project)
         Dim config As New Xml.XmlDocument()
-        config.Load(IO.Path.Combine(Dir, "demo.MWPlugin.config"))
+        config.Load(IO.Path.ChangeExtension(project, ".MWPlugin.config"))
         Assert.Equal(1, config.SelectNodes("//PhotoViewer").Count)
         again.Close()
     End Sub
@@ -156,6 +157,10 @@ Public Class PhotoViewerTests
                                    SaveReopenAndSelect(host, Dir)
                                End Sub, {Handle("frmDBConnection", fill)}.Concat(More).ToArray()))
         Assert.Equal(1, setups)
+    End Sub
+
+    <Fact> Public Sub RelativePathThroughTheRootKeepsTheFolderName()
+        Assert.Equal(IO.Path.Combine("..", "..", "srv", "pv", "images"), globalFunctions.GetRelativePath("/srv/pv/images", "/tmp/demo/demo.hostprj"))
     End Sub
 
     <Fact> Public Sub AccessDatabaseSetupViewerAndProject()

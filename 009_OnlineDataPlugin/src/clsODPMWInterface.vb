@@ -126,6 +126,8 @@ Public Class clsODPMWInterface
         menu_BrowseCatalog.Text = "&Browse Catalog"
         menu_CopyLocal = m_MapWin.Menus.AddMenu("mnuCopyLocal", "mnuOnlineData")
         menu_CopyLocal.Text = "Copy Local"
+        menu_ShowHideOnlineLayerStatus = m_MapWin.Menus.AddMenu("mnuShowHideOnlineLayerStatus", "mnuOnlineData")
+        menu_ShowHideOnlineLayerStatus.Text = "Online Layer &Status"
 
         menu_Sep1 = m_MapWin.Menus.AddMenu("mwodpBreak0", "mnuOnlineData", Nothing, "-")
         menu_Prefs = m_MapWin.Menus.AddMenu("mnuODPSettings", "mnuOnlineData")
@@ -1312,7 +1314,7 @@ Public Class clsODPMWInterface
             CType(m_MapWin.GetOCX, AxMapWinGIS.AxMap).Height)
         Return tRetval
     End Function
-    Private Sub AddAndStartLoadedItem(ByVal newItem As clsLoadedItem, ByVal startVisible As Boolean, ByVal startDelay As Boolean)
+    Public Sub AddAndStartLoadedItem(ByVal newItem As clsLoadedItem, ByVal startVisible As Boolean, ByVal startDelay As Boolean)
 
         newItem.StartVisible = startVisible
         newItem.StartDelay = startDelay

@@ -42,6 +42,7 @@ Partial Public Class MainForm
         mnuFile.DropDownItems.Add(New ToolStripSeparator())
         mnuFile.DropDownItems.Add("E&xit", Nothing, Sub() Close())
         MenuBar.Items.Add(mnuFile)
+        MenuBar.Items.Add(ViewMenu())
 
         Status.ShowPanels = True
         Status.Panels.Add(New StatusBarPanel() With {.AutoSize = StatusBarPanelAutoSize.Spring})

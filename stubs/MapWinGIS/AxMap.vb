@@ -2,7 +2,7 @@
 ' its layers and extents, draws each layer as plain outlines and points, and converts between
 ' pixels and map coordinates. It derives from Control because Mono's AxHost throws.
 Namespace AxMapWinGIS
-    Public Class AxMap
+    Partial Public Class AxMap
         Inherits System.Windows.Forms.Control
 
         Private ReadOnly m_Layers As New Dictionary(Of Integer, Object)
@@ -95,6 +95,7 @@ Namespace AxMapWinGIS
         ''' <summary>Draws one layer as outlines and points; layer kinds are added as their stand-ins grow.
         ''' A shapefile: polylines and polygons as outlines, points and multipoints as small marks.</summary>
         Private Sub DrawLayer(ByVal g As System.Drawing.Graphics, ByVal Obj As Object)
+            If TypeOf Obj Is MapWinGIS.Image Then DrawImage(g, CType(Obj, MapWinGIS.Image))
             Dim sf As MapWinGIS.Shapefile = TryCast(Obj, MapWinGIS.Shapefile)
             If sf Is Nothing Then Return
             For Each s As MapWinGIS.ShpShape In sf.Shapes

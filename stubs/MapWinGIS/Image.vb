@@ -1,6 +1,6 @@
 ' Stand-in for MapWinGIS.Image: an image file shown as a map layer.
 Namespace MapWinGIS
-    Public Class Image
+    Partial Public Class Image
         Private m_Filename As String = ""
         Public Function Open(ByVal ImageFileName As String, Optional ByVal FileType As Object = Nothing, Optional ByVal InRam As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
             If Not IO.File.Exists(ImageFileName) Then Return False

@@ -342,7 +342,7 @@ Namespace MapWinGIS
     End Class
 
     ''' <summary>One shape of a shapefile: its parts and points.</summary>
-    Public Class Shape
+    Partial Public Class Shape
         Friend S As New ShpShape
 
         Public ReadOnly Property numPoints() As Integer

@@ -80,6 +80,7 @@ Partial Public Class HostLayer
     Public ReadOnly Property Extents() As MapWinGIS.Extents Implements Layer.Extents
         Get
             Dim sf As MapWinGIS.Shapefile = TryCast(m_Object, MapWinGIS.Shapefile)
+            If TypeOf m_Object Is MapWinGIS.Grid Then Return CType(m_Object, MapWinGIS.Grid).Extents
             Return If(sf Is Nothing, New MapWinGIS.Extents, sf.Extents)
         End Get
     End Property

@@ -339,6 +339,20 @@ Namespace MapWinGIS
             End Get
         End Property
 #End Region
+
+        ' For 007: shape editing, which here edits the table too and writes everything back.
+        Public Function StartEditingShapes(Optional ByVal StartEditTable As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            If StartEditTable Then StartEditingTable()
+            Return m_Filename <> ""
+        End Function
+
+        ''' <summary>Writes the shapes, the .shx and the table when ApplyChanges; StopEditTable ends table editing.</summary>
+        Public Function StopEditingShapes(Optional ByVal ApplyChanges As Boolean = True, Optional ByVal StopEditTable As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
+            If m_Filename = "" Then Return False
+            If ApplyChanges Then Write(m_Filename)
+            If StopEditTable Then m_EditingTable = False
+            Return True
+        End Function
     End Class
 
     ''' <summary>One shape of a shapefile: its parts and points.</summary>
@@ -368,6 +382,15 @@ Namespace MapWinGIS
             Get
                 Return New Point With {.x = S.X(PointIndex), .y = S.Y(PointIndex),
                     .Z = If(PointIndex < S.Z.Count, S.Z(PointIndex), 0.0), .M = If(PointIndex < S.M.Count, S.M(PointIndex), 0.0)}
+            End Get
+        End Property
+
+        ''' <summary>The bounding box of the shape's points (zeros when it has none).</summary>
+        Public ReadOnly Property Extents() As Extents
+            Get
+                Dim e As New Extents
+                If S.X.Count > 0 Then e.SetBounds(S.X.Min(), S.Y.Min(), If(S.Z.Count > 0, S.Z.Min(), 0), S.X.Max(), S.Y.Max(), If(S.Z.Count > 0, S.Z.Max(), 0))
+                Return e
             End Get
         End Property
     End Class

@@ -81,6 +81,7 @@ Namespace MapWindow.Interfaces
         ReadOnly Property LayerType() As eLayerType
         Property Visible() As Boolean
         Function GetObject() As Object
+        ReadOnly Property GetGridObject() As MapWinGIS.Grid
     End Interface
 
     Partial Public Interface Layers

@@ -43,6 +43,14 @@ Public Class clsCommunications
         Return ReadResponse(NewRequest(URL))
     End Function
 
+    ''' <summary>Returns the bytes at URL (an image).</summary>
+    Public Function DownloadFileBytesNoPrg(ByVal URL As String) As Byte()
+        Using resp As WebResponse = NewRequest(URL).GetResponse(), m As New IO.MemoryStream()
+            resp.GetResponseStream().CopyTo(m)
+            Return m.ToArray()
+        End Using
+    End Function
+
     ''' <summary>
     ''' Sends Data to URL, as a form POST when Post is True, else appended to the query string, and
     ''' returns the reply.

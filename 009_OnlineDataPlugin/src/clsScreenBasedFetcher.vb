@@ -47,8 +47,9 @@ Public Class clsScreenBasedFetcher
         Next
     End Sub
 
-    ''' <summary>Asks for a new image of the item for the view as the map control shows it.</summary>
+    ''' <summary>Asks for a new image of the item, when it is one of this fetcher's, for the view as the map control shows it.</summary>
     Public Sub Refresh2(ByVal Item As clsLoadedItem)
+        If Not Items.Contains(Item) Then Exit Sub
         Dim size As Size = m_MainPlugin.GetRQSize()
         Dim x0, y0, x1, y1 As Double
         m_MainPlugin.m_MapWin.View.PixelToProj(0, 0, x0, y1)
@@ -119,13 +120,9 @@ Public Class clsScreenBasedFetcher
             If output Is Nothing Then Throw New Exception("The service sent no image: " & reply.OuterXml)
             url = output.GetAttribute("url")
         End If
-        Using client As New Net.WebClient()
-            Dim bytes() As Byte = client.DownloadData(url)
-            If client.ResponseHeaders("Content-Type") IsNot Nothing AndAlso client.ResponseHeaders("Content-Type").Contains("xml") Then
-                Throw New Exception("Error Returned by Server: " & System.Text.Encoding.UTF8.GetString(bytes))
-            End If
-            Return bytes
-        End Using
+        Dim bytes() As Byte = m_MainPlugin.Comm.DownloadFileBytesNoPrg(url)
+        If bytes.Length > 0 AndAlso bytes(0) = AscW("<"c) Then Throw New Exception("Error Returned by Server: " & System.Text.Encoding.UTF8.GetString(bytes))
+        Return bytes
     End Function
 
     ''' <summary>On the map's thread: the new image takes the place of the item's previous one.</summary>

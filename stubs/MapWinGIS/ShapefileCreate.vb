@@ -1,6 +1,5 @@
 ' Stand-in for MapWinGIS.Shapefile's creation members, for 009: a new shapefile of one type, its
-' shapes built point by point and part by part and inserted, written with its table by
-' StopEditingShapes.
+' shapes built point by point and part by part and inserted (StopEditingShapes writes them).
 Namespace MapWinGIS
     Partial Public Class Shapefile
         ''' <summary>Starts an empty shapefile of the type, in editing mode (shapes and table).</summary>
@@ -18,14 +17,6 @@ Namespace MapWinGIS
             If ShapeIndex < 0 OrElse ShapeIndex > Shapes.Count Then ShapeIndex = Shapes.Count
             Shapes.Insert(ShapeIndex, NewShape.S)
             Table.Rows.Insert(Math.Min(ShapeIndex, Table.Rows.Count), New Object(Table.Fields.Count - 1) {})
-            Return True
-        End Function
-
-        ''' <summary>Writes the shapes, and the table, to the files.</summary>
-        Public Function StopEditingShapes(Optional ByVal ApplyChanges As Boolean = True, Optional ByVal StopEditTable As Boolean = True, Optional ByVal cBack As ICallback = Nothing) As Boolean
-            If m_Filename = "" Then Return False
-            If ApplyChanges Then Write(m_Filename)
-            If StopEditTable Then m_EditingTable = False
             Return True
         End Function
     End Class

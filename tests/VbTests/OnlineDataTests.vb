@@ -2,7 +2,7 @@ Imports OnlineDataPlugin
 
 ' 009_OnlineDataPlugin driven through the stand-in host. The plug-in's own dialogs and message
 ' boxes are answered by a timer on the UI thread, so no test waits on a window.
-<Collection("OnlineData")> Public Class OnlineDataTests
+Public Class OnlineDataTests
     Private Shared Function HostWithPlugin(ByRef Plugin As clsODPMWInterface) As Host.MainForm
         Dim host As New Host.MainForm()
         Plugin = New clsODPMWInterface()

@@ -23,13 +23,18 @@ Public Class clsCommunications
         Dim rq As HttpWebRequest = CType(WebRequest.Create(URL), HttpWebRequest)
         rq.Timeout = opts.ACTIONTIMEOUT
         rq.ReadWriteTimeout = opts.ACTIONTIMEOUT
-        If opts.PROXYSERVER <> "" Then
-            Dim proxy As New WebProxy(opts.PROXYSERVER, opts.PROXYPORT)
-            If opts.PROXYUSERNAME <> "" Then proxy.Credentials = New NetworkCredential(opts.PROXYUSERNAME, opts.PROXYPASSWORD)
-            rq.Proxy = proxy
-        End If
+        If opts.PROXYSERVER <> "" Then rq.Proxy = Proxy()
         clsUnhandledExceptionHandler.m_LastServerUsed = rq.RequestUri.Host
         Return rq
+    End Function
+
+    ''' <summary>The options' proxy server; Nothing when none is set (the default proxy then serves).</summary>
+    Public Function Proxy() As IWebProxy
+        Dim opts As ConfigurableOptions = Options()
+        If opts.PROXYSERVER = "" Then Return Nothing
+        Dim p As New WebProxy(opts.PROXYSERVER, opts.PROXYPORT)
+        If opts.PROXYUSERNAME <> "" Then p.Credentials = New NetworkCredential(opts.PROXYUSERNAME, opts.PROXYPASSWORD)
+        Return p
     End Function
 
     Private Shared Function ReadResponse(ByVal rq As HttpWebRequest) As String

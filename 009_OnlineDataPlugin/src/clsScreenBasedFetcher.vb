@@ -50,12 +50,7 @@ Public Class clsScreenBasedFetcher
     ''' <summary>Asks for a new image of the item, when it is one of this fetcher's, for the view as the map control shows it.</summary>
     Public Sub Refresh2(ByVal Item As clsLoadedItem)
         If Not Items.Contains(Item) Then Exit Sub
-        Dim size As Size = m_MainPlugin.GetRQSize()
-        Dim x0, y0, x1, y1 As Double
-        m_MainPlugin.m_MapWin.View.PixelToProj(0, 0, x0, y1)
-        m_MainPlugin.m_MapWin.View.PixelToProj(size.Width, size.Height, x1, y0)
-        Dim ic As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
-        Dim request() As String = {x0.ToString("R", ic), y0.ToString("R", ic), x1.ToString("R", ic), y1.ToString("R", ic), size.Width.ToString, size.Height.ToString, PreferredSRS(m_MainPlugin, Item.CatalogItem)}
+        Dim request() As String = ViewRequest(m_MainPlugin).Concat({PreferredSRS(m_MainPlugin, Item.CatalogItem)}).ToArray()
         SyncLock m_Pending
             m_Pending.RemoveAll(Function(p) p.Key Is Item)
             m_Pending.Add(New KeyValuePair(Of clsLoadedItem, String())(Item, request))
@@ -66,6 +61,16 @@ Public Class clsScreenBasedFetcher
             End If
         End SyncLock
     End Sub
+
+    ''' <summary>The view as the map control shows it: minx, miny, maxx, maxy, width and height (in pixels).</summary>
+    Public Shared Function ViewRequest(ByVal MainPlugin As clsODPMWInterface) As String()
+        Dim size As Size = MainPlugin.GetRQSize()
+        Dim x0, y0, x1, y1 As Double
+        MainPlugin.m_MapWin.View.PixelToProj(0, 0, x0, y1)
+        MainPlugin.m_MapWin.View.PixelToProj(size.Width, size.Height, x1, y0)
+        Dim ic As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+        Return {x0.ToString("R", ic), y0.ToString("R", ic), x1.ToString("R", ic), y1.ToString("R", ic), size.Width.ToString, size.Height.ToString}
+    End Function
 
     ''' <summary>
     ''' The coordinate system to ask the service for: the item's one whose proj4 is the project's,
@@ -91,16 +96,20 @@ Public Class clsScreenBasedFetcher
                 Status(Item) = "Fetching"
                 Dim file As String = clsODPMWInterface.GetTempFile() & ".png"
                 IO.File.WriteAllBytes(file, DownloadImage(Item, r))
-                ' The world file places the image over the box asked for.
-                Dim ic As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
-                Dim dx As Double = (Double.Parse(r(2), ic) - Double.Parse(r(0), ic)) / CInt(r(4)), dy As Double = (Double.Parse(r(3), ic) - Double.Parse(r(1), ic)) / CInt(r(5))
-                IO.File.WriteAllLines(IO.Path.ChangeExtension(file, ".pgw"), {dx.ToString("R", ic), "0", "0", (-dy).ToString("R", ic), (Double.Parse(r(0), ic) + dx / 2).ToString("R", ic), (Double.Parse(r(3), ic) - dy / 2).ToString("R", ic)})
+                WriteWorldFile(file, r)
                 m_MainPlugin.m_MWForm.Invoke(New Action(Sub() ShowImage(Item, file)))
             Catch ex As Exception
                 Status(Item) = "Error: " & ex.Message
                 clsSafeInvokeHandler.Invoke(m_MainPlugin.form_ErrorLog, "Add", New Object() {ex})
             End Try
         Loop
+    End Sub
+
+    ''' <summary>Writes the world file (.pgw) that places the PNG image File over the box r (minx, miny, maxx, maxy, width, height).</summary>
+    Public Shared Sub WriteWorldFile(ByVal File As String, ByVal r() As String)
+        Dim ic As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+        Dim dx As Double = (Double.Parse(r(2), ic) - Double.Parse(r(0), ic)) / CInt(r(4)), dy As Double = (Double.Parse(r(3), ic) - Double.Parse(r(1), ic)) / CInt(r(5))
+        IO.File.WriteAllLines(IO.Path.ChangeExtension(File, ".pgw"), {dx.ToString("R", ic), "0", "0", (-dy).ToString("R", ic), (Double.Parse(r(0), ic) + dx / 2).ToString("R", ic), (Double.Parse(r(3), ic) - dy / 2).ToString("R", ic)})
     End Sub
 
     ''' <summary>The image of the box r (minx, miny, maxx, maxy, width, height, SRS) from the item's service.</summary>

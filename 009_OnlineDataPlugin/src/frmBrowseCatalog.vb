@@ -4,7 +4,8 @@ Imports System.Xml
 ''' Browses an online service: the user gives its address and type (WMS, WFS, WCS or ArcXML), Get
 ''' Layers reads the service's description (the OGC capabilities, or the ArcXML service information,
 ''' whose bounding box clsAXLRetrieveBoundBox fetches in the background) and lists its layers as
-''' catalog items, and Add Layer adds the chosen one to the map with the chosen load option.
+''' catalog items, and Add Layer adds the chosen one to the map with the chosen load option. For the
+''' type EROSSOAP, Get Layers adds the EROS layer (frmEROSDownloader) instead.
 ''' </summary>
 Partial Public Class frmBrowseCatalog
     Private m_MainPlugin As clsODPMWInterface
@@ -14,7 +15,7 @@ Partial Public Class frmBrowseCatalog
     Public Sub New(ByVal MainPlugin As clsODPMWInterface)
         InitializeComponent()
         m_MainPlugin = MainPlugin
-        cmbType.Items.AddRange(New Object() {DataSourceType.WMS, DataSourceType.WFS, DataSourceType.WCS, DataSourceType.ArcXML})
+        cmbType.Items.AddRange(New Object() {DataSourceType.WMS, DataSourceType.WFS, DataSourceType.WCS, DataSourceType.ArcXML, DataSourceType.EROSSOAP})
         cmbType.SelectedIndex = 0
         For Each opt As DataLoadOption In [Enum].GetValues(GetType(DataLoadOption))
             cmbLoadOption.Items.Add(opt)
@@ -31,7 +32,13 @@ Partial Public Class frmBrowseCatalog
             Dim link As String = txtAddress.Text.Trim
             ' An address that asks for the capabilities itself is kept without its query.
             If link.ToLower.Contains("request=getcapabilities") Then link = link.Substring(0, link.IndexOf("?"))
-            If type = DataSourceType.ArcXML Then
+            If type = DataSourceType.EROSSOAP Then
+                ' The EROS layer needs no address: the index service's is in the settings.
+                If m_MainPlugin.EROSItem Is Nothing Then m_MainPlugin.EROSItem = New frmEROSDownloader(m_MainPlugin)
+                m_MainPlugin.EROSItem.UpdateEROSImagery()
+                txtDetails.Text = "Added " & m_MainPlugin.EROSItem.m_Item.FriendlyName & "; it shows the imagery of the view."
+                Exit Sub
+            ElseIf type = DataSourceType.ArcXML Then
                 CatalogItems.AddRange(ReadServiceInfo(m_MainPlugin.Comm.ExecuteUrlTextNoPrg(link, "<?xml version=""1.0"" encoding=""UTF-8""?><ARCXML version=""1.1""><REQUEST>" & _
                     "<GET_SERVICE_INFO fields=""false"" envelope=""false"" renderer=""false"" extensions=""false"" /></REQUEST></ARCXML>", True), link))
                 Dim retriever As New clsAXLRetrieveBoundBox(Me, link, m_MainPlugin)

@@ -5,7 +5,8 @@
 '   (a FeatureInfoResponse with the attributes of the features at the pixel);
 ' - OGC WFS 1.0.0: GetCapabilities, GetFeature (GML 2, optionally within BBOX and MAXFEATURES);
 ' - OGC WCS 1.0.0: GetCapabilities, GetCoverage (an ASCII grid of the requested box and size);
-' - ArcXML, posted to any address: GET_SERVICE_INFO, GET_IMAGE (its OUTPUT url draws the image) and
+' - the EROS index service (SOAP 1.1, posted to an address ending in .asmx; ErosIndex.vb);
+' - ArcXML, posted to any other address: GET_SERVICE_INFO, GET_IMAGE (its OUTPUT url draws the image) and
 '   GET_FEATURES.
 ' A GET request picks the service by its SERVICE parameter (WMS when there is none). Usage:
 ' mono OgcServer.exe [PORT [DATAFOLDER]]; port 0 (the default) picks a free one, and the port is
@@ -18,7 +19,7 @@ Imports System.Net.Sockets
 Imports System.Text
 Imports System.Xml
 
-Public Class OgcServer
+Partial Public Class OgcServer
     Private Shared ReadOnly IC As CultureInfo = CultureInfo.InvariantCulture
     Private ReadOnly m_Listener As TcpListener
     Private ReadOnly m_Shapes As New SortedDictionary(Of String, MapWinGIS.Shapefile)
@@ -58,6 +59,7 @@ Public Class OgcServer
         For Each f As String In IO.Directory.GetFiles(DataFolder, "*.asc")
             m_Grids(IO.Path.GetFileNameWithoutExtension(f)) = AscGrid.Read(f)
         Next
+        LoadProducts(DataFolder)
     End Sub
 
     Public ReadOnly Property Port() As Integer
@@ -110,9 +112,11 @@ Public Class OgcServer
             Loop
             Dim request() As String = head.ToString().Split(" "c)
             Dim url As New Uri(New Uri("http://127.0.0.1:" & Port & "/"), If(request.Length > 1, request(1), "/"))
-            Dim type As String = "text/xml", reply() As Byte
+            Dim type As String = "text/xml", reply() As Byte, status As String = "200 OK"
             Try
-                If request(0) = "POST" Then
+                If request(0) = "POST" AndAlso url.AbsolutePath.EndsWith(".asmx") Then
+                    reply = Soap(Encoding.UTF8.GetString(body), status)
+                ElseIf request(0) = "POST" Then
                     Dim text As String = Encoding.UTF8.GetString(body)
                     If text.StartsWith("ArcXMLRequest=") OrElse Not text.StartsWith("<") Then text = Web.HttpUtility.ParseQueryString(text)(0)
                     reply = Encoding.UTF8.GetBytes(ArcXml(text, url))
@@ -128,7 +132,7 @@ Public Class OgcServer
                 reply = Encoding.UTF8.GetBytes("<?xml version=""1.0""?><ServiceExceptionReport version=""1.1.1""><ServiceException>" & System.Security.SecurityElement.Escape(ex.Message) & "</ServiceException></ServiceExceptionReport>")
                 type = "application/vnd.ogc.se_xml"
             End Try
-            Dim h() As Byte = Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: " & type & vbCrLf & "Content-Length: " & reply.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+            Dim h() As Byte = Encoding.ASCII.GetBytes("HTTP/1.1 " & status & vbCrLf & "Content-Type: " & type & vbCrLf & "Content-Length: " & reply.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
             stream.Write(h, 0, h.Length)
             stream.Write(reply, 0, reply.Length)
         End Using

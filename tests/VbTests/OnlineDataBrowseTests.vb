@@ -37,7 +37,7 @@ Public Class OnlineDataBrowseTests
     End Function
 
     ''' <summary>Lets the fetchers' threads hand their results to the map until Done holds (at most 20 s).</summary>
-    Private Shared Sub WaitFor(ByVal Done As Func(Of Boolean))
+    Friend Shared Sub WaitFor(ByVal Done As Func(Of Boolean))
         Dim sw As Stopwatch = Stopwatch.StartNew()
         Do Until Done() OrElse sw.ElapsedMilliseconds > 20000
             Application.DoEvents()

@@ -11,7 +11,7 @@ Public Class OnlineDataTests
     End Function
 
     ''' <summary>Runs Action while each modal window that shows (a dialog or a message box) is handed once to OnShown.</summary>
-    Private Shared Sub Answering(ByVal Action As Action, ByVal OnShown As Action(Of Form))
+    Friend Shared Sub Answering(ByVal Action As Action, ByVal OnShown As Action(Of Form))
         Dim seen As New HashSet(Of Form)
         Dim t As New Timer() With {.Interval = 50}
         AddHandler t.Tick, Sub()
@@ -28,7 +28,7 @@ Public Class OnlineDataTests
     End Sub
 
     ''' <summary>Closes each window handed to it, keeping its title in Titles.</summary>
-    Private Shared Function Dismiss(ByVal Titles As List(Of String)) As Action(Of Form)
+    Friend Shared Function Dismiss(ByVal Titles As List(Of String)) As Action(Of Form)
         Return Sub(f)
                    Titles.Add(f.Text)
                    f.Close()

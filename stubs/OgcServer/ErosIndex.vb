@@ -23,7 +23,8 @@ Partial Public Class OgcServer
 
     ''' <summary>Answers a SOAP request; a fault sets Status to 500.</summary>
     Private Function Soap(ByVal Text As String, ByRef Status As String) As Byte()
-        Dim x As New StringBuilder("<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""" & SoapNs & """><soap:Body>")
+        Dim envelope As String = "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""" & SoapNs & """><soap:Body>"
+        Dim x As New StringBuilder(envelope)
         Try
             Dim doc As New XmlDocument With {.XmlResolver = Nothing}
             doc.LoadXml(Text)
@@ -42,9 +43,7 @@ Partial Public Class OgcServer
             x.Append("</return_WMS_URLsResult></return_WMS_URLsResponse>")
         Catch ex As Exception
             Status = "500 Internal Server Error"
-            x.Length = 0
-            x.Append("<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""" & SoapNs & """><soap:Body><soap:Fault><faultcode>soap:Server</faultcode><faultstring>" & _
-                     System.Security.SecurityElement.Escape(ex.Message) & "</faultstring></soap:Fault>")
+            x = New StringBuilder(envelope & "<soap:Fault><faultcode>soap:Server</faultcode><faultstring>" & System.Security.SecurityElement.Escape(ex.Message) & "</faultstring></soap:Fault>")
         End Try
         Return Encoding.UTF8.GetBytes(x.Append("</soap:Body></soap:Envelope>").ToString())
     End Function

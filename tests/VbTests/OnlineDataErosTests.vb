@@ -80,6 +80,14 @@ Public Class OnlineDataErosTests
         Assert.True(m_Host.Layers.IsValidHandle(eros.m_Item.mwLayerHandle))
     End Sub
 
+    <Fact> Public Sub AFaultOfTheIndexServiceGoesToTheErrorLogAndLeavesNoImage()
+        m_Host.Project.ProjectProjection = m_Plugin.Comm.FindProj4("EPSG:32612")
+        Dim eros As frmEROSDownloader = BrowseEros()
+        Dim log As Control = m_Plugin.form_ErrorLog.Controls.Find("TextBox1", True)(0)
+        OnlineDataBrowseTests.WaitFor(Function() log.Text.Contains("EPSG 32612 is not supported"))
+        Assert.Empty(eros.m_Item.InvisibleLayersList)
+    End Sub
+
     <Fact> Public Sub RemovingTheErosLayerHaltsItAndRemovesItsImage()
         Dim eros As frmEROSDownloader = BrowseEros()
         Imagery(m_Host, eros)

@@ -25,7 +25,7 @@ Partial Public Class MainForm
 
     Public Sub New()
         Text = "Map host (stand-in)"
-        Size = New Size(900, 650)
+        Size = New Size(1100, 700)
         m_Menus = New HostMenus(Me)
         m_Toolbar = New HostToolbar(Me)
         m_StatusBar = New HostStatusBar(Me)
@@ -42,6 +42,7 @@ Partial Public Class MainForm
         mnuFile.DropDownItems.Add(New ToolStripSeparator())
         mnuFile.DropDownItems.Add("E&xit", Nothing, Sub() Close())
         MenuBar.Items.Add(mnuFile)
+        MenuBar.LayoutStyle = ToolStripLayoutStyle.Flow
         MenuBar.Items.Add(ViewMenu())
 
         Status.ShowPanels = True

@@ -22,8 +22,6 @@ Public Class frmEROSDownloader
     Public Sub New(ByVal MainPlugin As clsODPMWInterface)
         m_MainPlugin = MainPlugin
         m_Item = New clsLoadedItem With {.FriendlyName = "EROS Online Dataset", .TargetGroup = "Online Data"}
-        m_Item.CatalogItem.ResourceLink = My.Settings.OnlineDataPlugin_gov_usgs_cr_ags_Index_Service_SOAP
-        Me.Text = m_Item.FriendlyName
     End Sub
 
     ''' <summary>Asks for the imagery of the view as the map shows it, first putting the layer on the map when it has none.</summary>

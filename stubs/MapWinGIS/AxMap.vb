@@ -118,6 +118,7 @@ Namespace AxMapWinGIS
         ''' <summary>Draws one layer as outlines and points; layer kinds are added as their stand-ins grow.
         ''' A shapefile: polylines and polygons as outlines, points and multipoints as small marks.</summary>
         Private Sub DrawLayer(ByVal g As System.Drawing.Graphics, ByVal Obj As Object)
+            If TypeOf Obj Is MapWinGIS.Image Then DrawImage(g, CType(Obj, MapWinGIS.Image))
             Dim sf As MapWinGIS.Shapefile = TryCast(Obj, MapWinGIS.Shapefile)
             If sf Is Nothing Then Return
             For Each s As MapWinGIS.ShpShape In sf.Shapes

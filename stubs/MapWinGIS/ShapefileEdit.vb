@@ -1,47 +1,22 @@
-' Stand-in for the members of MapWinGIS.Shapefile and MapWinGIS.Shape that 004 and the host's
-' selection tool call beside the editing in Shapefile.vb: shapes made from points and inserted, the
-' last error, and the shapes in a box.
+' Stand-in for the members of MapWinGIS.Shapefile that 004 and the host's selection tool call beside
+' the editing in Shapefile.vb and ShapefileCreate.vb: the last error and the shapes in a box.
 Namespace MapWinGIS
     Public Enum SelectMode
         INTERSECTION = 0
         INCLUSION = 1
     End Enum
 
-    Partial Public Class Shape
-        Public Function Create(ByVal ShpType As ShpfileType) As Boolean
-            S = New ShpShape With {.ShapeType = ShpType}
-            Return True
-        End Function
-
-        Public Function InsertPoint(ByVal NewPoint As Point, ByRef PointIndex As Integer) As Boolean
-            PointIndex = Math.Max(0, Math.Min(PointIndex, S.X.Count))
-            S.X.Insert(PointIndex, NewPoint.x) : S.Y.Insert(PointIndex, NewPoint.y)
-            S.Z.Insert(PointIndex, NewPoint.Z) : S.M.Insert(PointIndex, NewPoint.M)
-            Return True
-        End Function
-    End Class
-
     Partial Public Class Shapefile
-        Private m_LastError As Integer
-
-        ''' <summary>Inserts a shape, with an empty row of the table, at ShapeIndex.</summary>
-        Public Function EditInsertShape(ByVal NewShape As Shape, ByRef ShapeIndex As Integer) As Boolean
-            If m_Filename = "" OrElse NewShape Is Nothing Then m_LastError = 1 : Return False
-            ShapeIndex = Math.Max(0, Math.Min(ShapeIndex, Shapes.Count))
-            Shapes.Insert(ShapeIndex, NewShape.S)
-            If Table.Rows.Count >= ShapeIndex Then Table.Rows.Insert(ShapeIndex, New Object(Table.Fields.Count - 1) {})
-            Return True
-        End Function
-
+        ''' <summary>The stand-in's members report failure by their result and keep no error code: 0.</summary>
         Public ReadOnly Property LastErrorCode() As Integer
             Get
-                Return m_LastError
+                Return 0
             End Get
         End Property
 
         Public ReadOnly Property ErrorMsg(ByVal ErrorCode As Integer) As String
             Get
-                Return If(ErrorCode = 0, "No error", "The shapefile is not open")
+                Return If(ErrorCode = 0, "No error", "Error " & ErrorCode)
             End Get
         End Property
 

@@ -6,6 +6,9 @@ Public Class frmCommentAdder
 
     Dim selectedPicID As Integer
     Dim AddedCom As Boolean
+    ' The photos PreLoad lists. They are kept apart from ComDT, the comment viewer's table, which
+    ' the viewer reads again after this form closes.
+    Dim PhotoList As DataTable
 
     Public Sub PreLoad(ByVal locID As Integer, ByVal picID As Integer)
         Try
@@ -15,31 +18,19 @@ Public Class frmCommentAdder
                 ' Open Photo Table and get all of the photo for this location
                 globalVariables.dbQuery = "select Location_ID, Photo_ID, Photo_Description from Photos" & _
                                 " where Location_ID = " & locID & " order by Photo_ID asc"
-                If globalVariables.CDTOpen = False Then
-                    globalVariables.ComDT = New DataTable
-                    globalVariables.CDTOpen = True
-                Else
-                    globalVariables.ComDT.Clear()
-                End If
-                globalVariables.ComDT = globalFunctions.OpenTable("comDT", globalVariables.dbQuery, globalVariables.connString)
+                PhotoList = globalFunctions.OpenTable("photoList", globalVariables.dbQuery, globalVariables.connString)
             ElseIf VB.LCase(globalVariables.viewComment) = "photo" Then
                 globalVariables.dbQuery = "select Location_ID, Photo_Description from Photos" & _
                                 " where Location_ID = " & locID & " and Photo_ID = " & picID
-                If globalVariables.CDTOpen = False Then
-                    globalVariables.ComDT = New DataTable
-                    globalVariables.CDTOpen = True
-                Else
-                    globalVariables.ComDT.Clear()
-                End If
-                globalVariables.ComDT = globalFunctions.OpenTable("comDT", globalVariables.dbQuery, globalVariables.connString)
+                PhotoList = globalFunctions.OpenTable("photoList", globalVariables.dbQuery, globalVariables.connString)
             End If
             ' With no photos the sub returns before Show, so the form is never displayed.
-            If globalVariables.ComDT.Rows.Count = 0 Then
+            If PhotoList.Rows.Count = 0 Then
                 VB.MsgBox("There are no photos available for this Location: You must first add Photos to this location")
                 Exit Sub
             Else
-                For comCNT = 0 To globalVariables.ComDT.Rows.Count - 1
-                    cboxPhotoName.Items.Add(globalVariables.ComDT.Rows(comCNT).Item("Photo_Description"))
+                For comCNT = 0 To PhotoList.Rows.Count - 1
+                    cboxPhotoName.Items.Add(PhotoList.Rows(comCNT).Item("Photo_Description"))
                 Next
             End If
             ' Load fires on the first Show, so it runs only after the photo list is filled and can
@@ -220,7 +211,7 @@ Public Class frmCommentAdder
 
         Try
             'Get the Location_ID
-            locID = globalVariables.ComDT.Rows(0).Item("Location_ID")
+            locID = PhotoList.Rows(0).Item("Location_ID")
             ' In location mode the photo ID is list position + 1, matching PreLoad's listing
             ' ordered by Photo_ID.
             If VB.LCase(globalVariables.viewComment) = "location" Then

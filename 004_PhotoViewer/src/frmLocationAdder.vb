@@ -342,7 +342,9 @@ Public Class frmLocationAdder
                 fPhotoViewer.cbtnAddPhoto.Enabled = False
                 fPhotoViewer.cbtnLocComments.Enabled = False
                 fPhotoViewer.cbtnPhotoComments.Enabled = False
-                Me.RemoveOwnedForm(fPhotoAdder)
+                ' frmPhotoAdder_Closed has already cleared fPhotoAdder; Mono's RemoveOwnedForm,
+                ' unlike .NET's, throws on Nothing.
+                If Not fPhotoAdder Is Nothing Then Me.RemoveOwnedForm(fPhotoAdder)
                 fPhotoAdder = Nothing
                 ' A new location is only written once the photo adder reports a photo; photoAdded
                 ' is reset to False in frmLocationAdder_PreLoad.
@@ -433,6 +435,8 @@ Public Class frmLocationAdder
             fPhotoViewer.lblNumLocations.Text = fPhotoViewer.Locations.Count.ToString
             fPhotoViewer.cboxLocations.Text = locName
             addingLoc = False
+            ' Mono's Close validates every box, and the name now stands in the shapefile.
+            tboxLocDescription.CausesValidation = False
             Me.Close()
         Catch ex As System.ExecutionEngineException
             addingLoc = False

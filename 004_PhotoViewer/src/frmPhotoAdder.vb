@@ -235,9 +235,9 @@ Public Class frmPhotoAdder
 
             PhotoDT = OpenTable("photoDT", dbQuery, connString)
             If PhotoDT.Rows.Count > 0 Then
-                ' The new Photo_ID is one more than the number of photos this location already
-                ' has. For example, 3 existing rows give Photo_ID 4, and no rows give 1.
-                PID = PhotoDT.Rows.Count + 1
+                ' Rows are ordered by Photo_ID, so the last row holds the highest number and the
+                ' new photo gets one more. Existing IDs 1, 2 and 5 give 6, and no rows give 1.
+                PID = PhotoDT.Rows(PhotoDT.Rows.Count - 1).Item("Photo_ID") + 1
 
             Else
                 PID = 1
@@ -287,9 +287,9 @@ Public Class frmPhotoAdder
             ' adder, no photo list is shown yet.
             If LCase(addFrom) = "viewer" Then
                 fPhotoViewer.LoadPhotos(LocID)
-                ' This assumes LoadPhotos lists the location's photos in Photo_ID order starting
-                ' at 1, so the new photo sits at index PID - 1.
-                fPhotoViewer.cboxPhotos.SelectedIndex = PID - 1
+                ' LoadPhotos lists the location's photos in Photo_ID order, so the new photo, with
+                ' the highest ID, is the last one.
+                fPhotoViewer.cboxPhotos.SelectedIndex = fPhotoViewer.cboxPhotos.Items.Count - 1
             End If
 
             photoAdded = True

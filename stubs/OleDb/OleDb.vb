@@ -1,6 +1,6 @@
 ' Stand-in for System.Data.OleDb (OleDbConnection, OleDbDataAdapter, OleDbCommandBuilder), which Mono
 ' does not implement. A part compiles this file into its own assembly, so its code and SQL stay as
-' they are. Each OLE DB provider is handed on to a real engine:
+' they are (a select command's positional ? parameters are handed on in order). Each OLE DB provider is handed on to a real engine:
 '   Provider=Microsoft.Jet.OLEDB.4.0 (or Microsoft.ACE.OLEDB.*); Data Source=file  -> SQLite, the file
 '   being an SQLite database (System.Data.SQLite);
 '   Provider=SQLOLEDB; SERVER=host[,port]; Database; uid/User ID; pwd/password   -> MariaDB
@@ -42,7 +42,12 @@ Namespace Global.System.Data.OleDb
             Dim provider As String = v("Provider").ToUpperInvariant()
             If provider.StartsWith("MICROSOFT.JET.OLEDB") OrElse provider.StartsWith("MICROSOFT.ACE.OLEDB") Then
                 Dim s As New Global.System.Data.SQLite.SQLiteConnectionStringBuilder() With {.DataSource = v("Data Source"), .FailIfMissing = True}
-                Return New Global.System.Data.SQLite.SQLiteConnection(s.ConnectionString)
+                Dim lite As New Global.System.Data.SQLite.SQLiteConnection(s.ConnectionString)
+                ' Access reads "text" as a string literal; SQLite does so once its DQS option is on.
+                AddHandler lite.StateChange, Sub(o, e)
+                                                 If e.CurrentState = ConnectionState.Open Then lite.SetConfigurationOption(Global.System.Data.SQLite.SQLiteConfigDbOpsEnum.SQLITE_DBCONFIG_DQS_DML, True)
+                                             End Sub
+                Return lite
             ElseIf provider = "SQLOLEDB" Then
                 Dim server() As String = v("Server").Split(","c)
                 Dim m As New Global.MySqlConnector.MySqlConnectionStringBuilder() With {.Database = v("Database")}
@@ -65,11 +70,17 @@ Namespace Global.System.Data.OleDb
         Implements IDisposable
         Private ReadOnly m_Query As String
         Private ReadOnly m_ConnectionString As String
+        Private ReadOnly m_Values As New List(Of Object)
         Friend Builder As OleDbCommandBuilder
 
         Public Sub New(ByVal selectCommandText As String, ByVal selectConnectionString As String)
             m_Query = selectCommandText
             m_ConnectionString = selectConnectionString
+        End Sub
+
+        Public Sub New(ByVal selectCommand As OleDbCommand)
+            Me.New(selectCommand.CommandText, selectCommand.Connection.ConnectionString)
+            m_Values = selectCommand.Parameters.Values
         End Sub
 
         ''' <summary>Runs the select query and appends its rows (unchanged) to the table, adding missing columns.</summary>
@@ -79,6 +90,11 @@ Namespace Global.System.Data.OleDb
                 c.Open()
                 Using cmd As DbCommand = c.CreateCommand()
                     cmd.CommandText = m_Query
+                    For Each v As Object In m_Values
+                        Dim p As DbParameter = cmd.CreateParameter()
+                        p.Value = v
+                        cmd.Parameters.Add(p)
+                    Next
                     Using r As DbDataReader = cmd.ExecuteReader()
                         For i As Integer = 0 To r.FieldCount - 1
                             If Not dataTable.Columns.Contains(r.GetName(i)) Then dataTable.Columns.Add(r.GetName(i), r.GetFieldType(i))
@@ -130,6 +146,25 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    ''' <summary>A select command for an adapter, its values in Parameters in the order of its ? marks.</summary>
+    Public Class OleDbCommand
+        Public Property CommandText As String
+        Public Property Connection As OleDbConnection
+        Public ReadOnly Property Parameters As New OleDbParameterCollection
+
+        Public Sub New(ByVal cmdText As String, ByVal connection As OleDbConnection)
+            CommandText = cmdText
+            Me.Connection = connection
+        End Sub
+    End Class
+
+    Public Class OleDbParameterCollection
+        Friend ReadOnly Values As New List(Of Object)
+        Public Sub AddWithValue(ByVal parameterName As String, ByVal value As Object)
+            Values.Add(value)
         End Sub
     End Class
 

@@ -7,13 +7,13 @@ Imports PhotoViewer
 ''' in module variables.
 ''' </summary>
 Public Class PhotoViewerTests
-    Private Shared ReadOnly Data As String = IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "data", "photoviewer")
-    Private Shared ReadOnly Schema As String = IO.File.ReadAllText(IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "004_PhotoViewer", "src", "PhotoViewer.sql")) &
+    Friend Shared ReadOnly Data As String = IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "data", "photoviewer")
+    Friend Shared ReadOnly Schema As String = IO.File.ReadAllText(IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "004_PhotoViewer", "src", "PhotoViewer.sql")) &
         IO.File.ReadAllText(IO.Path.Combine(Data, "sample.sql"))
     Private Const MariaDB As String = "Server=localhost;User ID=gis;Password=gis"
 
     ''' <summary>A folder with the point shapefile and the images in images/.</summary>
-    Private Shared Function NewFolder() As String
+    Friend Shared Function NewFolder() As String
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pv" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(IO.Path.Combine(dir, "images"))
         For Each f As String In IO.Directory.GetFiles(Data)
@@ -26,7 +26,7 @@ Public Class PhotoViewerTests
     ''' <summary>Runs Action; when one of the forms named in Handlers shows, its handler gets it.
     ''' A message box, which the part shows on any error, is closed and its text returned; after a
     ''' minute every dialog still open is closed.</summary>
-    Private Shared Function Drive(ByVal Action As Action, ByVal ParamArray Handlers() As KeyValuePair(Of String, Action(Of Form))) As String
+    Friend Shared Function Drive(ByVal Action As Action, ByVal ParamArray Handlers() As KeyValuePair(Of String, Action(Of Form))) As String
         Dim messages As String = ""
         Dim t As New Timer() With {.Interval = 50}
         Dim deadline As Date = Now.AddMinutes(1)
@@ -34,7 +34,9 @@ Public Class PhotoViewerTests
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                    If Not f.Visible OrElse f.Tag IsNot Nothing Then Continue For
                                    If f.GetType().Name = "MessageBoxForm" OrElse (Now > deadline AndAlso f.Modal) Then
-                                       messages &= f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & ";"
+                                       ' Mono's message box draws its text, which it keeps in msgbox_text.
+                                       Dim body As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                       messages &= f.Text & ": " & If(body Is Nothing, "", body.GetValue(f) & " ") & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & ";"
                                        f.Close()
                                    End If
                                    For Each h As KeyValuePair(Of String, Action(Of Form)) In Handlers
@@ -55,7 +57,7 @@ Public Class PhotoViewerTests
         Return messages
     End Function
 
-    Private Shared Function Handle(ByVal FormName As String, ByVal Handler As Action(Of Form)) As KeyValuePair(Of String, Action(Of Form))
+    Friend Shared Function Handle(ByVal FormName As String, ByVal Handler As Action(Of Form)) As KeyValuePair(Of String, Action(Of Form))
         Return New KeyValuePair(Of String, Action(Of Form))(FormName, Handler)
     End Function
 
@@ -76,7 +78,7 @@ Public Class PhotoViewerTests
         f.btnOK.PerformClick()
     End Sub
 
-    Private Shared Function NewHost() As Host.MainForm
+    Friend Shared Function NewHost() As Host.MainForm
         Dim host As New Host.MainForm()
         host.StartPlugin(New clsMainMWI())
         Return host
@@ -163,45 +165,29 @@ Public Class PhotoViewerTests
         Assert.Equal(IO.Path.Combine("..", "..", "srv", "pv", "images"), globalFunctions.GetRelativePath("/srv/pv/images", "/tmp/demo/demo.hostprj"))
     End Sub
 
-    <Fact> Public Sub AccessDatabaseSetupViewerAndProject()
-        Dim dir As String = NewFolder()
-        Dim db As String = IO.Path.Combine(dir, "photos.mdb")
+    ''' <summary>An Access data source (an SQLite file) in Dir made from Sql.</summary>
+    Friend Shared Function NewAccessDb(ByVal Dir As String, ByVal Sql As String) As String
+        Dim db As String = IO.Path.Combine(Dir, "photos.mdb")
         Using c As New System.Data.SQLite.SQLiteConnection("Data Source=" & db)
             c.Open()
-            Using cmd As New System.Data.SQLite.SQLiteCommand(Schema, c)
+            Using cmd As New System.Data.SQLite.SQLiteCommand(Sql, c)
                 cmd.ExecuteNonQuery()
             End Using
         End Using
-        RunJobs(dir, Sub(f As frmDBConnection)
-                         f.cboxDBType.SelectedItem = "Access"
-                         f.tboxDBName.Text = db
-                         f.ValidateChildren()
-                         f.btnBuildConnection.PerformClick()
-                     End Sub)
-    End Sub
+        Return db
+    End Function
 
-    <Fact> Public Sub SqlServerDatabaseSetupViewerAndProject()
-        Dim dir As String = NewFolder()
+    ''' <summary>Runs Job with the name of a new MariaDB database made from Sql, dropped afterwards.</summary>
+    Friend Shared Sub WithMariaDb(ByVal Sql As String, ByVal Job As Action(Of String))
         Dim name As String = "pv" & Guid.NewGuid().ToString("N").Substring(0, 12)
         Using c As New MySqlConnector.MySqlConnection(MariaDB)
             c.Open()
-            Using cmd As New MySqlConnector.MySqlCommand("CREATE DATABASE " & name & "; USE " & name & ";" & Schema, c)
+            Using cmd As New MySqlConnector.MySqlCommand("CREATE DATABASE " & name & "; USE " & name & ";" & Sql, c)
                 cmd.ExecuteNonQuery()
             End Using
         End Using
         Try
-            RunJobs(dir, Sub(f As frmDBConnection)
-                             f.cboxDBType.SelectedItem = "SQL"
-                             f.btnDBSelect.PerformClick()
-                         End Sub,
-                    Handle("frmConfiguration", Sub(f)
-                                                   Dim c As frmConfiguration = CType(f, frmConfiguration)
-                                                   c.tboxAddress.Text = "(local)"
-                                                   c.tboxDatabase.Text = name
-                                                   c.tboxUserID.Text = "gis"
-                                                   c.tboxPassword.Text = "gis"
-                                                   c.btnOK.PerformClick()
-                                               End Sub))
+            Job(name)
         Finally
             Using c As New MySqlConnector.MySqlConnection(MariaDB)
                 c.Open()
@@ -210,5 +196,40 @@ Public Class PhotoViewerTests
                 End Using
             End Using
         End Try
+    End Sub
+
+    ''' <summary>The setup's SQL Server choice, through frmConfiguration, for the database Name.</summary>
+    Friend Shared Sub SelectMariaDb(ByVal f As frmDBConnection)
+        f.cboxDBType.SelectedItem = "SQL"
+        f.btnDBSelect.PerformClick()
+    End Sub
+
+    Friend Shared Function ConfigureMariaDb(ByVal Name As String) As KeyValuePair(Of String, Action(Of Form))
+        Return Handle("frmConfiguration", Sub(f)
+                                              Dim c As frmConfiguration = CType(f, frmConfiguration)
+                                              c.tboxAddress.Text = "(local)"
+                                              c.tboxDatabase.Text = Name
+                                              c.tboxUserID.Text = "gis"
+                                              c.tboxPassword.Text = "gis"
+                                              c.btnOK.PerformClick()
+                                          End Sub)
+    End Function
+
+    ''' <summary>The setup's Access choice for the file Db.</summary>
+    Friend Shared Sub SelectAccess(ByVal f As frmDBConnection, ByVal Db As String)
+        f.cboxDBType.SelectedItem = "Access"
+        f.tboxDBName.Text = Db
+        f.ValidateChildren()
+        f.btnBuildConnection.PerformClick()
+    End Sub
+
+    <Fact> Public Sub AccessDatabaseSetupViewerAndProject()
+        Dim dir As String = NewFolder()
+        Dim db As String = NewAccessDb(dir, Schema)
+        RunJobs(dir, Sub(f As frmDBConnection) SelectAccess(f, db))
+    End Sub
+
+    <Fact> Public Sub SqlServerDatabaseSetupViewerAndProject()
+        WithMariaDb(Schema, Sub(name) RunJobs(NewFolder(), AddressOf SelectMariaDb, ConfigureMariaDb(name)))
     End Sub
 End Class

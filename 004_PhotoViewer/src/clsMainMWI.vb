@@ -285,8 +285,10 @@ Public Class clsMainMWI
                     End If
                 Else
                     For count As Int64 = 0 To m_MapWin.Layers.NumLayers - 1
-                        If sfName = m_MapWin.Layers(CInt(count)).FileName Then
-                            shapeLH = m_MapWin.Layers(CInt(count)).Handle
+                        ' Layers takes a handle, which stops matching the position once a layer is
+                        ' added again (as frmLocationAdder does).
+                        If sfName = m_MapWin.Layers(m_MapWin.Layers.GetHandle(CInt(count))).FileName Then
+                            shapeLH = m_MapWin.Layers.GetHandle(CInt(count))
                             Exit For
                         End If
                     Next
@@ -693,8 +695,8 @@ Public Class clsMainMWI
                 shapeLH = -1
                 If sfName <> "" Then
                     For count As Integer = 0 To m_MapWin.Layers.NumLayers - 1
-                        If sfName = m_MapWin.Layers(count).FileName Then
-                            shapeLH = CInt(m_MapWin.Layers(count).Handle)
+                        If sfName = m_MapWin.Layers(m_MapWin.Layers.GetHandle(count)).FileName Then
+                            shapeLH = m_MapWin.Layers.GetHandle(count)
                         End If
                     Next
 

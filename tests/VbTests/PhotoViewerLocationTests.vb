@@ -66,7 +66,7 @@ Public Class PhotoViewerLocationTests
     End Function
 
     ''' <summary>Steps through the locations and photos; adds a photo after a gap in the IDs, a location
-    ''' by a map click with its first photo, and comments to the new photo and location.</summary>
+    ''' by a map click with its first photo, and comments to the new photo and location; selects points.</summary>
     Private Shared Sub LocationJobs(ByVal host As Host.MainForm, ByVal Dir As String)
         host.ItemClicked("PhotoViewer")
         Dim v As frmPhotoViewer = globalVariables.fPhotoViewer
@@ -113,6 +113,13 @@ Public Class PhotoViewerLocationTests
         Assert.Equal("1/Steps are loose", AddComment(v.cbtnPhotoComments, "B. Walker", "Steps are loose"))
         Assert.Equal("1|1/Ramp is steep", AddComment(v.cbtnLocComments, "C. Reed", "Ramp is steep"))
         Assert.Equal("3|1|1|B. Walker|Steps are loose;3|1|2|C. Reed|Ramp is steep", Rows("select Location_ID, Photo_ID, Comment_ID, Author, Comment from Comments where Location_ID = 3 order by Comment_ID"))
+
+        ' Closed, the viewer comes back with the selected points only.
+        v.Close()
+        host.SelectShapes(globalVariables.shapeLH, {1, 2})
+        Assert.True(v.Visible)
+        Assert.Equal({"North Bridge", "Ferry Landing"}, v.cboxLocations.Items.Cast(Of String))
+        Assert.Equal("Deck/Deck", Photos(v))
     End Sub
 
     <Fact> Public Sub AccessLocationsPhotosAndComments()

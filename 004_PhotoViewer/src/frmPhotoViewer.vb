@@ -30,7 +30,8 @@ Partial Public Class frmPhotoViewer
     Public Sub InitializePhotoViewer()
         Try
             Me.BringToFront()
-            If LCase(selecter) = "shapes" Then
+            ' A click that selects nothing (as the one for a new location's coordinates) lists them all.
+            If LCase(selecter) = "shapes" And NumberSelected > 0 Then
                 Locations.Clear()
                 cboxLocations.Items.Clear()
                 Dim idIndex As Integer = FindSFIndex("LOC_ID")

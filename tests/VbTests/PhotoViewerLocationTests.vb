@@ -95,6 +95,8 @@ Public Class PhotoViewerLocationTests
         Dim x, y As Double
         host.Map.PixelToProj(40, 30, x, y)
         Raise(host.Map, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 40, 30, 0))
+        Raise(host.Map, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 40, 30, 0))
+        Assert.Equal("2", v.lblNumLocations.Text)
         ' A click moves the focus to the button first, which validates the name.
         a.ActiveControl = a.cbtnAddLocation
         a.cbtnAddLocation.PerformClick()

@@ -1,6 +1,6 @@
-' Stand-in for System.Data.OleDb (OleDbConnection, OleDbDataAdapter, OleDbCommandBuilder), which Mono
-' does not implement. A part compiles this file into its own assembly, so its code and SQL stay as
-' they are (a select command's positional ? parameters are handed on in order). Each OLE DB provider is handed on to a real engine:
+' Stand-in for System.Data.OleDb (OleDbConnection, OleDbDataAdapter, OleDbCommand with its ?
+' parameters, OleDbCommandBuilder), which Mono does not implement. A part compiles this file into its
+' own assembly, so its code and SQL stay as they are. Each OLE DB provider is handed on to a real engine:
 '   Provider=Microsoft.Jet.OLEDB.4.0 (or Microsoft.ACE.OLEDB.*); Data Source=file  -> SQLite, the file
 '   being an SQLite database (System.Data.SQLite);
 '   Provider=SQLOLEDB; SERVER=host[,port]; Database; uid/User ID; pwd/password   -> MariaDB

@@ -23,32 +23,14 @@ Partial Public Class OgcServer
     Private Shared ReadOnly IC As CultureInfo = CultureInfo.InvariantCulture
     Private ReadOnly m_Listener As TcpListener
     Private ReadOnly m_Shapes As New SortedDictionary(Of String, MapWinGIS.Shapefile)
-    Private ReadOnly m_Grids As New SortedDictionary(Of String, AscGrid)
+    Private ReadOnly m_Grids As New SortedDictionary(Of String, MapWinGIS.Grid)
 
-    ''' <summary>An ESRI ASCII grid: the lower left corner, cell size and values by row from the top.</summary>
-    Private Class AscGrid
-        Public Cols, Rows As Integer
-        Public X0, Y0, Cell, NoData As Double
-        Public V(,) As Double
-        Public Shared Function Read(ByVal File As String) As AscGrid
-            Dim words() As String = IO.File.ReadAllText(File).Split(New Char() {" "c, ControlChars.Tab, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
-            Dim g As New AscGrid With {.Cols = CInt(words(1)), .Rows = CInt(words(3)), .X0 = Double.Parse(words(5), IC), .Y0 = Double.Parse(words(7), IC), .Cell = Double.Parse(words(9), IC), .NoData = Double.Parse(words(11), IC)}
-            ReDim g.V(g.Rows - 1, g.Cols - 1)
-            For i As Integer = 0 To g.Rows * g.Cols - 1
-                g.V(i \ g.Cols, i Mod g.Cols) = Double.Parse(words(12 + i), IC)
-            Next
-            Return g
-        End Function
-        ''' <summary>The value of the cell holding (x, y); NoData outside the grid.</summary>
-        Public Function At(ByVal x As Double, ByVal y As Double) As Double
-            Dim c As Integer = CInt(Math.Floor((x - X0) / Cell)), r As Integer = CInt(Math.Floor((Y0 + Rows * Cell - y) / Cell))
-            If c < 0 OrElse r < 0 OrElse c >= Cols OrElse r >= Rows Then Return NoData
-            Return V(r, c)
-        End Function
-        Public Function Box() As Double()
-            Return {X0, Y0, X0 + Cols * Cell, Y0 + Rows * Cell}
-        End Function
-    End Class
+    ''' <summary>The value of the grid's cell holding (x, y); nodata outside the grid.</summary>
+    Private Shared Function At(ByVal g As MapWinGIS.Grid, ByVal x As Double, ByVal y As Double) As Double
+        Dim h As MapWinGIS.GridHeader = g.Header
+        Dim xMin As Double = h.XllCenter - h.dX / 2, yMax As Double = h.YllCenter + (h.NumberRows - 0.5) * h.dY
+        Return g.Value(CInt(Math.Floor((x - xMin) / h.dX)), CInt(Math.Floor((yMax - y) / h.dY)))
+    End Function
 
     Public Sub New(ByVal Port As Integer, ByVal DataFolder As String)
         m_Listener = New TcpListener(IPAddress.Loopback, Port)
@@ -57,7 +39,8 @@ Partial Public Class OgcServer
             If sf.Open(f) Then m_Shapes(IO.Path.GetFileNameWithoutExtension(f)) = sf
         Next
         For Each f As String In IO.Directory.GetFiles(DataFolder, "*.asc")
-            m_Grids(IO.Path.GetFileNameWithoutExtension(f)) = AscGrid.Read(f)
+            Dim g As New MapWinGIS.Grid
+            If g.Open(f) Then m_Grids(IO.Path.GetFileNameWithoutExtension(f)) = g
         Next
         LoadProducts(DataFolder)
     End Sub
@@ -147,8 +130,7 @@ Partial Public Class OgcServer
     End Function
 
     Private Function LayerBox(ByVal Name As String) As Double()
-        If m_Grids.ContainsKey(Name) Then Return m_Grids(Name).Box()
-        Dim e As MapWinGIS.Extents = m_Shapes(Name).Extents
+        Dim e As MapWinGIS.Extents = If(m_Grids.ContainsKey(Name), m_Grids(Name).Extents, m_Shapes(Name).Extents)
         Return {e.xMin, e.yMin, e.xMax, e.yMax}
     End Function
 
@@ -169,7 +151,7 @@ Partial Public Class OgcServer
                 x.AppendFormat("<LatLonBoundingBox minx=""{0}"" miny=""{1}"" maxx=""{2}"" maxy=""{3}""/><BoundingBox SRS=""EPSG:4326"" minx=""{0}"" miny=""{1}"" maxx=""{2}"" maxy=""{3}""/>", N(b(0)), N(b(1)), N(b(2)), N(b(3)))
                 ' The scale hints are the ground size of a pixel's diagonal: a coverage is shown from a
                 ' tenth of its cell size to a hundred cells a pixel.
-                If m_Grids.ContainsKey(name) Then x.AppendFormat("<ScaleHint min=""{0}"" max=""{1}""/>", N(m_Grids(name).Cell / 10), N(m_Grids(name).Cell * 100))
+                If m_Grids.ContainsKey(name) Then x.AppendFormat("<ScaleHint min=""{0}"" max=""{1}""/>", N(m_Grids(name).Header.dX / 10), N(m_Grids(name).Header.dX * 100))
                 x.Append("</Layer>")
             Next
             x.Append("</Layer></Capability></WMT_MS_Capabilities>")
@@ -182,8 +164,8 @@ Partial Public Class OgcServer
             x.Append("<FeatureInfoResponse>")
             For Each name As String In q("query_layers").Split(","c)
                 If m_Grids.ContainsKey(name) Then
-                    Dim v As Double = m_Grids(name).At(px, py)
-                    If v <> m_Grids(name).NoData Then x.AppendFormat("<FIELDS value=""{0}""/>", N(v))
+                    Dim v As Double = At(m_Grids(name), px, py)
+                    If v <> m_Grids(name).Header.NodataValue Then x.AppendFormat("<FIELDS value=""{0}""/>", N(v))
                 Else
                     Dim sf As MapWinGIS.Shapefile = m_Shapes(name)
                     For i As Integer = 0 To sf.NumShapes - 1
@@ -223,13 +205,13 @@ Partial Public Class OgcServer
             x.Append("</ContentMetadata></WCS_Capabilities>")
         ElseIf req = "getcoverage" Then
             Type = "text/plain"
-            Dim g As AscGrid = m_Grids(q("coverage")), b() As Double = Box(q("bbox"))
-            Dim w As Integer = If(q("width") Is Nothing, CInt(Math.Ceiling((b(2) - b(0)) / g.Cell)), CInt(q("width")))
-            Dim h As Integer = If(q("height") Is Nothing, CInt(Math.Ceiling((b(3) - b(1)) / g.Cell)), CInt(q("height")))
+            Dim g As MapWinGIS.Grid = m_Grids(q("coverage")), b() As Double = Box(q("bbox"))
+            Dim w As Integer = If(q("width") Is Nothing, CInt(Math.Ceiling((b(2) - b(0)) / g.Header.dX)), CInt(q("width")))
+            Dim h As Integer = If(q("height") Is Nothing, CInt(Math.Ceiling((b(3) - b(1)) / g.Header.dX)), CInt(q("height")))
             Dim cell As Double = Math.Max((b(2) - b(0)) / w, (b(3) - b(1)) / h)
-            Dim t As New StringBuilder(String.Format(IC, "ncols {0}{6}nrows {1}{6}xllcorner {2}{6}yllcorner {3}{6}cellsize {4}{6}NODATA_value {5}{6}", w, h, N(b(0)), N(b(3) - h * cell), N(cell), N(g.NoData), vbLf))
+            Dim t As New StringBuilder(String.Format(IC, "ncols {0}{6}nrows {1}{6}xllcorner {2}{6}yllcorner {3}{6}cellsize {4}{6}NODATA_value {5}{6}", w, h, N(b(0)), N(b(3) - h * cell), N(cell), N(g.Header.NodataValue), vbLf))
             For r As Integer = 0 To h - 1
-                t.AppendLine(String.Join(" ", Enumerable.Range(0, w).Select(Function(c) N(g.At(b(0) + (c + 0.5) * cell, b(3) - (r + 0.5) * cell)))))
+                t.AppendLine(String.Join(" ", Enumerable.Range(0, w).Select(Function(c) N(At(g, b(0) + (c + 0.5) * cell, b(3) - (r + 0.5) * cell)))))
             Next
             Return Encoding.ASCII.GetBytes(t.ToString())
         Else
@@ -243,7 +225,7 @@ Partial Public Class OgcServer
     End Function
 
     Private Function Abstract(ByVal Name As String) As String
-        If m_Grids.ContainsKey(Name) Then Return String.Format(IC, "A grid of {0} by {1} cells of {2} degrees.", m_Grids(Name).Cols, m_Grids(Name).Rows, N(m_Grids(Name).Cell))
+        If m_Grids.ContainsKey(Name) Then Return String.Format(IC, "A grid of {0} by {1} cells of {2} degrees.", m_Grids(Name).Header.NumberCols, m_Grids(Name).Header.NumberRows, N(m_Grids(Name).Header.dX))
         Return String.Format("{0} shapes with the fields {1}.", m_Shapes(Name).NumShapes, String.Join(", ", Enumerable.Range(0, m_Shapes(Name).NumFields).Select(Function(i) m_Shapes(Name).Field(i).Name)))
     End Function
 
@@ -315,13 +297,13 @@ Partial Public Class OgcServer
             g.Clear(If(Transparent, Color.Transparent, Color.White))
             For Each name As String In Layers
                 If m_Grids.ContainsKey(name) Then
-                    Dim grd As AscGrid = m_Grids(name)
-                    Dim lo As Double = grd.V.Cast(Of Double).Where(Function(v) v <> grd.NoData).Min(), span As Double = grd.V.Cast(Of Double).Max() - lo
+                    Dim grd As MapWinGIS.Grid = m_Grids(name)
+                    Dim lo As Double = grd.Minimum, span As Double = grd.Maximum - lo
                     For px As Integer = 0 To Width - 1
                         For py As Integer = 0 To Height - 1
-                            Dim v As Double = grd.At(b(0) + (px + 0.5) / sx, b(3) - (py + 0.5) / sy)
+                            Dim v As Double = At(grd, b(0) + (px + 0.5) / sx, b(3) - (py + 0.5) / sy)
                             Dim k As Integer = 60 + CInt(If(span > 0, 180 * (v - lo) / span, 0))
-                            If v <> grd.NoData Then bmp.SetPixel(px, py, Color.FromArgb(k, k, k))
+                            If v <> grd.Header.NodataValue Then bmp.SetPixel(px, py, Color.FromArgb(k, k, k))
                         Next
                     Next
                 Else

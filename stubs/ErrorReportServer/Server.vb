@@ -46,41 +46,19 @@ Public Class Server
             End Try
             Using client
                 Dim stream As NetworkStream = client.GetStream()
-                Dim head As String = ReadHead(stream)
-                Dim length As Integer = 0
-                For Each line As String In head.Split(New String() {vbCrLf}, StringSplitOptions.None)
-                    If line.ToLowerInvariant().StartsWith("content-length:") Then length = Integer.Parse(line.Substring(15).Trim())
-                Next
-                Dim body(length - 1) As Byte, got As Integer = 0
-                Do While got < length
-                    Dim n As Integer = stream.Read(body, got, length - got)
-                    If n = 0 Then Exit Do
-                    got += n
-                Loop
-                Dim request() As String = head.Split(" "c)
+                Dim r As HttpRequest = HttpRequest.Read(stream)
                 ' Through a proxy the target is the whole URL, else the path alone.
-                Dim url As New Uri(New Uri("http://localhost/"), If(request.Length > 1, request(1), "/"))
-                If request(0) = "POST" AndAlso url.AbsolutePath = "/sitetools/AutoReportError.php" Then
-                    Reply(stream, "200 OK", Receive(Encoding.UTF8.GetString(body)))
+                Dim url As New Uri(New Uri("http://localhost/"), If(r.Line.Length > 1, r.Line(1), "/"))
+                If r.Line(0) = "POST" AndAlso url.AbsolutePath = "/sitetools/AutoReportError.php" Then
+                    Reply(stream, "200 OK", Receive(Encoding.UTF8.GetString(r.Body)))
                 ElseIf m_Upstream IsNot Nothing Then
-                    Forward(stream, Encoding.ASCII.GetBytes(head).Concat(body).ToArray())
+                    Forward(stream, Encoding.ASCII.GetBytes(r.Head).Concat(r.Body).ToArray())
                 Else
                     Reply(stream, "404 Not Found", "")
                 End If
             End Using
         Loop
     End Sub
-
-    ''' <summary>The request line and headers, up to the blank line.</summary>
-    Private Shared Function ReadHead(ByVal stream As NetworkStream) As String
-        Dim head As New StringBuilder()
-        Do
-            Dim b As Integer = stream.ReadByte()
-            If b < 0 Then Exit Do
-            head.Append(ChrW(b))
-        Loop Until head.Length >= 4 AndAlso head.ToString(head.Length - 4, 4) = vbCrLf & vbCrLf
-        Return head.ToString()
-    End Function
 
     Private Function Receive(ByVal Form As String) As String
         Dim report As NameValueCollection = Web.HttpUtility.ParseQueryString(Form)

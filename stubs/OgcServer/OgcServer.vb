@@ -77,23 +77,8 @@ Partial Public Class OgcServer
     Private Sub Answer(ByVal client As TcpClient)
         Using client
             Dim stream As NetworkStream = client.GetStream()
-            Dim head As New StringBuilder()
-            Do
-                Dim b As Integer = stream.ReadByte()
-                If b < 0 Then Exit Do
-                head.Append(ChrW(b))
-            Loop Until head.Length >= 4 AndAlso head.ToString(head.Length - 4, 4) = vbCrLf & vbCrLf
-            Dim length As Integer = 0
-            For Each line As String In head.ToString().Split(New String() {vbCrLf}, StringSplitOptions.None)
-                If line.ToLowerInvariant().StartsWith("content-length:") Then length = Integer.Parse(line.Substring(15).Trim())
-            Next
-            Dim body(length - 1) As Byte, got As Integer = 0
-            Do While got < length
-                Dim n As Integer = stream.Read(body, got, length - got)
-                If n = 0 Then Exit Do
-                got += n
-            Loop
-            Dim request() As String = head.ToString().Split(" "c)
+            Dim r As HttpRequest = HttpRequest.Read(stream)
+            Dim request() As String = r.Line, body() As Byte = r.Body
             Dim url As New Uri(New Uri("http://127.0.0.1:" & Port & "/"), If(request.Length > 1, request(1), "/"))
             Dim type As String = "text/xml", reply() As Byte, status As String = "200 OK"
             Try

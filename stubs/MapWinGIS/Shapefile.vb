@@ -149,12 +149,17 @@ Namespace MapWinGIS
 
         Public ReadOnly Property Extents() As Extents
             Get
-                Dim b As Double() = Bounds(Shapes)
-                Dim e As New Extents
-                e.SetBounds(b(0), b(1), b(4), b(2), b(3), b(5))
-                Return e
+                Return ExtentsOf(Shapes)
             End Get
         End Property
+
+        ''' <summary>The box of the shapes' points, with their Z range (zeros when there are none).</summary>
+        Friend Shared Function ExtentsOf(ByVal list As IEnumerable(Of ShpShape)) As Extents
+            Dim b As Double() = Bounds(list)
+            Dim e As New Extents
+            e.SetBounds(b(0), b(1), b(4), b(2), b(3), b(5))
+            Return e
+        End Function
 
         ''' <summary>Writes the shapes to ShapefileName and its .shx, and the table to its .dbf.</summary>
         Friend Sub Write(ByVal ShapefileName As String)
@@ -388,9 +393,7 @@ Namespace MapWinGIS
         ''' <summary>The bounding box of the shape's points (zeros when it has none).</summary>
         Public ReadOnly Property Extents() As Extents
             Get
-                Dim e As New Extents
-                If S.X.Count > 0 Then e.SetBounds(S.X.Min(), S.Y.Min(), If(S.Z.Count > 0, S.Z.Min(), 0), S.X.Max(), S.Y.Max(), If(S.Z.Count > 0, S.Z.Max(), 0))
-                Return e
+                Return Shapefile.ExtentsOf({S})
             End Get
         End Property
     End Class

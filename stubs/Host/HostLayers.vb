@@ -130,19 +130,16 @@ Partial Friend Class HostLayers
         Return s
     End Function
 
-    ''' <summary>Sets the view to the extents of a layer object that has them, with a small margin.</summary>
+    ''' <summary>Sets the view to the extents of a shapefile, grid or placed image, with a small margin.</summary>
     Private Sub ZoomTo(ByVal Obj As Object)
-        Try
-            Dim ext As MapWinGIS.Extents = Obj.Extents
-            If ext Is Nothing Then Return
-            Dim dx As Double = (ext.xMax - ext.xMin) * 0.05, dy As Double = (ext.yMax - ext.yMin) * 0.05
-            If dx = 0 Then dx = 1
-            If dy = 0 Then dy = 1
-            Dim padded As New MapWinGIS.Extents()
-            padded.SetBounds(ext.xMin - dx, ext.yMin - dy, 0, ext.xMax + dx, ext.yMax + dy, 0)
-            m_Host.View.Extents = padded
-        Catch ex As MissingMemberException
-        End Try
+        Dim ext As MapWinGIS.Extents = Obj.Extents
+        If ext Is Nothing Then Return
+        Dim dx As Double = (ext.xMax - ext.xMin) * 0.05, dy As Double = (ext.yMax - ext.yMin) * 0.05
+        If dx = 0 Then dx = 1
+        If dy = 0 Then dy = 1
+        Dim padded As New MapWinGIS.Extents()
+        padded.SetBounds(ext.xMin - dx, ext.yMin - dy, 0, ext.xMax + dx, ext.yMax + dy, 0)
+        m_Host.View.Extents = padded
     End Sub
 
     Public Function Remove(ByVal LayerHandle As Integer) As Boolean Implements Layers.Remove

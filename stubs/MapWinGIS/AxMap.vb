@@ -110,15 +110,15 @@ Namespace AxMapWinGIS
             MyBase.OnPaint(e)
             For Each h As Integer In m_Order
                 DrawLayer(e.Graphics, m_Layers(h))
-                DrawGrid(e.Graphics, TryCast(m_Layers(h), MapWinGIS.Grid))
             Next
             PaintPoints(e.Graphics)
         End Sub
 
-        ''' <summary>Draws one layer as outlines and points; layer kinds are added as their stand-ins grow.
-        ''' A shapefile: polylines and polygons as outlines, points and multipoints as small marks.</summary>
+        ''' <summary>Draws one layer: an image in place, a grid as grey cells, a shapefile's polylines and
+        ''' polygons as outlines and its points and multipoints as small marks.</summary>
         Private Sub DrawLayer(ByVal g As System.Drawing.Graphics, ByVal Obj As Object)
             If TypeOf Obj Is MapWinGIS.Image Then DrawImage(g, CType(Obj, MapWinGIS.Image))
+            If TypeOf Obj Is MapWinGIS.Grid Then DrawGrid(g, CType(Obj, MapWinGIS.Grid))
             Dim sf As MapWinGIS.Shapefile = TryCast(Obj, MapWinGIS.Shapefile)
             If sf Is Nothing Then Return
             For Each s As MapWinGIS.ShpShape In sf.Shapes

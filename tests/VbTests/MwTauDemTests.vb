@@ -5,29 +5,14 @@ Public Class MwTauDemTests
         Return host
     End Function
 
-    ''' <summary>Closes the first open form with the given name once it shows, and hands it back.</summary>
-    Friend Shared Function CloseWhenShown(ByVal FormName As String, ByVal Action As Action) As Form
-        Dim shown As Form = Nothing
-        Dim t As New Timer() With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If f.Name = FormName AndAlso f.Visible Then
-                                       shown = f
-                                       f.Close()
-                                       Exit For
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        Action()
-        t.Stop()
-        Return shown
-    End Function
-
     <Fact> Public Sub MenuItemShowsAboutWithPartVersionAndTerminateRemovesIt()
         Dim host As Host.MainForm = HostWithTauDem()
         Assert.NotNull(host.Menus("mnuTauDemAbout"))
-        Dim about As Object = CloseWhenShown("frmAbout", Sub() host.ItemClicked("mnuTauDemAbout"))
+        Dim about As Object = Nothing
+        OnlineDataTests.Answering(Sub() host.ItemClicked("mnuTauDemAbout"), Sub(f)
+                                                                             about = f
+                                                                             f.Close()
+                                                                         End Sub)
         Assert.NotNull(about)
         Dim v As Version = GetType(mwTauDem.clsTauDemPlugin).Assembly.GetName().Version
         Assert.Equal("Version " & v.Major & "." & v.Minor & "." & v.Revision, about.lblVersion.Text)

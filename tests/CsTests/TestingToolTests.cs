@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using System.Xml.Linq;
 using TestingTool.Classes;
@@ -83,4 +84,49 @@ public class TestingToolTests : IDisposable
         Assert.True(File.Exists(Path.Combine(results, "testresults.xsl")));
         Assert.True(File.Exists(Path.Combine(results, "mwLogo.png")));
     }
+
+    private static T Find<T>(Form form, string name) where T : Control
+    {
+        return (T) form.Controls.Find(name, true)[0];
+    }
+
+    private SelectTestsForm OpenForm()
+    {
+        var form = new SelectTestsForm(Path.Combine(folder, "results"));
+        form.Show();
+        Find<TextBox>(form, "txtWorkingFolder").Text = scripts;
+        return form;
+    }
+
+    [Fact]
+    public void RefreshAfterAColumnSortListsTheNewScript()
+    {
+        using (SelectTestsForm form = OpenForm())
+        {
+            var list = Find<ListView>(form, "lvScripts");
+            Find<Button>(form, "btnRefresh").PerformClick();
+            typeof(ListView).GetMethod("OnColumnClick", BindingFlags.NonPublic | BindingFlags.Instance)
+                .Invoke(list, new object[] { new ColumnClickEventArgs(1) });
+            File.WriteAllText(Path.Combine(scripts, "Added.cs"), "public class T { public static void Go() { } }");
+            Find<Button>(form, "btnRefresh").PerformClick();
+
+            Assert.Equal("1 new scripts added. No scripts removed", Find<Label>(form, "lblStatus").Text);
+            Assert.Equal(new[] { "Added.cs", "Fail.cs", "Pass.cs" }, list.Items.Cast<ListViewItem>().Select(i => i.SubItems[1].Text));
+        }
+    }
+
+    [Fact]
+    public void ScriptsStartingWithAnUnderscoreAreNotCounted()
+    {
+        File.WriteAllText(Path.Combine(scripts, "_Skipped.cs"), "public class T { public static void Go() { } }");
+        using (SelectTestsForm form = OpenForm())
+        {
+            Find<Button>(form, "btnRefresh").PerformClick();
+            Assert.Equal("2 new scripts added. No scripts removed", Find<Label>(form, "lblStatus").Text);
+            Find<Button>(form, "btnRefresh").PerformClick();
+            Assert.Equal("No scripts added No scripts removed", Find<Label>(form, "lblStatus").Text);
+            Assert.Equal(2, Find<ListView>(form, "lvScripts").Items.Count);
+        }
+    }
+
 }

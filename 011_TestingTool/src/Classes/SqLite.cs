@@ -68,14 +68,13 @@ namespace TestingTool.Classes
             }
 
             // Only top-level .cs and .vb files count, matched case-insensitively, so Test.CS is
-            // included. Subfolders are not scanned.
+            // included; names starting with "_" are left out. Subfolders are not scanned.
             int scriptsAdded = Directory.GetFiles(WorkingFolder)
-                .Where(file => string.Compare(Path.GetExtension(file), ".cs", true) == 0 ||
-                               string.Compare(Path.GetExtension(file), ".vb", true) == 0)
+                .Where(file => (string.Compare(Path.GetExtension(file), ".cs", true) == 0 ||
+                                string.Compare(Path.GetExtension(file), ".vb", true) == 0) &&
+                               !Path.GetFileName(file).StartsWith("_"))
                 .Sum(file => AddFileToDatabase(file));
 
-            // Removal runs after adding, so a new file whose name starts with "_" is inserted and
-            // then deleted in the same call, counting in both totals.
             int scriptsRemoved = RemoveMissingScripts();
             string addedMessage = "No scripts added";
             string removedMessage = "No scripts removed";
@@ -296,11 +295,9 @@ namespace TestingTool.Classes
             if (listview.Items.ContainsKey(filename)) return 0;
 
             // Column 0 stays blank. The file name is the item's key and goes in column 1, which
-            // RemoveMissingScripts reads back, and columns 2 and 3 start empty.
-            ListViewItem addedItem = listview.Items.Add(filename, string.Empty, -1);
-            addedItem.SubItems.Add(filename);
-            addedItem.SubItems.Add(string.Empty);
-            addedItem.SubItems.Add(string.Empty);
+            // RemoveMissingScripts reads back, and columns 2 and 3 start empty. The item is added
+            // whole, since a sorted list compares it on Add.
+            listview.Items.Add(new ListViewItem(new[] { string.Empty, filename, string.Empty, string.Empty }) { Name = filename });
             // Visible is stored as the text '1'.
             RunDbQuery("insert into Files (Filename, Visible) values (@filename, '1')",
                 new SQLiteParameter("@filename", filename));

@@ -129,4 +129,21 @@ public class TestingToolTests : IDisposable
         }
     }
 
+    [Fact]
+    public void PassingVbScriptIsListedRunAndPassed()
+    {
+        File.Delete(Path.Combine(scripts, "Fail.cs"));
+        File.WriteAllText(Path.Combine(scripts, "Pass.vb"),
+            "Public Class T\n    Public Shared Sub Go()\n    End Sub\nEnd Class\n");
+        using (SelectTestsForm form = OpenForm())
+        {
+            Find<Button>(form, "btnRefresh").PerformClick();
+            var list = Find<ListView>(form, "lvScripts");
+            ListViewItem item = list.Items.Cast<ListViewItem>().Single(i => i.SubItems[1].Text == "Pass.vb");
+            item.Checked = true;
+            Find<Button>(form, "btnRun").PerformClick();
+
+            Assert.True(item.SubItems[2].Text.StartsWith("Passed"), item.SubItems[3].Text);
+        }
+    }
 }

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.IO;
 using System.Linq;
@@ -106,5 +107,57 @@ public class SpatialConverterTests : IDisposable
         Export("mnuExportXLS", "samples.shp", "points.xls");
         var e = Assert.Throws<Exception>(() => ClsImportXLS.GetWorkbookData(Path.Combine(dir, "points.xls"), "Sheet9"));
         Assert.StartsWith("OleDbException: ", e.Message);
+    }
+
+    /// <summary>Clicks the form's Export button and answers its save dialog with Typed, a file name
+    /// typed into the dialog's name box, and OK to the dialog's question whether to overwrite.</summary>
+    static void ExportButton(Form form, string typed)
+    {
+        var seen = new HashSet<Form>();
+        var t = new Timer { Interval = 50 };
+        t.Tick += (o, e) =>
+        {
+            foreach (Form dialog in Application.OpenForms.Cast<Form>().Where(f => f.Visible && f.Modal && seen.Add(f)).ToList())
+            {
+                var all = All(dialog).ToList();
+                ComboBox name = all.OfType<ComboBox>().FirstOrDefault(c => c.Visible && c.DropDownStyle == ComboBoxStyle.DropDown);
+                if (name != null) name.Text = typed;
+                Button answer = all.OfType<Button>().First(b => b.Text == (name != null ? "Save" : "OK"));
+                dialog.BeginInvoke((Action)answer.PerformClick);
+            }
+        };
+        t.Start();
+        try
+        {
+            typeof(ReadShapeFileTemplate).GetMethod("ExportButton_Click", BindingFlags.NonPublic | BindingFlags.Instance)
+                .Invoke(form, new object[] { null, EventArgs.Empty });
+        }
+        finally
+        {
+            t.Stop();
+        }
+    }
+
+    static IEnumerable<Control> All(Control c) => c.Controls.Cast<Control>().SelectMany(k => new[] { k }.Concat(All(k)));
+
+    [Fact]
+    public void ExportingAgainToTheSameDbfReplacesItsRows()
+    {
+        var host = new Host.MainForm();
+        host.StartPlugin(new SpatialConverterPlugin());
+        host.ItemClicked("mnuExportDBF");
+        var form = Application.OpenForms.OfType<ReadShapeFileTemplate>().Single();
+        try
+        {
+            ((TextBox)Member(form, "InputTextbox")).Text = Path.Combine(dir, "samples.shp");
+            ExportButton(form, Path.Combine(dir, "pts"));
+            ExportButton(form, Path.Combine(dir, "pts"));
+        }
+        finally
+        {
+            form.Close();
+            host.Close();
+        }
+        Assert.Equal(3, Rows(ClsImportDBF.GetDBFData(Path.Combine(dir, "pts.dbf"))).Length);
     }
 }

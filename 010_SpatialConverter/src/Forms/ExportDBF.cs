@@ -150,7 +150,7 @@ namespace SpatialConverter.Forms
         {
             var fileDialog = new SaveFileDialog
             {
-                Filter = @"DBF (*.dbf)|*dbf",
+                Filter = @"DBF (*.dbf)|*.dbf",
                 CheckFileExists = false,
             };
             // Cancelling leaves ExportLocation unchanged and returns false.
@@ -159,8 +159,8 @@ namespace SpatialConverter.Forms
             /// Remove ALL dbf files with name *.dat.dbf. (Kind of need to do this to update)
             if (File.Exists(fileDialog.FileName + ".dbf"))
             {
-                // Only the path with an extra ".dbf" is removed here, before the export starts
-                // with CREATE TABLE.
+                // Old output is removed before the export, which starts with CREATE TABLE. Both
+                // the path with an extra ".dbf" and the path itself are checked.
                 try
                 {
                     File.Delete(fileDialog.FileName + ".dbf");
@@ -169,6 +169,17 @@ namespace SpatialConverter.Forms
                 {
                     // A failed delete only shows a warning. The method still returns true and the
                     // export goes ahead.
+                    MessageBox.Show(string.Format("File: {0} already in use.", fileDialog.FileName), this.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                }
+            }
+            if (File.Exists(fileDialog.FileName))
+            {
+                try
+                {
+                    File.Delete(fileDialog.FileName);
+                }
+                catch (IOException)
+                {
                     MessageBox.Show(string.Format("File: {0} already in use.", fileDialog.FileName), this.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 }
             }

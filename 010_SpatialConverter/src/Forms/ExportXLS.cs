@@ -124,7 +124,7 @@ namespace SpatialConverter.Forms
             // CheckFileExists is off so that a new file name can be typed.
             var fileDialog = new SaveFileDialog
             {
-                Filter = @"Excel (*.xls)|*xls",
+                Filter = @"Excel (*.xls)|*.xls",
                 CheckFileExists = false,
             };
             // Cancelling leaves ExportLocation unchanged and returns false.

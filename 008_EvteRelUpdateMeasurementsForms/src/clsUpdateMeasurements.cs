@@ -81,15 +81,22 @@ namespace EvteRel.UpdateMeasurements.Classes
             form.cboShpUnits.SelectedIndex = units == null ? -1 : form.cboShpUnits.Items.IndexOf(units);
         }
 
-        private static void FillFieldLists(frmUpdateMeasurements form, Shapefile sf)
+        /// <summary>
+        /// Lists the fields for area, perimeter and length. Each list keeps the field it held, or the one
+        /// of Written (the fields just written, -1 for none) in the same order; else the first is selected.
+        /// </summary>
+        private static void FillFieldLists(frmUpdateMeasurements form, Shapefile sf, params int[] written)
         {
-            foreach (ComboBox cbo in new[] { form.cboArea, form.cboPerimeter, form.cboLength })
+            ComboBox[] lists = { form.cboArea, form.cboPerimeter, form.cboLength };
+            for (int c = 0; c < lists.Length; c++)
             {
+                ComboBox cbo = lists[c];
+                string keep = written.Length > c && written[c] >= 0 ? sf.get_Field(written[c]).Name : (string)cbo.SelectedItem;
                 cbo.Items.Clear();
                 for (int i = 0; i < sf.NumFields; i++)
                     cbo.Items.Add(sf.get_Field(i).Name);
                 if (cbo.Items.Count > 0)
-                    cbo.SelectedIndex = 0;
+                    cbo.SelectedIndex = keep == null ? 0 : Math.Max(0, cbo.Items.IndexOf(keep));
             }
         }
 
@@ -163,8 +170,8 @@ namespace EvteRel.UpdateMeasurements.Classes
                 }
             }
             sf.StopEditingTable(true, form);
-            // New fields now count as existing ones.
-            FillFieldLists(form, sf);
+            // New fields now count as existing ones, and each list shows the field just written.
+            FillFieldLists(form, sf, areaField, perimeterField, lengthField);
         }
 
         /// <summary>The index of the chosen existing field, of the new field inserted at the end, or -1 for none.</summary>

@@ -168,4 +168,22 @@ public class UpdateMeasurementsTests : IDisposable
             Assert.False(f.btnUpdateMeasurements.Enabled);
         }
     }
+
+    [Fact]
+    public void SecondUpdateWithOtherUnitsWritesIntoTheSameFields()
+    {
+        AddLayer("twice", 5, Metres, new DbfField("NAME", 'C', 10, 0), new[] { Ring(0, 0, 10, 20) });
+        using (var f = Open())
+        {
+            f.radioAreaNew.Checked = true; f.txtArea.Text = "AREA"; f.numPrecisionArea.Value = 1;
+            f.radioPerimeterNew.Checked = true; f.txtPerimeter.Text = "PERIM"; f.numPrecisionPerimeter.Value = 2;
+            f.btnUpdateMeasurements.PerformClick();
+            // The fields just made are existing ones now; entering their lists picks Existing.
+            f.radioAreaExisting.Checked = true;
+            f.radioPerimeterExisting.Checked = true;
+            f.cboCalculatedUnits.SelectedItem = "Feet";
+            f.btnUpdateMeasurements.PerformClick();
+        }
+        Assert.Equal(new object[] { "1", 2152.8, 196.85 }, Table("twice").Rows[0]);
+    }
 }

@@ -586,6 +586,16 @@ Public Class clsODPMWInterface
 
         Next
         AddedItems.Clear()
+        ' The screen-based items and the EROS layer lost their map layers too.
+        For Each LayerPointerToDelete As clsLoadedItem In AddedItemsSB.Items
+            RemoveODPLayer(LayerPointerToDelete)
+        Next
+        AddedItemsSB.Items.Clear()
+        If Not EROSItem Is Nothing Then
+            EROSItem.Halt()
+            EROSItem.Close()
+            EROSItem = Nothing
+        End If
     End Sub
     ''' <summary>
     ''' Other plug-ins are told whether the selected layer is screen-based (WMS-style) or not, with

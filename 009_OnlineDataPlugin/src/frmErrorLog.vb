@@ -15,8 +15,8 @@ Partial Public Class frmErrorLog
         ' This test is case-sensitive, unlike the others.
         If m_e.ToString.Contains("Empty String") = True Then Exit Sub
         If m_e.ToString.ToLower.Contains("respond after a period of time") = True Then Exit Sub
-        ' Both words may appear anywhere in the text, not only together.
-        If m_e.ToString.ToLower.Contains("thread") = True And m_e.ToString.ToLower.Contains("aborted") = True Then Exit Sub
+        ' An aborted fetch thread's error: its own message holds both words.
+        If m_e.Message.ToLower.Contains("thread") = True And m_e.Message.ToLower.Contains("aborted") = True Then Exit Sub
 
         ' These two cases show a modal message only and never reach the log.
         If m_e.ToString.ToLower.Contains("could not be resolved") = True Then

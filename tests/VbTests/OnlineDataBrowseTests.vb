@@ -2,7 +2,7 @@ Imports OnlineDataPlugin
 
 ' 009_OnlineDataPlugin's Browse Catalog and fetchers, driven through the stand-in host against the
 ' online services' stand-in (stubs/OgcServer) on a free loopback port.
-Public Class OnlineDataBrowseTests
+Partial Public Class OnlineDataBrowseTests
     Implements IDisposable
 
     Private ReadOnly m_Server As New OgcServer.OgcServer(0, IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(OgcServer.OgcServer).Assembly.CodeBase).LocalPath), "data"))

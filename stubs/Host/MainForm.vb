@@ -178,13 +178,19 @@ Partial Public Class MainForm
         End Using
     End Sub
 
-    ''' <summary>Writes the project file: the layers in order and each plug-in's settings string.</summary>
+    ''' <summary>
+    ''' Writes the project file: the view's extents, the layers in order (not those that plug-ins
+    ''' hide from the legend: they make them again) and each plug-in's settings string.
+    ''' </summary>
     Public Sub SaveProject(ByVal FileName As String)
         m_Project.FileName = FileName
         IO.Directory.SetCurrentDirectory(IO.Path.GetDirectoryName(IO.Path.GetFullPath(FileName)))
         Dim doc As New Xml.XmlDocument()
         Dim root As Xml.XmlElement = doc.AppendChild(doc.CreateElement("HostProject"))
+        Dim ext As MapWinGIS.Extents = m_View.Extents
+        root.SetAttribute("Extents", String.Join(" ", {ext.xMin, ext.yMin, ext.xMax, ext.yMax}.Select(Function(d) Xml.XmlConvert.ToString(d))))
         For Each l As HostLayer In LayerList.Items
+            If l.HideFromLegend Then Continue For
             Dim el As Xml.XmlElement = root.AppendChild(doc.CreateElement("Layer"))
             el.SetAttribute("File", l.FileName)
             el.SetAttribute("Name", l.Name)
@@ -200,7 +206,7 @@ Partial Public Class MainForm
         m_Project.Modified = False
     End Sub
 
-    ''' <summary>Reads a project file: clears the layers, adds the saved ones, and hands each plug-in its settings.</summary>
+    ''' <summary>Reads a project file: clears the layers, adds the saved ones, sets the saved view and hands each plug-in its settings.</summary>
     Public Sub OpenProject(ByVal FileName As String)
         Dim doc As New Xml.XmlDocument()
         doc.Load(FileName)
@@ -210,6 +216,12 @@ Partial Public Class MainForm
         For Each el As Xml.XmlElement In doc.DocumentElement.SelectNodes("Layer")
             m_Layers.Add(el.GetAttribute("File"), el.GetAttribute("Name"))
         Next
+        If doc.DocumentElement.HasAttribute("Extents") Then
+            Dim b() As Double = doc.DocumentElement.GetAttribute("Extents").Split(" "c).Select(AddressOf Xml.XmlConvert.ToDouble).ToArray()
+            Dim ext As New MapWinGIS.Extents()
+            ext.SetBounds(b(0), b(1), 0, b(2), b(3), 0)
+            m_View.Extents = ext
+        End If
         For Each p As IPlugin In PluginList.ToArray()
             Dim el As Xml.XmlElement = doc.DocumentElement.SelectSingleNode("Plugin[@Key='" & p.GetType().FullName & "']")
             p.ProjectLoading(FileName, If(el Is Nothing, "", el.InnerText))

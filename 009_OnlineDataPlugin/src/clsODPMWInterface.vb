@@ -856,8 +856,7 @@ Public Class clsODPMWInterface
 
         ElseIf msg.StartsWith("LegendEditorClosed") Then
             'Apply Editor Settings from MW to all other Layers using the same file!
-            For cntr As Integer = 0 To AddedItems.Count - 1
-                Dim LoadedItemInQuestion As clsLoadedItem = AddedItems.Item(cntr)
+            For Each LoadedItemInQuestion As clsLoadedItem In AddedItems.ToArray().Concat(AddedItemsSB.Items.ToArray())
                 If LoadedItemInQuestion.mwLayerHandle = m_MapWin.Layers.CurrentLayer Then
                     ' Image-type layers take only transparency and scale visibility from the
                     ' edited layer. Other layers take the full vector styling.

@@ -64,7 +64,7 @@ Partial Friend Class HostLayers
         End Get
     End Property
     Friend Function GlobalPosition(ByVal l As HostLayer) As Integer
-        Return m_Host.LayerList.Items.IndexOf(l)
+        Return m_All.IndexOf(l)
     End Function
 End Class
 
@@ -116,15 +116,44 @@ Partial Public Class HostLayer
         LabelsFile = LabelFile
     End Sub
     Public Property LabelsFile As String
+    Private m_HideFromLegend, m_UseTransparentColor As Boolean
+    Private m_TransparentColor As Color
+    ''' <summary>A layer hidden from the legend is not listed; it is still drawn when visible.</summary>
     Public Property HideFromLegend As Boolean Implements Layer.HideFromLegend
-    Public Property UseDynamicVisibility As Boolean Implements Layer.UseDynamicVisibility
+        Get
+            Return m_HideFromLegend
+        End Get
+        Set(ByVal value As Boolean)
+            m_HideFromLegend = value
+            Owner.Relist()
+        End Set
+    End Property
+    ' The display settings that File > Layer Properties shows (those of the category Display).
+    <ComponentModel.Category("Display")> Public Property UseDynamicVisibility As Boolean Implements Layer.UseDynamicVisibility
     Public Property DynamicVisibilityExtents As MapWinGIS.Extents Implements Layer.DynamicVisibilityExtents
-    Public Property UseTransparentColor As Boolean Implements Layer.UseTransparentColor
-    Public Property ImageTransparentColor As Color Implements Layer.ImageTransparentColor
+    ''' <summary>An image layer's transparent colour and its use are its image's, which the map control draws with.</summary>
+    <ComponentModel.Category("Display")> Public Property UseTransparentColor As Boolean Implements Layer.UseTransparentColor
+        Get
+            Return m_UseTransparentColor
+        End Get
+        Set(ByVal value As Boolean)
+            m_UseTransparentColor = value
+            If TypeOf m_Object Is MapWinGIS.Image Then CType(m_Object, MapWinGIS.Image).UseTransparencyColor = value
+        End Set
+    End Property
+    <ComponentModel.Category("Display")> Public Property ImageTransparentColor As Color Implements Layer.ImageTransparentColor
+        Get
+            Return m_TransparentColor
+        End Get
+        Set(ByVal value As Color)
+            m_TransparentColor = value
+            If TypeOf m_Object Is MapWinGIS.Image Then CType(m_Object, MapWinGIS.Image).TransparencyColor = CUInt(ColorTranslator.ToWin32(value))
+        End Set
+    End Property
     Public Property ColoringScheme As Object Implements Layer.ColoringScheme
-    Public Property Color As Color = Color.Black Implements Layer.Color
+    <ComponentModel.Category("Display")> Public Property Color As Color = Color.Black Implements Layer.Color
     Public Property OutlineColor As Color = Color.Black Implements Layer.OutlineColor
-    Public Property DrawFill As Boolean Implements Layer.DrawFill
+    <ComponentModel.Category("Display")> Public Property DrawFill As Boolean Implements Layer.DrawFill
     Public Property Expanded As Boolean Implements Layer.Expanded
     Public Property FillStipple As Object Implements Layer.FillStipple
     Public Property LineStipple As Object Implements Layer.LineStipple
@@ -210,7 +239,7 @@ Partial Public Class MainForm
     Public Function GetOCX() As Object Implements IMapWin.GetOCX
         Return Map
     End Function
-    ''' <summary>The map control stand-in draws every layer, so this only redraws the map.</summary>
+    ''' <summary>The map control stand-in keeps no dynamic visibility, so this only redraws the map.</summary>
     Public Sub RefreshDynamicVisibility() Implements IMapWin.RefreshDynamicVisibility
         Map.Invalidate()
     End Sub

@@ -1,5 +1,6 @@
 ' Stand-in for the host application's layers: each file added becomes a MapWinGIS object on the
-' map control stand-in, listed in the main window's layer list.
+' map control stand-in, listed with a check box (checked when visible) in the main window's layer
+' list unless it is hidden from the legend.
 Imports MapWindow.Interfaces
 
 Partial Public Class HostLayer
@@ -43,6 +44,7 @@ Partial Public Class HostLayer
         End Get
         Set(ByVal value As Boolean)
             m_Visible = value
+            Owner.ShowVisible(Me)
         End Set
     End Property
     Public Function GetObject() As Object Implements Layer.GetObject
@@ -62,6 +64,7 @@ Partial Friend Class HostLayers
     Implements Layers
     Private ReadOnly m_Host As MainForm
     Private m_Current As Integer = -1
+    Private ReadOnly m_All As New List(Of HostLayer)
 
     Public Sub New(ByVal Host As MainForm)
         m_Host = Host
@@ -69,7 +72,7 @@ Partial Friend Class HostLayers
 
     Private ReadOnly Property All() As IEnumerable(Of HostLayer)
         Get
-            Return m_Host.LayerList.Items.Cast(Of HostLayer)()
+            Return m_All
         End Get
     End Property
 
@@ -109,8 +112,9 @@ Partial Friend Class HostLayers
         Dim h As Integer = m_Host.Map.AddLayer(obj, True)
         Dim l As New HostLayer(h, Filename, LayerName, obj, lt) With {.Owner = Me, .ColoringScheme = scheme}
         m_Groups.Place(h, Integer.MaxValue, -1)
-        m_Host.LayerList.Items.Add(l)
-        If m_Host.LayerList.Items.Count = 1 Then ZoomTo(obj)
+        m_All.Add(l)
+        Relist()
+        If m_All.Count = 1 Then ZoomTo(obj)
         m_Host.Project.Modified = True
         CurrentLayer = h
         For Each p As IPlugin In m_Host.PluginList.ToArray()
@@ -145,10 +149,11 @@ Partial Friend Class HostLayers
     Public Function Remove(ByVal LayerHandle As Integer) As Boolean Implements Layers.Remove
         Dim l As HostLayer = Item(LayerHandle)
         If l Is Nothing Then Return False
+        m_All.Remove(l)
         m_Host.LayerList.Items.Remove(l)
         m_Groups.Drop(LayerHandle)
         m_Host.Map.RemoveLayer(LayerHandle)
-        If m_Current = LayerHandle Then m_Current = If(m_Host.LayerList.Items.Count > 0, All.Last().Handle, -1)
+        If m_Current = LayerHandle Then m_Current = If(m_All.Count > 0, All.Last().Handle, -1)
         m_Host.Project.Modified = True
         For Each p As IPlugin In m_Host.PluginList.ToArray()
             p.LayerRemoved(LayerHandle)
@@ -157,6 +162,7 @@ Partial Friend Class HostLayers
     End Function
 
     Public Sub Clear() Implements Layers.Clear
+        m_All.Clear()
         m_Host.LayerList.Items.Clear()
         m_Groups.Empty()
         m_Host.Map.RemoveAllLayers()
@@ -189,16 +195,32 @@ Partial Friend Class HostLayers
 
     Public ReadOnly Property NumLayers() As Integer Implements Layers.NumLayers
         Get
-            Return m_Host.LayerList.Items.Count
+            Return m_All.Count
         End Get
     End Property
 
     Public Function GetHandle(ByVal GlobalPosition As Integer) As Integer Implements Layers.GetHandle
         If GlobalPosition < 0 OrElse GlobalPosition >= NumLayers Then Return -1
-        Return CType(m_Host.LayerList.Items(GlobalPosition), HostLayer).Handle
+        Return m_All(GlobalPosition).Handle
     End Function
 
     Public Function IsValidHandle(ByVal LayerHandle As Integer) As Boolean Implements Layers.IsValidHandle
         Return Item(LayerHandle) IsNot Nothing
     End Function
+
+    ''' <summary>Lists the layers that are not hidden from the legend, each checked when visible, and selects the current one.</summary>
+    Friend Sub Relist()
+        m_Host.LayerList.Items.Clear()
+        For Each l As HostLayer In m_All
+            If Not l.HideFromLegend Then m_Host.LayerList.Items.Add(l, l.Visible)
+        Next
+        m_Host.LayerList.SelectedItem = Item(m_Current)
+    End Sub
+
+    ''' <summary>Shows or hides the layer on the map and checks or clears its box in the legend.</summary>
+    Friend Sub ShowVisible(ByVal l As HostLayer)
+        m_Host.Map.LayerVisible(l.Handle) = l.Visible
+        Dim i As Integer = m_Host.LayerList.Items.IndexOf(l)
+        If i >= 0 AndAlso m_Host.LayerList.GetItemChecked(i) <> l.Visible Then m_Host.LayerList.SetItemChecked(i, l.Visible)
+    End Sub
 End Class

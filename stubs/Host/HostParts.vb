@@ -246,8 +246,9 @@ Friend Class HostPlugins
     Public Sub New(ByVal Host As MainForm)
         m_Host = Host
     End Sub
-    ''' <summary>Hands a message to each plug-in until one handles it.</summary>
+    ''' <summary>Hands a message to the host itself, then to each plug-in until one handles it.</summary>
     Public Sub BroadcastMessage(ByVal Message As String) Implements Plugins.BroadcastMessage
+        m_Host.Hear(Message)
         m_Host.ForEachPlugin(Sub(p, ByRef h) p.Message(Message, h))
     End Sub
 End Class

@@ -1,10 +1,12 @@
 ' Stand-in for the host application's zoom tools: the View menu zooms in and out by half about the
-' view's centre, through IMapWin.View, so the plug-ins hear MapExtentsChanged.
+' view's centre, through IMapWin.View, so the plug-ins hear MapExtentsChanged. Its Identify item is
+' in HostTools.vb.
 Partial Public Class MainForm
     Private Function ViewMenu() As ToolStripMenuItem
         Dim mnuView As New ToolStripMenuItem("&View")
         mnuView.DropDownItems.Add(New ToolStripMenuItem("Zoom &In", Nothing, Sub() Zoom(0.5), Keys.Control Or Keys.Oemplus))
         mnuView.DropDownItems.Add(New ToolStripMenuItem("Zoom &Out", Nothing, Sub() Zoom(2), Keys.Control Or Keys.OemMinus))
+        mnuView.DropDownItems.Add("&Identify", Nothing, AddressOf Identify_Click)
         Return mnuView
     End Function
 

@@ -11,7 +11,7 @@ Partial Public Class MainForm
     Public ReadOnly ToolBarStrip As New ToolStrip()
     Public ReadOnly Status As New System.Windows.Forms.StatusBar()
     Public ReadOnly Progress As New ProgressBar()
-    Public ReadOnly LayerList As New ListBox()
+    Public ReadOnly LayerList As New CheckedListBox()
     Public ReadOnly Map As New AxMapWinGIS.AxMap()
     Public ReadOnly PluginList As New List(Of IPlugin)
 
@@ -36,9 +36,13 @@ Partial Public Class MainForm
         Dim mnuFile As New ToolStripMenuItem("&File")
         mnuFile.DropDownItems.Add("&Add Layer...", Nothing, AddressOf AddLayer_Click)
         mnuFile.DropDownItems.Add("&Remove Layer", Nothing, AddressOf RemoveLayer_Click)
+        mnuFile.DropDownItems.Add("Remove &Group", Nothing, AddressOf RemoveGroup_Click)
+        mnuFile.DropDownItems.Add("Layer Pr&operties...", Nothing, AddressOf LayerProperties_Click)
         mnuFile.DropDownItems.Add(New ToolStripSeparator())
         mnuFile.DropDownItems.Add("&Open Project...", Nothing, AddressOf OpenProject_Click)
         mnuFile.DropDownItems.Add("&Save Project...", Nothing, AddressOf SaveProject_Click)
+        mnuFile.DropDownItems.Add(New ToolStripSeparator())
+        mnuFile.DropDownItems.Add("&Print...", Nothing, AddressOf Print_Click)
         mnuFile.DropDownItems.Add(New ToolStripSeparator())
         mnuFile.DropDownItems.Add("E&xit", Nothing, Sub() Close())
         MenuBar.Items.Add(mnuFile)
@@ -64,11 +68,13 @@ Partial Public Class MainForm
         MainMenuStrip = MenuBar
 
         AddHandler LayerList.SelectedIndexChanged, AddressOf LayerList_SelectedIndexChanged
+        AddHandler LayerList.ItemCheck, AddressOf LayerList_ItemCheck
         AddHandler Map.MouseDown, Sub(s, e) ForEachPlugin(Sub(p, ByRef h) p.MapMouseDown(ButtonCode(e.Button), ShiftCode(), e.X, e.Y, h))
         AddHandler Map.MouseUp, Sub(s, e) ForEachPlugin(Sub(p, ByRef h) p.MapMouseUp(ButtonCode(e.Button), ShiftCode(), e.X, e.Y, h))
         AddHandler Map.MouseMove, AddressOf Map_MouseMove
         AddHandler Map.MouseDown, AddressOf Map_SelectDown
         AddHandler Map.MouseUp, AddressOf Map_SelectUp
+        AddHandler Map.MouseUp, AddressOf Map_IdentifyUp
     End Sub
 
 #Region "Plug-ins"

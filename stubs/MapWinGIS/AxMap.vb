@@ -1,5 +1,5 @@
 ' Stand-in for the map control (AxMapWinGIS.AxMap). A renderer is not rebuilt: the control keeps
-' its layers and extents, draws each layer as plain outlines and points, and converts between
+' its layers and extents, draws each visible layer as plain outlines and points, and converts between
 ' pixels and map coordinates. It derives from Control because Mono's AxHost throws.
 Namespace AxMapWinGIS
     Partial Public Class AxMap
@@ -9,6 +9,7 @@ Namespace AxMapWinGIS
         Private ReadOnly m_Order As New List(Of Integer)
         Private m_NextHandle As Integer = 0
         Private m_Extents As New MapWinGIS.Extents
+        Private ReadOnly m_Hidden As New HashSet(Of Integer)
 
         Public Sub New()
             m_Extents.SetBounds(0, 0, 0, 100, 100, 0)
@@ -21,9 +22,20 @@ Namespace AxMapWinGIS
             m_NextHandle += 1
             m_Layers(h) = Obj
             m_Order.Add(h)
-            Invalidate()
+            LayerVisible(h) = Visible
             Return h
         End Function
+
+        ''' <summary>Whether the layer is drawn.</summary>
+        Public Property LayerVisible(ByVal LayerHandle As Integer) As Boolean
+            Get
+                Return Not m_Hidden.Contains(LayerHandle)
+            End Get
+            Set(ByVal value As Boolean)
+                If value Then m_Hidden.Remove(LayerHandle) Else m_Hidden.Add(LayerHandle)
+                Invalidate()
+            End Set
+        End Property
 
         Public Sub RemoveLayer(ByVal LayerHandle As Integer)
             m_Layers.Remove(LayerHandle)
@@ -108,10 +120,15 @@ Namespace AxMapWinGIS
 
         Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
             MyBase.OnPaint(e)
+            Draw(e.Graphics)
+        End Sub
+
+        ''' <summary>Draws the visible layers and the drawings on g, in the control's pixels (a printer's page too).</summary>
+        Public Sub Draw(ByVal g As System.Drawing.Graphics)
             For Each h As Integer In m_Order
-                DrawLayer(e.Graphics, m_Layers(h))
+                If LayerVisible(h) Then DrawLayer(g, m_Layers(h))
             Next
-            PaintPoints(e.Graphics)
+            PaintPoints(g)
         End Sub
 
         ''' <summary>Draws one layer: an image in place, a grid as grey cells, a shapefile's polylines and

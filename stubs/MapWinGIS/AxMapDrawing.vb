@@ -122,7 +122,7 @@ Namespace AxMapWinGIS
             Dim px, py As Double
             For Each h As Integer In m_PointColor.Keys
                 Dim sf As MapWinGIS.Shapefile = TryCast(GetObject(h), MapWinGIS.Shapefile)
-                If sf Is Nothing Then Continue For
+                If sf Is Nothing OrElse Not LayerVisible(h) Then Continue For
                 Dim s As Single = ShapeLayerPointSize(h)
                 Using b As New System.Drawing.SolidBrush(ToColor(m_PointColor(h)))
                     For Each shp As MapWinGIS.ShpShape In sf.Shapes

@@ -16,7 +16,8 @@ Namespace MapWinGIS
             End Get
         End Property
 
-        ' A picture used as a point symbol, with its transparent colour (an RGB value as VB's RGB gives).
+        ' A picture used as a point symbol; the transparent colour (an RGB value as VB's RGB gives) of
+        ' the picture or of the image drawn as a layer.
         Public Picture As System.Drawing.Image
         Public TransparencyColor As UInteger
         Public UseTransparencyColor As Boolean

@@ -1,7 +1,8 @@
 ' Stand-in for MapWinGIS.Image's place on the map, for 009: an image with a world file beside it
 ' (.pgw for .png, .bpw for .bmp, ...: six lines, the pixel's width, two rotations, its height and
 ' the map x and y of the upper left pixel's centre) has extents, and the map control stand-in draws
-' it stretched over them. An image without one is not placed.
+' it stretched over them, its transparent colour left clear when it is used. An image without one is
+' not placed.
 Namespace MapWinGIS
     Partial Public Class Image
         Public ReadOnly Property Extents() As Extents
@@ -32,6 +33,7 @@ Namespace AxMapWinGIS
             ProjToPixel(ext.xMin, ext.yMax, x0, y0)
             ProjToPixel(ext.xMax, ext.yMin, x1, y1)
             Using b As New System.Drawing.Bitmap(img.Filename)
+                If img.UseTransparencyColor Then b.MakeTransparent(ToColor(img.TransparencyColor))
                 g.DrawImage(b, New System.Drawing.RectangleF(CSng(x0), CSng(y0), CSng(x1 - x0), CSng(y1 - y0)))
             End Using
         End Sub

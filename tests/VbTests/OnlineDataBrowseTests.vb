@@ -6,8 +6,8 @@ Public Class OnlineDataBrowseTests
     Implements IDisposable
 
     Private ReadOnly m_Server As New OgcServer.OgcServer(0, IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(OgcServer.OgcServer).Assembly.CodeBase).LocalPath), "data"))
-    Private ReadOnly m_Host As New Host.MainForm()
-    Private ReadOnly m_Plugin As New clsODPMWInterface()
+    Friend ReadOnly m_Host As New Host.MainForm()
+    Friend ReadOnly m_Plugin As New clsODPMWInterface()
 
     Public Sub New()
         m_Server.Start()
@@ -20,7 +20,7 @@ Public Class OnlineDataBrowseTests
     End Sub
 
     ''' <summary>Opens Browse Catalog and reads the stand-in's layers as a service of the type.</summary>
-    Private Function Browse(ByVal Type As String) As frmBrowseCatalog
+    Friend Function Browse(ByVal Type As String) As frmBrowseCatalog
         m_Host.ItemClicked("mnuBrowseCatalog")
         Dim f As frmBrowseCatalog = m_Plugin.form_Browse
         f.Controls.Find("txtAddress", True)(0).Text = "http://127.0.0.1:" & m_Server.Port & "/ows"
@@ -30,7 +30,7 @@ Public Class OnlineDataBrowseTests
     End Function
 
     ''' <summary>Chooses the layer named Name in the form and adds it.</summary>
-    Private Function AddLayer(ByVal f As frmBrowseCatalog, ByVal Name As String) As clsLoadedItem
+    Friend Function AddLayer(ByVal f As frmBrowseCatalog, ByVal Name As String) As clsLoadedItem
         CType(f.Controls.Find("lstLayers", True)(0), ListBox).SelectedIndex = f.CatalogItems.FindIndex(Function(c) c.Name = Name)
         CType(f.Controls.Find("btnAddLayer", True)(0), Button).PerformClick()
         Return m_Plugin.AddedItems.Cast(Of clsLoadedItem).Concat(m_Plugin.AddedItemsSB.Items.Cast(Of clsLoadedItem)).Last()
@@ -46,11 +46,11 @@ Public Class OnlineDataBrowseTests
         Assert.True(Done())
     End Sub
 
-    Private Function Hidden(ByVal Item As clsLoadedItem) As MapWindow.Interfaces.Layer
+    Friend Function Hidden(ByVal Item As clsLoadedItem) As MapWindow.Interfaces.Layer
         Return m_Host.Layers.Item(CInt(Item.InvisibleLayersList(0)))
     End Function
 
-    Private Function View(ByVal xMin As Double, ByVal yMin As Double, ByVal xMax As Double, ByVal yMax As Double) As MapWinGIS.Extents
+    Friend Shared Function View(ByVal xMin As Double, ByVal yMin As Double, ByVal xMax As Double, ByVal yMax As Double) As MapWinGIS.Extents
         Dim e As New MapWinGIS.Extents
         e.SetBounds(xMin, yMin, 0, xMax, yMax, 0)
         Return e

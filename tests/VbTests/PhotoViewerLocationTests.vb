@@ -9,7 +9,7 @@ Public Class PhotoViewerLocationTests
     Private Shared ReadOnly Sql As String = PhotoViewerTests.Schema & IO.File.ReadAllText(IO.Path.Combine(PhotoViewerTests.Data, "locations.sql"))
 
     ''' <summary>Calls a control's protected On... event method, as a key or a click of the user does.</summary>
-    Private Shared Sub Raise(ByVal c As Control, ByVal Name As String, ByVal e As EventArgs)
+    Friend Shared Sub Raise(ByVal c As Control, ByVal Name As String, ByVal e As EventArgs)
         GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
     End Sub
 

@@ -64,6 +64,7 @@ Partial Public Class MainForm
                 End If
             Finally
                 Map.Dock = DockStyle.Fill
+                Map.Invalidate()
             End Try
         End Using
     End Sub
@@ -83,8 +84,12 @@ Partial Public Class MainForm
     Private Sub LayerProperties_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim l As Layer = m_Layers.Item(m_Layers.CurrentLayer)
         If l Is Nothing Then Return
-        Using f As New Form() With {.Text = "Layer Properties: " & l.Name, .Size = New Size(360, 300)}
-            f.Controls.Add(New PropertyGrid() With {.Dock = DockStyle.Fill, .BrowsableAttributes = New ComponentModel.AttributeCollection(New ComponentModel.CategoryAttribute("Display")), .SelectedObject = l})
+        Using f As New Form() With {.Text = "Layer Properties: " & l.Name, .Size = New Size(360, 300)}, grid As New PropertyGrid() With {.Dock = DockStyle.Fill}
+            ' Mono's grid takes other browsable attributes only once it holds its own, which the first read makes.
+            If grid.BrowsableAttributes.Count > 0 Then grid.BrowsableAttributes = New ComponentModel.AttributeCollection(New ComponentModel.CategoryAttribute("Display"))
+            grid.SelectedObject = l
+            f.CancelButton = New Button() With {.Text = "Close", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.Cancel}
+            f.Controls.AddRange({grid, CType(f.CancelButton, Control)})
             f.ShowDialog(Me)
         End Using
         Map.Invalidate()

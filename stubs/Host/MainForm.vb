@@ -196,7 +196,6 @@ Partial Public Class MainForm
         Dim ext As MapWinGIS.Extents = m_View.Extents
         root.SetAttribute("Extents", String.Join(" ", {ext.xMin, ext.yMin, ext.xMax, ext.yMax}.Select(Function(d) Xml.XmlConvert.ToString(d))))
         For Each l As HostLayer In LayerList.Items
-            If l.HideFromLegend Then Continue For
             Dim el As Xml.XmlElement = root.AppendChild(doc.CreateElement("Layer"))
             el.SetAttribute("File", l.FileName)
             el.SetAttribute("Name", l.Name)

@@ -50,8 +50,9 @@ Public Class frmCommentAdder
             Dim photoID As Integer
             Dim selectedLocation As String
 
-            ' Converts the viewer's list position to a photo ID (index 0 becomes 1). In location
-            ' mode the subtraction below turns it back into the same position in this form's list.
+            ' The viewer's list position plus one. In location mode the subtraction below turns it
+            ' back into the same position in this form's list, which holds the same photos in the
+            ' same Photo_ID order.
             photoID = globalVariables.fPhotoViewer.cboxPhotos.SelectedIndex + 1
             selectedLocation = globalVariables.fPhotoViewer.cboxLocations.Text
             lblLocationName.Text = selectedLocation
@@ -212,11 +213,10 @@ Public Class frmCommentAdder
         Try
             'Get the Location_ID
             locID = PhotoList.Rows(0).Item("Location_ID")
-            ' In location mode the photo ID is list position + 1, matching PreLoad's listing
-            ' ordered by Photo_ID.
+            ' In location mode the photo ID is the selected photo's row of PreLoad's listing.
             If VB.LCase(globalVariables.viewComment) = "location" Then
                 'Get the photo ID from the selected photo
-                picID = cboxPhotoName.SelectedIndex + 1
+                picID = PhotoList.Rows(cboxPhotoName.SelectedIndex).Item("Photo_ID")
             ElseIf VB.LCase(globalVariables.viewComment) = "photo" Then
                 'Get the photo ID from the comment viewer
                 picID = globalVariables.fCommentViewer.pictureID

@@ -21,9 +21,8 @@ Public Class frmCommentViewer
             fPhotoViewer.cbtnAddPhoto.Enabled = False
 
             locID = fPhotoViewer.cboxLocations.SelectedIndex
-            ' The photo ID is the photo combo's zero-based index plus one, so the first photo in
-            ' the list is 1.
-            photoID = fPhotoViewer.cboxPhotos.SelectedIndex + 1
+            ' The Photo_ID of the photo chosen in the viewer.
+            photoID = fPhotoViewer.SelectedPhotoID()
             tempLoc = fPhotoViewer.Locations(locID)
             ' The combo index only picks an entry in Locations. Comments are matched on that
             ' entry's stored locationID.
@@ -219,9 +218,9 @@ Public Class frmCommentViewer
             tempLoc = fPhotoViewer.Locations(locID)
             locID = tempLoc.locationID
 
-            ' The adder receives the stored location ID and the same index-plus-one photo ID used
+            ' The adder receives the stored location ID and the chosen photo's Photo_ID, as used
             ' at load.
-            fCommentAdder.PreLoad(locID, fPhotoViewer.cboxPhotos.SelectedIndex + 1)
+            fCommentAdder.PreLoad(locID, fPhotoViewer.SelectedPhotoID())
         Catch ex As Exception
             MsgBox("Error in cbtnComAdd_Click()" & Chr(13) _
               & "Message = " & ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Photo Viewer:frmCommenViewer")

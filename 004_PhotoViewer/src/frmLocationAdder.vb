@@ -331,11 +331,14 @@ Public Class frmLocationAdder
                 LocDT.Clear()
             End If
             If reply = False Then
-                fPhotoAdder = New frmPhotoAdder
+                Dim adder As New frmPhotoAdder
+                fPhotoAdder = adder
                 Me.AddOwnedForm(fPhotoAdder)
                 addFrom = "adder"
                 fPhotoAdder.frmPhotoAdder_PreLoad()
                 fPhotoAdder.ShowDialog()
+                ' Closing clears fPhotoAdder; a dialog is disposed by its caller.
+                adder.Dispose()
                 ' These viewer buttons stay disabled while this dialog is open;
                 ' frmLocationAdder_Closed enables them again.
                 fPhotoViewer.cbtnAddLoc.Enabled = False

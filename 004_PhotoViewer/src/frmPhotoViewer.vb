@@ -145,6 +145,14 @@ Partial Public Class frmPhotoViewer
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The Photo_ID of the photo chosen in cboxPhotos, 0 when none is.
+    ''' </summary>
+    Public Function SelectedPhotoID() As Integer
+        If cboxPhotos.SelectedIndex < 0 Then Return 0
+        Return m_Photos.Rows(cboxPhotos.SelectedIndex).Item("Photo_ID")
+    End Function
+
     Private Shared Function TextOf(ByVal value As Object) As String
         If value Is System.DBNull.Value Then Return "*** None Given in Database ***"
         Return CStr(value)
@@ -174,11 +182,14 @@ Partial Public Class frmPhotoViewer
 
     Private Sub cbtnAddPhoto_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbtnAddPhoto.Click
         Try
-            fPhotoAdder = New frmPhotoAdder
+            Dim adder As New frmPhotoAdder
+            fPhotoAdder = adder
             Me.AddOwnedForm(fPhotoAdder)
             addFrom = "viewer"
             fPhotoAdder.frmPhotoAdder_PreLoad()
             fPhotoAdder.ShowDialog()
+            ' Closing clears fPhotoAdder; a dialog is disposed by its caller.
+            adder.Dispose()
         Catch ex As Exception
             MsgBox("Error in cbtnAddPhoto_Click()" & Chr(13) & "Message = " & ex.Message, MsgBoxStyle.Exclamation, "Photo Viewer:frmPhotoViewer")
         End Try

@@ -141,6 +141,24 @@ Public Class PhotoViewerLocationTests
                                           End Sub)
     End Sub
 
+    ''' <summary>After the gap in the Old Mill's Photo_IDs (1, 3), the comments of photo 3 are listed,
+    ''' and those added for it from either comments window are stored with its own Photo_ID.</summary>
+    <Fact> Public Sub CommentsAfterAGapInThePhotoIDs()
+        Dim dir As String = PhotoViewerTests.NewFolder()
+        Dim db As String = PhotoViewerTests.NewAccessDb(dir, Sql & "INSERT INTO Comments VALUES (1, 3, 1, 'E. Stone', 'UNKNOWN', '2006-06-02', 'Wheel is cracked');")
+        Dim host As Host.MainForm = PhotoViewerTests.NewHost()
+        Assert.Equal("", PhotoViewerTests.Drive(
+            Sub()
+                host.ItemClicked("PhotoViewer")
+                Dim v As frmPhotoViewer = globalVariables.fPhotoViewer
+                v.cboxPhotos.SelectedIndex = 1
+                Assert.Equal("1|2/Hub is worn", AddComment(v.cbtnPhotoComments, "F. Lane", "Hub is worn"))
+                Assert.Equal("3|3|3/Paddles are gone", AddComment(v.cbtnLocComments, "G. Marsh", "Paddles are gone"))
+                Assert.Equal("3|1|E. Stone;3|2|F. Lane;3|3|G. Marsh", Rows("select Photo_ID, Comment_ID, Author from Comments where Location_ID = 1 order by Comment_ID"))
+            End Sub, Setup(dir, Sub(f) PhotoViewerTests.SelectAccess(f, db))))
+        host.Close()
+    End Sub
+
     ''' <summary>A location name that exists (in any case) is refused with the adder's message; a
     ''' comment without its text cannot be added; a cancelled comment leaves the viewer's comments.</summary>
     <Fact> Public Sub RefusalsAndCancel()

@@ -28,9 +28,9 @@ public class SpatialConverterTests : IDisposable
     static object Member(object form, string name) =>
         typeof(ReadShapeFileTemplate).GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
 
-    /// <summary>Opens the export form with the host's menu item and runs it as its Export button does,
-    /// with the result file that the file dialog would give.</summary>
-    void Export(string menuItem, string input, string output)
+    /// <summary>Opens the export form with the host's menu item, fills in the input shapefile and hands
+    /// the form to Run.</summary>
+    void WithForm(string menuItem, string input, Action<ReadShapeFileTemplate> run)
     {
         var host = new Host.MainForm();
         host.StartPlugin(new SpatialConverterPlugin());
@@ -39,9 +39,7 @@ public class SpatialConverterTests : IDisposable
         try
         {
             ((TextBox)Member(form, "InputTextbox")).Text = Path.Combine(dir, input);
-            typeof(ReadShapeFileTemplate).GetField("ExportLocation", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(form, Path.Combine(dir, output));
-            form.GetType().GetMethod("StartExport", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, null);
-            Assert.False(((Form)Member(form, "FrmProgress")).Visible);
+            run(form);
         }
         finally
         {
@@ -49,6 +47,15 @@ public class SpatialConverterTests : IDisposable
             host.Close();
         }
     }
+
+    /// <summary>Runs the export form as its Export button does, with the result file that the file
+    /// dialog would give.</summary>
+    void Export(string menuItem, string input, string output) => WithForm(menuItem, input, form =>
+    {
+        typeof(ReadShapeFileTemplate).GetField("ExportLocation", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(form, Path.Combine(dir, output));
+        form.GetType().GetMethod("StartExport", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, null);
+        Assert.False(((Form)Member(form, "FrmProgress")).Visible);
+    });
 
     static string[][] Rows(DataTable t) =>
         t.Rows.Cast<DataRow>().Select(r => r.ItemArray.Select(v => Convert.ToString(v)).ToArray()).ToArray();
@@ -143,21 +150,11 @@ public class SpatialConverterTests : IDisposable
     [Fact]
     public void ExportingAgainToTheSameDbfReplacesItsRows()
     {
-        var host = new Host.MainForm();
-        host.StartPlugin(new SpatialConverterPlugin());
-        host.ItemClicked("mnuExportDBF");
-        var form = Application.OpenForms.OfType<ReadShapeFileTemplate>().Single();
-        try
+        WithForm("mnuExportDBF", "samples.shp", form =>
         {
-            ((TextBox)Member(form, "InputTextbox")).Text = Path.Combine(dir, "samples.shp");
             ExportButton(form, Path.Combine(dir, "pts"));
             ExportButton(form, Path.Combine(dir, "pts"));
-        }
-        finally
-        {
-            form.Close();
-            host.Close();
-        }
+        });
         Assert.Equal(3, Rows(ClsImportDBF.GetDBFData(Path.Combine(dir, "pts.dbf"))).Length);
     }
 }

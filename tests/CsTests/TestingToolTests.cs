@@ -63,14 +63,12 @@ public class TestingToolTests : IDisposable
     public void RunRecordsPassAndFailInRowsAndResultsFile()
     {
         string results = Path.Combine(folder, "results");
-        using (var form = new SelectTestsForm(results))
+        using (SelectTestsForm form = OpenForm())
         {
-            form.Show();
-            form.Controls.Find("txtWorkingFolder", true)[0].Text = scripts;
-            ((Button) form.Controls.Find("btnRefresh", true)[0]).PerformClick();
-            var list = (ListView) form.Controls.Find("lvScripts", true)[0];
+            Find<Button>(form, "btnRefresh").PerformClick();
+            var list = Find<ListView>(form, "lvScripts");
             foreach (ListViewItem item in list.Items) item.Checked = true;
-            ((Button) form.Controls.Find("btnRun", true)[0]).PerformClick();
+            Find<Button>(form, "btnRun").PerformClick();
 
             var rows = list.Items.Cast<ListViewItem>().ToDictionary(i => i.SubItems[1].Text);
             Assert.StartsWith("Passed", rows["Pass.cs"].SubItems[2].Text);

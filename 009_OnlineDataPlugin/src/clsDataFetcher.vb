@@ -40,7 +40,7 @@ Public Class clsDataFetcher
 
     ''' <summary>Puts the item's legend layer on the map and starts fetching its data.</summary>
     Public Sub StartFetchThread()
-        If m_Item.mwLayerHandle = -1 Then m_Item.mwLayerHandle = clsScreenBasedFetcher.AddPlaceholderLayer(m_MainPlugin, m_Item.FriendlyName)
+        If m_Item.mwLayerHandle = -1 Then clsScreenBasedFetcher.AddPlaceholderLayer(m_MainPlugin, m_Item)
         m_MainPlugin.m_MapWin.Layers.Item(m_Item.mwLayerHandle).Visible = m_Item.StartVisible
         m_Size = m_MainPlugin.GetRQSize()
         m_SRS = clsScreenBasedFetcher.PreferredSRS(m_MainPlugin, m_Item.CatalogItem)

@@ -14,6 +14,8 @@ Public Class clsLoadedItem
     Public InvisibleLayersList As New ArrayList
     Public LoadedTempFile As String = ""
     Public NewestTempFile As String = ""
+    ''' <summary>The temporary 1x1 bitmap of the legend layer, deleted with the item.</summary>
+    Public PlaceholderFile As String = ""
     Public TargetGroup As String = ""
     Public DataFetcher As clsDataFetcher
     Public GetMapRequest As String = ""

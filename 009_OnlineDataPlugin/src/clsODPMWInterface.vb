@@ -556,6 +556,7 @@ Public Class clsODPMWInterface
                 LayerPointerToDelete.DataFetcher.Halt("Halted (on command)")
             End If
             Try
+                If IsInTempFolder(LayerPointerToDelete.PlaceholderFile) Then File.Delete(LayerPointerToDelete.PlaceholderFile)
                 If LayerPointerToDelete.DataLoadOpt <> DataLoadOption.LocalCopy Then
                     If IsInTempFolder(LayerPointerToDelete.NewestTempFile) Then
                         If File.Exists(LayerPointerToDelete.NewestTempFile) Then
@@ -593,6 +594,7 @@ Public Class clsODPMWInterface
         AddedItemsSB.Items.Clear()
         If Not EROSItem Is Nothing Then
             EROSItem.Halt()
+            If IsInTempFolder(EROSItem.m_Item.PlaceholderFile) Then File.Delete(EROSItem.m_Item.PlaceholderFile)
             EROSItem.Close()
             EROSItem = Nothing
         End If
@@ -1610,6 +1612,8 @@ Public Class clsODPMWInterface
             Catch
             End Try
         Next
+        ' The legend layer's placeholder bitmap is always the plug-in's own temporary file.
+        If IsInTempFolder(item.PlaceholderFile) Then File.Delete(item.PlaceholderFile)
         ' Local copies belong to the user and their files are never deleted here. For other items,
         ' only files under the system temp folder are deleted. Shapefile companions (.shx, .dbf,
         ' .prj, .tmp) are removed along with the .shp.

@@ -26,19 +26,19 @@ Public Class clsScreenBasedFetcher
     Public Sub Add(ByVal Item As clsLoadedItem, ByVal StartVisible As Boolean, ByVal StartDelay As Boolean)
         Items.Add(Item)
         Status(Item) = "Waiting"
-        If Item.mwLayerHandle = -1 Then Item.mwLayerHandle = AddPlaceholderLayer(m_MainPlugin, Item.FriendlyName)
+        If Item.mwLayerHandle = -1 Then AddPlaceholderLayer(m_MainPlugin, Item)
         m_MainPlugin.m_MapWin.Layers.Item(Item.mwLayerHandle).Visible = StartVisible
         If StartVisible AndAlso Not StartDelay Then Refresh2(Item)
     End Sub
 
-    ''' <summary>Adds a 1x1 bitmap (no place on the map) as the legend layer of an online item; returns its handle.</summary>
-    Public Shared Function AddPlaceholderLayer(ByVal MainPlugin As clsODPMWInterface, ByVal Name As String) As Integer
-        Dim filename As String = IO.Path.ChangeExtension(clsODPMWInterface.GetTempFile(), ".bmp")
+    ''' <summary>Adds a 1x1 bitmap (no place on the map) as the legend layer of an online item: its mwLayerHandle and PlaceholderFile.</summary>
+    Public Shared Sub AddPlaceholderLayer(ByVal MainPlugin As clsODPMWInterface, ByVal Item As clsLoadedItem)
+        Item.PlaceholderFile = IO.Path.ChangeExtension(clsODPMWInterface.GetTempFile(), ".bmp")
         Using myBitmap As New Bitmap(1, 1)
-            myBitmap.Save(filename, System.Drawing.Imaging.ImageFormat.Bmp)
+            myBitmap.Save(Item.PlaceholderFile, System.Drawing.Imaging.ImageFormat.Bmp)
         End Using
-        Return MainPlugin.m_MapWin.Layers.Add(filename, Name).Handle
-    End Function
+        Item.mwLayerHandle = MainPlugin.m_MapWin.Layers.Add(Item.PlaceholderFile, Item.FriendlyName).Handle
+    End Sub
 
     ''' <summary>Asks for a new image of each item whose legend layer is visible.</summary>
     Public Sub Refresh()
@@ -157,6 +157,11 @@ Public Class clsScreenBasedFetcher
         lyr.HideFromLegend = True
         lyr.Visible = legend.Visible
         lyr.MoveTo(legend.GroupPosition, legend.GroupHandle)
+        ' The display settings LegendEditorClosed gives image layers, as the legend layer keeps them.
+        lyr.UseTransparentColor = legend.UseTransparentColor
+        lyr.ImageTransparentColor = legend.ImageTransparentColor
+        lyr.UseDynamicVisibility = legend.UseDynamicVisibility
+        lyr.DynamicVisibilityExtents = legend.DynamicVisibilityExtents
         For Each h As Integer In Item.InvisibleLayersList
             If layers.IsValidHandle(h) Then layers.Remove(h)
         Next

@@ -206,7 +206,9 @@ Partial Public Class frmBrowseCatalog
         If mapWin.Project.ProjectProjection = "" Then mapWin.Project.ProjectProjection = m_MainPlugin.Comm.FindProj4(clsScreenBasedFetcher.PreferredSRS(m_MainPlugin, ci))
         m_MainPlugin.AddAndStartLoadedItem(li, True, False)
         Dim lyr As MapWindow.Interfaces.Layer = mapWin.Layers.Item(li.mwLayerHandle)
-        lyr.MoveTo(0, m_MainPlugin.FindOrAddGroup(li.TargetGroup))
+        ' The new layer goes on top of the group, as the host's own new layers do.
+        Dim group As Integer = m_MainPlugin.FindOrAddGroup(li.TargetGroup)
+        lyr.MoveTo(mapWin.Layers.Groups.ItemByHandle(group).LayerCount, group)
         ' As for a layer loaded with a project: no scale hint (0 and 0) or one of 9999999 and up sets no limit.
         If Not (ci.ScaleHintMin = 0 And ci.ScaleHintMax = 0) And ci.ScaleHintMax < 9999999 Then
             Dim map As AxMapWinGIS.AxMap = CType(mapWin.GetOCX, AxMapWinGIS.AxMap)

@@ -31,7 +31,7 @@ Public Class frmEROSDownloader
             Dim ignoring As Boolean = m_MainPlugin.IgnoreExtentEvents
             m_MainPlugin.IgnoreExtentEvents = True
             Try
-                m_Item.mwLayerHandle = clsScreenBasedFetcher.AddPlaceholderLayer(m_MainPlugin, m_Item.FriendlyName)
+                clsScreenBasedFetcher.AddPlaceholderLayer(m_MainPlugin, m_Item)
                 m_MainPlugin.m_MapWin.Layers.Item(m_Item.mwLayerHandle).MoveTo(0, m_MainPlugin.FindOrAddGroup(m_Item.TargetGroup))
             Finally
                 m_MainPlugin.IgnoreExtentEvents = ignoring

@@ -47,6 +47,11 @@ Friend Class HostGroups
         m_Groups.ForEach(Sub(g) g.Layers.Clear())
     End Sub
 
+    ''' <summary>The layer's place in the legend, and so in the drawing: the groups in their order, each group's layers by position (-1 when in none).</summary>
+    Public Function Rank(ByVal LayerHandle As Integer) As Integer
+        Return m_Groups.SelectMany(Function(g) g.Layers).ToList().IndexOf(LayerHandle)
+    End Function
+
     ''' <summary>Moves the layer to Position (clamped) in the group TargetGroup, else in the first group.</summary>
     Public Sub Place(ByVal LayerHandle As Integer, ByVal Position As Integer, ByVal TargetGroup As Integer)
         Drop(LayerHandle)
@@ -103,6 +108,7 @@ Partial Public Class HostLayer
     End Property
     Public Sub MoveTo(ByVal NewPosition As Integer, ByVal TargetGroup As Integer) Implements Layer.MoveTo
         OwnerGroups.Place(m_Handle, NewPosition, TargetGroup)
+        Owner.Relist()
     End Sub
     ''' <summary>The proj4 string of a shapefile layer ("" for others).</summary>
     Public ReadOnly Property Projection() As String Implements Layer.Projection

@@ -208,11 +208,16 @@ Partial Friend Class HostLayers
         Return Item(LayerHandle) IsNot Nothing
     End Function
 
-    ''' <summary>Lists the layers that are not hidden from the legend, each checked when visible, and selects the current one.</summary>
+    ''' <summary>
+    ''' Lists the layers that are not hidden from the legend in its order, each checked when visible,
+    ''' has the map draw every layer in that order and selects the current one.
+    ''' </summary>
     Friend Sub Relist()
         m_Host.LayerList.Items.Clear()
-        For Each l As HostLayer In m_All
-            If Not l.HideFromLegend Then m_Host.LayerList.Items.Add(l, l.Visible)
+        Dim order As List(Of HostLayer) = m_All.OrderBy(Function(l) m_Groups.Rank(l.Handle)).ToList()
+        For i As Integer = 0 To order.Count - 1
+            m_Host.Map.MoveLayer(m_Host.Map.LayerPosition(order(i).Handle), i)
+            If Not order(i).HideFromLegend Then m_Host.LayerList.Items.Add(order(i), order(i).Visible)
         Next
         m_Host.LayerList.SelectedItem = Item(m_Current)
     End Sub

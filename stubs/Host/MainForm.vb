@@ -75,6 +75,8 @@ Partial Public Class MainForm
         AddHandler Map.MouseDown, AddressOf Map_SelectDown
         AddHandler Map.MouseUp, AddressOf Map_SelectUp
         AddHandler Map.MouseUp, AddressOf Map_IdentifyUp
+        ' A new size of the map shows more or less of it, as a zoom does.
+        AddHandler Map.Resize, Sub() ExtentsChanged()
     End Sub
 
 #Region "Plug-ins"
@@ -185,8 +187,9 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Writes the project file: the view's extents, the layers in order (not those that plug-ins
-    ''' hide from the legend: they make them again) and each plug-in's settings string.
+    ''' Writes the project file: the view's extents, the legend's groups in order, each with its layers
+    ''' in order (not those that plug-ins hide from the legend: they make them again) and each plug-in's
+    ''' settings string.
     ''' </summary>
     Public Sub SaveProject(ByVal FileName As String)
         m_Project.FileName = FileName
@@ -195,10 +198,14 @@ Partial Public Class MainForm
         Dim root As Xml.XmlElement = doc.AppendChild(doc.CreateElement("HostProject"))
         Dim ext As MapWinGIS.Extents = m_View.Extents
         root.SetAttribute("Extents", String.Join(" ", {ext.xMin, ext.yMin, ext.xMax, ext.yMax}.Select(Function(d) Xml.XmlConvert.ToString(d))))
-        For Each l As HostLayer In LayerList.Items
-            Dim el As Xml.XmlElement = root.AppendChild(doc.CreateElement("Layer"))
-            el.SetAttribute("File", l.FileName)
-            el.SetAttribute("Name", l.Name)
+        For i As Integer = 0 To m_Layers.Groups.Count - 1
+            Dim g As LegendControl.Group = m_Layers.Groups(i), gel As Xml.XmlElement = root.AppendChild(doc.CreateElement("Group"))
+            gel.SetAttribute("Name", g.Text)
+            For Each l As HostLayer In LayerList.Items.Cast(Of HostLayer)().Where(Function(x) x.GroupHandle = g.Handle)
+                Dim el As Xml.XmlElement = gel.AppendChild(doc.CreateElement("Layer"))
+                el.SetAttribute("File", l.FileName)
+                el.SetAttribute("Name", l.Name)
+            Next
         Next
         For Each p As IPlugin In PluginList
             Dim settings As String = ""
@@ -211,15 +218,22 @@ Partial Public Class MainForm
         m_Project.Modified = False
     End Sub
 
-    ''' <summary>Reads a project file: clears the layers, adds the saved ones, sets the saved view and hands each plug-in its settings.</summary>
+    ''' <summary>Reads a project file: clears the layers and groups, makes the saved groups with their layers, sets the saved view and hands each plug-in its settings.</summary>
     Public Sub OpenProject(ByVal FileName As String)
         Dim doc As New Xml.XmlDocument()
         doc.Load(FileName)
         m_Layers.Clear()
         m_Project.FileName = FileName
         IO.Directory.SetCurrentDirectory(IO.Path.GetDirectoryName(IO.Path.GetFullPath(FileName)))
-        For Each el As Xml.XmlElement In doc.DocumentElement.SelectNodes("Layer")
-            m_Layers.Add(el.GetAttribute("File"), el.GetAttribute("Name"))
+        Do While m_Layers.Groups.Count > 0
+            m_Layers.Groups.Remove(m_Layers.Groups(0).Handle)
+        Loop
+        For Each g As Xml.XmlElement In doc.DocumentElement.SelectNodes("Group")
+            Dim h As Integer = m_Layers.Groups.Add(g.GetAttribute("Name"))
+            For Each el As Xml.XmlElement In g.SelectNodes("Layer")
+                Dim l As Layer = m_Layers.Add(el.GetAttribute("File"), el.GetAttribute("Name"))
+                If l IsNot Nothing Then l.MoveTo(Integer.MaxValue, h)
+            Next
         Next
         If doc.DocumentElement.HasAttribute("Extents") Then
             Dim b() As Double = doc.DocumentElement.GetAttribute("Extents").Split(" "c).Select(AddressOf Xml.XmlConvert.ToDouble).ToArray()

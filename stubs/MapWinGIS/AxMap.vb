@@ -59,6 +59,20 @@ Namespace AxMapWinGIS
             Return m_Order(LayerPosition)
         End Function
 
+        ''' <summary>The layer's place in the drawing order (0 is drawn first), or -1.</summary>
+        Public Function LayerPosition(ByVal LayerHandle As Integer) As Integer
+            Return m_Order.IndexOf(LayerHandle)
+        End Function
+
+        ''' <summary>Moves the layer at InitialPosition in the drawing order to TargetPosition.</summary>
+        Public Function MoveLayer(ByVal InitialPosition As Integer, ByVal TargetPosition As Integer) As Boolean
+            Dim h As Integer = m_Order(InitialPosition)
+            m_Order.RemoveAt(InitialPosition)
+            m_Order.Insert(TargetPosition, h)
+            Invalidate()
+            Return True
+        End Function
+
         Public Function GetObject(ByVal LayerHandle As Integer) As Object
             Dim o As Object = Nothing
             m_Layers.TryGetValue(LayerHandle, o)

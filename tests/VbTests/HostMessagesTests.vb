@@ -75,6 +75,24 @@ Public Class HostMessagesTests
         Assert.Equal(0, m_Host.Layers.Groups.Count)
     End Sub
 
+    <Fact> Public Sub ALayerAboveAWmsLayerIsDrawnAfterItsNewImage()
+        Dim wms As clsLoadedItem = Parcels()
+        m_Online.AddLayer(m_Online.Browse("WFS"), "parcels")
+        Dim wfs As clsLoadedItem = m_Online.m_Plugin.AddedItems(0)
+        OnlineDataBrowseTests.WaitFor(Function() wfs.InvisibleLayersList.Count = 1)
+        Dim first As Integer = m_Online.Hidden(wms).Handle
+        m_Host.View.Extents = OnlineDataBrowseTests.View(-111.96, 41.64, -111.51, 41.89)
+        OnlineDataBrowseTests.WaitFor(Function() m_Online.Hidden(wms).Handle <> first)
+        Assert.True(m_Host.Map.LayerPosition(m_Online.Hidden(wfs).Handle) > m_Host.Map.LayerPosition(m_Online.Hidden(wms).Handle))
+    End Sub
+
+    <Fact> Public Sub EnlargingTheMapFetchesAnImageOfItsNewSize()
+        Dim item As clsLoadedItem = Parcels(), first As Integer = m_Online.Hidden(item).Handle
+        m_Host.Width += 200
+        OnlineDataBrowseTests.WaitFor(Function() m_Online.Hidden(item).Handle <> first)
+        Assert.Contains("&WIDTH=" & m_Host.Map.Width & "&", item.GetMapRequest)
+    End Sub
+
     <Fact> Public Sub ClosingLayerPropertiesGivesTheWmsImageLayersTheTransparentColour()
         Dim item As clsLoadedItem = Parcels()
         OnlineDataTests.Answering(Sub() Menu("Layer Properties..."),
@@ -84,6 +102,10 @@ Public Class HostMessagesTests
                                       l.UseTransparentColor = True
                                       f.Close()
                                   End Sub)
+        ' The image of a new view keeps the colour too.
+        Dim first As Integer = m_Online.Hidden(item).Handle
+        m_Host.View.Extents = OnlineDataBrowseTests.View(-111.96, 41.64, -111.51, 41.89)
+        OnlineDataBrowseTests.WaitFor(Function() m_Online.Hidden(item).Handle <> first)
         Dim image As MapWindow.Interfaces.Layer = m_Online.Hidden(item)
         Assert.True(image.UseTransparentColor)
         Assert.Equal(Color.LightGreen, image.ImageTransparentColor)

@@ -107,7 +107,9 @@ Public Class OnlineDataErosTests
         Try
             OnlineDataTests.Answering(Sub() host2.OpenProject(file), OnlineDataTests.Dismiss(New List(Of String)))
             Assert.NotNull(plugin2.EROSItem)
-            Assert.Equal("EROS Online Dataset", host2.Layers.Item(plugin2.EROSItem.m_Item.mwLayerHandle).Name)
+            Dim layer As MapWindow.Interfaces.Layer = host2.Layers.Item(plugin2.EROSItem.m_Item.mwLayerHandle)
+            Assert.Equal("EROS Online Dataset", layer.Name)
+            Assert.Equal("Online Data", host2.Layers.Groups.ItemByHandle(layer.GroupHandle).Text)
             Assert.Equal(-111.96, Imagery(host2, plugin2.EROSItem).Extents.xMin, 6)
         Finally
             host2.Close()

@@ -13,12 +13,15 @@ Partial Public Class OnlineDataBrowseTests
         Assert.Contains("refused", ErrorLog())
     End Sub
 
-    <Fact> Public Sub SaveOpenAndSaveAgainInOneHostKeepsTheOnlineLayers()
+    <Fact> Public Sub SaveOpenAndSaveAgainInOneHostKeepsTheOnlineLayersOnceInTheirGroup()
         AddLayer(Browse("WMS"), "parcels")
         AddLayer(Browse("WFS"), "parcels")
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "odp-" & Guid.NewGuid().ToString("N") & ".hostprj")
         m_Host.SaveProject(file)
         OnlineDataTests.Answering(Sub() m_Host.OpenProject(file), OnlineDataTests.Dismiss(New List(Of String)))
+        ' Each online layer is listed once, in its group.
+        Assert.Equal(2, m_Host.LayerList.Items.Count)
+        Assert.All(m_Host.LayerList.Items.Cast(Of MapWindow.Interfaces.Layer), Sub(l) Assert.Equal("Online Data", m_Host.Layers.Groups.ItemByHandle(l.GroupHandle).Text))
         m_Host.SaveProject(file)
         Dim doc As New Xml.XmlDocument(), settings As New Xml.XmlDocument()
         doc.Load(file)

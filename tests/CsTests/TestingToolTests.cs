@@ -128,20 +128,24 @@ public class TestingToolTests : IDisposable
     }
 
     [Fact]
-    public void PassingVbScriptIsListedRunAndPassed()
+    public void VbScriptsAreRunAndTheirCompileErrorsRecordedWithoutWarnings()
     {
         File.Delete(Path.Combine(scripts, "Fail.cs"));
         File.WriteAllText(Path.Combine(scripts, "Pass.vb"),
             "Public Class T\n    Public Shared Sub Go()\n    End Sub\nEnd Class\n");
+        File.WriteAllText(Path.Combine(scripts, "Broken.vb"),
+            "Public Class T\n    Public Shared Sub Go()\n        Dim unused As Integer\n        Missing()\n    End Sub\nEnd Class\n");
         using (SelectTestsForm form = OpenForm())
         {
             Find<Button>(form, "btnRefresh").PerformClick();
-            var list = Find<ListView>(form, "lvScripts");
-            ListViewItem item = list.Items.Cast<ListViewItem>().Single(i => i.SubItems[1].Text == "Pass.vb");
-            item.Checked = true;
+            var rows = Find<ListView>(form, "lvScripts").Items.Cast<ListViewItem>().ToDictionary(i => i.SubItems[1].Text);
+            rows["Pass.vb"].Checked = rows["Broken.vb"].Checked = true;
             Find<Button>(form, "btnRun").PerformClick();
 
-            Assert.True(item.SubItems[2].Text.StartsWith("Passed"), item.SubItems[3].Text);
+            Assert.True(rows["Pass.vb"].SubItems[2].Text.StartsWith("Passed"), rows["Pass.vb"].SubItems[3].Text);
+            string message = rows["Broken.vb"].SubItems[3].Text;
+            Assert.Contains(": error BC30451: ", message);
+            Assert.DoesNotContain("BC42024", message);
         }
     }
 }

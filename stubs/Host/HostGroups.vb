@@ -47,9 +47,9 @@ Friend Class HostGroups
         m_Groups.ForEach(Sub(g) g.Layers.Clear())
     End Sub
 
-    ''' <summary>The layer's place in the legend, and so in the drawing: the groups in their order, each group's layers by position (-1 when in none).</summary>
-    Public Function Rank(ByVal LayerHandle As Integer) As Integer
-        Return m_Groups.SelectMany(Function(g) g.Layers).ToList().IndexOf(LayerHandle)
+    ''' <summary>The layers' handles in the legend's order, and so the drawing's: the groups in their order, each group's layers by position.</summary>
+    Public Function Order() As List(Of Integer)
+        Return m_Groups.SelectMany(Function(g) g.Layers).ToList()
     End Function
 
     ''' <summary>Moves the layer to Position (clamped) in the group TargetGroup, else in the first group.</summary>

@@ -214,7 +214,8 @@ Partial Friend Class HostLayers
     ''' </summary>
     Friend Sub Relist()
         m_Host.LayerList.Items.Clear()
-        Dim order As List(Of HostLayer) = m_All.OrderBy(Function(l) m_Groups.Rank(l.Handle)).ToList()
+        Dim legend As List(Of Integer) = m_Groups.Order()
+        Dim order As List(Of HostLayer) = m_All.OrderBy(Function(l) legend.IndexOf(l.Handle)).ToList()
         For i As Integer = 0 To order.Count - 1
             m_Host.Map.MoveLayer(m_Host.Map.LayerPosition(order(i).Handle), i)
             If Not order(i).HideFromLegend Then m_Host.LayerList.Items.Add(order(i), order(i).Visible)

@@ -2,6 +2,7 @@
 // engine behind their connections. It runs the statements the parts send (CREATE TABLE, INSERT INTO
 // ... values, SELECT * FROM [table]) on dBASE files, through the shapefile stand-in's DbfTable, and
 // on Excel .xls workbooks, through NPOI. Changes are written to the files when the connection closes.
+// A column named by a reserved word (Date, Order, ...) must be quoted ([Date]), as the engines ask.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -50,6 +51,9 @@ namespace DataProviders
         static readonly Regex InsertSql = new Regex(@"^\s*INSERT\s+INTO\s+" + Name + @"\s*\((?<cols>[^)]*)\)\s*VALUES\s*\((?<vals>.*)\)\s*;?\s*$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
         static readonly Regex SelectSql = new Regex(@"^\s*SELECT\s+\*\s+FROM\s+" + Name + @"\s*;?\s*$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
         static readonly Regex ColumnDef = new Regex(@"^\s*(?<n>\[[^\]]*\]|\S+)\s+(?<type>\w+)\s*(\(\s*(?<w>\d+)\s*\))?\s*$");
+        static readonly HashSet<string> Reserved = new HashSet<string>(("ADD ALL ALTER AND ANY AS ASC BETWEEN BY CHAR COLUMN CONSTRAINT CREATE " +
+            "DATABASE DATE DELETE DESC DISTINCT DROP EXISTS FROM GROUP HAVING IN INDEX INNER INSERT INTO IS JOIN KEY LEFT LEVEL LIKE NOT " +
+            "NULL ON OR ORDER OUTER PASSWORD PRIMARY RIGHT SELECT SET TABLE TEXT TIME TOP UNION UNIQUE UPDATE VALUE VALUES WHERE").Split(' '), StringComparer.OrdinalIgnoreCase);
 
         /// <summary>The store a connection string names: a dBASE folder, or an Excel workbook.</summary>
         public static TableStore Open(string connectionString, bool odbc)
@@ -93,14 +97,14 @@ namespace DataProviders
                 {
                     Match c = ColumnDef.Match(def);
                     if (!c.Success) throw new DataException("Syntax error in field definition: " + def);
-                    cols.Add(new KeyValuePair<string, int>(Unquote(c.Groups["n"].Value), c.Groups["w"].Success ? int.Parse(c.Groups["w"].Value) : 255));
+                    cols.Add(new KeyValuePair<string, int>(Column(c.Groups["n"].Value), c.Groups["w"].Success ? int.Parse(c.Groups["w"].Value) : 255));
                 }
                 Create(Unquote(m.Groups["t"].Value), cols);
                 return 0;
             }
             m = InsertSql.Match(sql ?? "");
             if (!m.Success) throw new DataException("Syntax error in SQL statement: " + sql);
-            string[] names = m.Groups["cols"].Value.Split(',').Select(n => Unquote(n.Trim())).ToArray();
+            string[] names = m.Groups["cols"].Value.Split(',').Select(n => Column(n.Trim())).ToArray();
             object[] values = SplitList(m.Groups["vals"].Value).Select(Literal).ToArray();
             if (names.Length != values.Length) throw new DataException("Number of query values and destination fields are not the same.");
             Insert(Unquote(m.Groups["t"].Value), names, values);
@@ -114,6 +118,10 @@ namespace DataProviders
             if (!m.Success) throw new DataException("Syntax error in SQL statement: " + sql);
             return Select(Unquote(m.Groups["t"].Value));
         }
+
+        /// <summary>A column name, unquoted; a reserved word must come quoted.</summary>
+        static string Column(string name) =>
+            Reserved.Contains(name) ? throw new DataException("Syntax error: the reserved word '" + name + "' names a column.") : Unquote(name);
 
         static string Unquote(string name) => name.StartsWith("[") && name.EndsWith("]") ? name.Substring(1, name.Length - 2) : name;
 

@@ -101,6 +101,23 @@ public class SpatialConverterTests : IDisposable
     }
 
     [Fact]
+    public void XlsExportKeepsAFieldNamedLikeAnSqlKeyword()
+    {
+        var sf = new MapWinGIS.ShapefileClass();
+        sf.Open(Path.Combine(dir, "samples.shp"));
+        sf.StartEditingTable();
+        int field = sf.NumFields;
+        sf.EditInsertField(new MapWinGIS.Field { Name = "Date" }, ref field);
+        sf.EditCellValue(field, 0, "2024-05-01");
+        sf.StopEditingTable();
+        sf.Close();
+
+        Export("mnuExportXLS", "samples.shp", "dated.xls");
+        string[][] rows = Rows(ClsImportXLS.GetWorkbookData(Path.Combine(dir, "dated.xls"), "dated.xls"));
+        Assert.Equal(new[] { "Date", "2024-05-01", "" }, rows.Select(r => r.Last()).ToArray());
+    }
+
+    [Fact]
     public void ImportsRejectMissingFilesUnsafeNamesAndUnknownSheets()
     {
         Assert.Throws<FileNotFoundException>(() => ClsImportDBF.GetDBFData(Path.Combine(dir, "missing.dbf")));

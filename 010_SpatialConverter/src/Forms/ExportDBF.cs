@@ -396,8 +396,9 @@ namespace SpatialConverter.Forms
                     }
                     else
                     {
-                        header.Append("," + IDFld.Name + " char(" + IDFld.Width + ")");
-                        columns.Append("," + IDFld.Name);
+                        // Brackets keep a name such as Date or Order from reading as an SQL keyword.
+                        header.Append(",[" + IDFld.Name + "] char(" + IDFld.Width + ")");
+                        columns.Append(",[" + IDFld.Name + "]");
                     }
                 
             }

@@ -50,9 +50,12 @@ namespace SpatialConverter.Classes
                     {
                         for (int i = 0; i < dt.Rows.Count; i++)
                         {
-                            // Schema names carry a trailing "$" and sometimes quotes; removing
-                            // them gives the plain sheet name that GetData appends "$" to again.
-                            workbooks.Add(dt.Rows[i]["TABLE_NAME"].ToString().Replace("$", string.Empty).Replace("'", string.Empty));
+                            // Schema names carry a trailing "$" and sometimes enclosing quotes (with
+                            // inner ones doubled); removing only those gives the sheet name that
+                            // GetData appends "$" to again.
+                            string name = dt.Rows[i]["TABLE_NAME"].ToString();
+                            if (name.Length > 1 && name.StartsWith("'") && name.EndsWith("'")) name = name.Substring(1, name.Length - 2).Replace("''", "'");
+                            workbooks.Add(name.EndsWith("$") ? name.Substring(0, name.Length - 1) : name);
                         }
                         dt.Clear();
                     }

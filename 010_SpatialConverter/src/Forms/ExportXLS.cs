@@ -141,9 +141,9 @@ namespace SpatialConverter.Forms
                 }
                 catch (IOException)
                 {
-                    // A failed delete only shows a warning. The method still returns true and the
-                    // export goes ahead.
+                    // A file that can't be removed stops the export, which would fail on it.
                     MessageBox.Show(string.Format("File: {0} already in use.", fileDialog.FileName), this.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    return false;
                 }
             }
             if (File.Exists(fileDialog.FileName))
@@ -155,6 +155,7 @@ namespace SpatialConverter.Forms
                 catch (IOException)
                 {
                     MessageBox.Show(string.Format("File: {0} already in use.", fileDialog.FileName), this.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    return false;
                 }
             }
             return true;

@@ -225,8 +225,7 @@ namespace TestingTool.Classes
             {
                 MessageBox.Show("Something went wrong in ReadSetting: " + ex);
             }
-            // ExecuteScalar shows its own errors and returns null, which yields defaultValue. Null
-            // is returned only for failures caught here.
+            // A failed lookup is shown above and returns null.
             return null;
         }
 
@@ -334,34 +333,24 @@ namespace TestingTool.Classes
         /// </summary>
         /// <param name="sql">A SQL statement.</param>
         /// <param name="parameters">The values referenced by the SQL statement.</param>
-        /// <returns>The value, or null if nothing was found or something went wrong.</returns>
+        /// <returns>The value, or null if nothing was found.</returns>
         private object ExecuteScalar(string sql, params SQLiteParameter[] parameters)
         {
             // Empty SQL returns null, the same as a query with no matching row.
             if (string.IsNullOrEmpty(sql)) return null;
 
+            // Errors reach the caller, which shows them, so WriteSetting doesn't take a failed
+            // lookup for a missing setting and insert it again.
             object value = null;
-            try
-            {
-                if (connection.State != ConnectionState.Open && !OpenConnection())
-                    throw new SQLiteException("Cannot open SQLite db for this query: " + sql);
+            if (connection.State != ConnectionState.Open && !OpenConnection())
+                throw new SQLiteException("Cannot open SQLite db for this query: " + sql);
 
-                using (var mycommand = new SQLiteCommand(connection))
-                {
-                    mycommand.CommandText = sql;
-                    mycommand.Parameters.AddRange(parameters);
-                    // Returns the first column of the first row, or null when there are no rows.
-                    value = mycommand.ExecuteScalar();
-                }
-            }
-            catch (SQLiteException sqlite)
+            using (var mycommand = new SQLiteCommand(connection))
             {
-                MessageBox.Show(string.Format("SQLite throws an exception with this sql statement: {0}\r\n{1}",
-                    sql, sqlite));
-            }
-            catch (Exception ex)
-            {
-                MessageBox.Show("Something went wrong in ReadSetting: " + ex);
+                mycommand.CommandText = sql;
+                mycommand.Parameters.AddRange(parameters);
+                // Returns the first column of the first row, or null when there are no rows.
+                value = mycommand.ExecuteScalar();
             }
             return value;
         }

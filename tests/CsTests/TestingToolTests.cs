@@ -43,6 +43,9 @@ public class TestingToolTests : IDisposable
         Assert.Equal("2 new scripts added.|No scripts removed", sqLite.RefreshScriptFiles(list));
         Assert.Equal("No scripts added|No scripts removed", sqLite.RefreshScriptFiles(list));
         Assert.Equal(2, list.Items.Count);
+        // The tool started again lists the scripts anew, and the table keeps one row each.
+        Assert.Equal("2 new scripts added.|No scripts removed", OpenDatabase().RefreshScriptFiles(new ListView()));
+        Assert.Equal(2L, sqLite.GetDataTable("select count(*) from Files").Rows[0][0]);
 
         File.Delete(Path.Combine(scripts, "Fail.cs"));
         Assert.Equal("No scripts added|1 scripts removed.", sqLite.RefreshScriptFiles(list));

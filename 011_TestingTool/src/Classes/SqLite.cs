@@ -290,15 +290,16 @@ namespace TestingTool.Classes
             if (!File.Exists(fullFilePath)) return 0;
 
             string filename = Path.GetFileName(fullFilePath);
-            // Duplicates are detected from the list items, not by querying the Files table.
+            // Duplicates in the list are detected from its items.
             if (listview.Items.ContainsKey(filename)) return 0;
 
             // Column 0 stays blank. The file name is the item's key and goes in column 1, which
             // RemoveMissingScripts reads back, and columns 2 and 3 start empty. The item is added
             // whole, since a sorted list compares it on Add.
             listview.Items.Add(new ListViewItem(new[] { string.Empty, filename, string.Empty, string.Empty }) { Name = filename });
-            // Visible is stored as the text '1'.
-            RunDbQuery("insert into Files (Filename, Visible) values (@filename, '1')",
+            // Visible is stored as the text '1'. The list starts empty on each start, so a file
+            // the table already holds is not inserted again.
+            RunDbQuery("insert into Files (Filename, Visible) select @filename, '1' where not exists (select 1 from Files where Filename = @filename)",
                 new SQLiteParameter("@filename", filename));
             return 1;
         }

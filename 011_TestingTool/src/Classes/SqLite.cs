@@ -225,7 +225,8 @@ namespace TestingTool.Classes
             {
                 MessageBox.Show("Something went wrong in ReadSetting: " + ex);
             }
-            // A failed lookup is shown above and returns null.
+            // ExecuteScalar shows its own errors and returns null, which yields defaultValue. Null
+            // is returned only for failures caught here.
             return null;
         }
 
@@ -334,24 +335,34 @@ namespace TestingTool.Classes
         /// </summary>
         /// <param name="sql">A SQL statement.</param>
         /// <param name="parameters">The values referenced by the SQL statement.</param>
-        /// <returns>The value, or null if nothing was found.</returns>
+        /// <returns>The value, or null if nothing was found or something went wrong.</returns>
         private object ExecuteScalar(string sql, params SQLiteParameter[] parameters)
         {
             // Empty SQL returns null, the same as a query with no matching row.
             if (string.IsNullOrEmpty(sql)) return null;
 
-            // Errors reach the caller, which shows them, so WriteSetting doesn't take a failed
-            // lookup for a missing setting and insert it again.
             object value = null;
-            if (connection.State != ConnectionState.Open && !OpenConnection())
-                throw new SQLiteException("Cannot open SQLite db for this query: " + sql);
-
-            using (var mycommand = new SQLiteCommand(connection))
+            try
             {
-                mycommand.CommandText = sql;
-                mycommand.Parameters.AddRange(parameters);
-                // Returns the first column of the first row, or null when there are no rows.
-                value = mycommand.ExecuteScalar();
+                if (connection.State != ConnectionState.Open && !OpenConnection())
+                    throw new SQLiteException("Cannot open SQLite db for this query: " + sql);
+
+                using (var mycommand = new SQLiteCommand(connection))
+                {
+                    mycommand.CommandText = sql;
+                    mycommand.Parameters.AddRange(parameters);
+                    // Returns the first column of the first row, or null when there are no rows.
+                    value = mycommand.ExecuteScalar();
+                }
+            }
+            catch (SQLiteException sqlite)
+            {
+                MessageBox.Show(string.Format("SQLite throws an exception with this sql statement: {0}\r\n{1}",
+                    sql, sqlite));
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show("Something went wrong in ReadSetting: " + ex);
             }
             return value;
         }

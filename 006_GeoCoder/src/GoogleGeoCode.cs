@@ -51,13 +51,14 @@ namespace GeoCoder
         }
 
         /// <summary>
-        /// Commas are dropped and spaces become '+', so "1 Main St, Town" is sent as
-        /// "1+Main+St+Town"; no other characters are escaped.
+        /// Commas are dropped, spaces become '+' and other characters that a query string can't
+        /// hold are escaped as UTF-8, so "1 Main St, Town" is sent as "1+Main+St+Town" and "A &amp; B"
+        /// as "A+%26+B".
         /// </summary>
         public void SetAddress(string myAddress)
         {
             //set the address, noromalise it first
-            address = myAddress.Replace(",", string.Empty).Replace(' ', '+');
+            address = WebUtility.UrlEncode(myAddress.Replace(",", string.Empty));
         }
 
         //create the webrequest, pull back the xml respons, add to xmlDocument and return it
@@ -74,8 +75,8 @@ namespace GeoCoder
                     using (var myStream = resp.GetResponseStream())
                     {
                         if (myStream == null) return null;
-                        // The reply is decoded as UTF-7, not the UTF-8 the XML may declare.
-                        using (var sr = new StreamReader(myStream, System.Text.Encoding.UTF7))
+                        // The reply is decoded as UTF-8, the encoding its XML declares.
+                        using (var sr = new StreamReader(myStream, System.Text.Encoding.UTF8))
                         {
                             webXml.Load(sr);
                             sr.Close();
@@ -131,11 +132,10 @@ namespace GeoCoder
                 // commas throws.
                 case "coordinates":
                     var myLatLon = myNode.InnerText;
-                    // Parsing uses the current culture, so a locale with a comma decimal separator
-                    // misreads the numbers.
-                    local.longitude = Convert.ToDouble(myLatLon.Substring(0, myLatLon.IndexOf(",")));
+                    // The numbers have a dot for the decimal point whatever the current culture.
+                    local.longitude = Convert.ToDouble(myLatLon.Substring(0, myLatLon.IndexOf(",")), System.Globalization.CultureInfo.InvariantCulture);
                     myLatLon = myLatLon.Substring(myLatLon.IndexOf(",") + 1);
-                    local.latitude = Convert.ToDouble(myLatLon.Substring(0, myLatLon.IndexOf(",")));
+                    local.latitude = Convert.ToDouble(myLatLon.Substring(0, myLatLon.IndexOf(",")), System.Globalization.CultureInfo.InvariantCulture);
                     break;
                 // Only nodes with unmatched names are searched further; a matched node's children
                 // are never visited.

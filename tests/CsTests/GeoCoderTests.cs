@@ -1,7 +1,9 @@
 using System;
+using System.Globalization;
 using System.IO;
 using System.Net;
 using System.Net.Sockets;
+using System.Threading;
 using GeoCoder;
 using Xunit;
 
@@ -36,6 +38,33 @@ public class GeoCoderTests
         Assert.Equal("MA", found[1].adminArea);
         Assert.Equal(42.1015, found[1].latitude);
         Assert.Equal(-72.5898, found[1].longitude);
+    }
+
+    [Fact]
+    public void AddressAndRepliesWithOtherCharacters()
+    {
+        // "&" is sent as part of the address: the query is not cut at "Brighton", which Victoria's
+        // Brighton matches too.
+        Assert.Equal("Brighton & Hove", Assert.Single(GeoCodeThroughServer("Brighton & Hove")).subAdminArea);
+        // The reply's accented names come back as sent.
+        var found = Assert.Single(GeoCodeThroughServer("Champs-Élysées, Paris"));
+        Assert.Equal(new[] { "Île-de-France", "Avenue des Champs-Élysées" }, new[] { found.adminArea, found.thoroughFare });
+    }
+
+    [Fact]
+    public void CoordinatesUnderACultureWithADecimalComma()
+    {
+        var culture = Thread.CurrentThread.CurrentCulture;
+        Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+        try
+        {
+            var found = Assert.Single(GeoCodeThroughServer("Downing Street, London"));
+            Assert.Equal(new[] { 51.5034, -0.1276 }, new[] { found.latitude, found.longitude });
+        }
+        finally
+        {
+            Thread.CurrentThread.CurrentCulture = culture;
+        }
     }
 
     [Fact]

@@ -77,9 +77,9 @@ namespace GridAnalysisTool
             minColor = new double[numOfClasses];
             maxColor = new double[numOfClasses];
             istVal = new double[numOfClasses];
-            // Every element is already 0 after allocation; with zero breaks this call throws
-            // because index 0 does not exist.
-            istVal.SetValue(0, 0);
+            // Every element is already 0 after allocation; with zero breaks there is no index 0.
+            if (numOfClasses > 0)
+                istVal.SetValue(0, 0);
             istLabel = new string[numOfClasses];
             int n;
             for (n = 0; n < numOfClasses; n++)
@@ -114,10 +114,10 @@ namespace GridAnalysisTool
             foreach (float V in tmpArr)
             {
                 thisValue = V;
-                // Cells equal to the header's no-data value are dropped, so data holds only valid
-                // cells packed from index 0; e ends as the index of the last kept value, or -1
-                // when every cell is no-data.
-                if (thisValue != nodata)
+                // Cells equal to the header's no-data value, as a float like the cells, are dropped,
+                // so data holds only valid cells packed from index 0; e ends as the index of the
+                // last kept value, or -1 when every cell is no-data.
+                if (thisValue != Convert.ToSingle(nodata))
                 {
                     e++;
                     data[e] = thisValue;
@@ -132,14 +132,19 @@ namespace GridAnalysisTool
             // ipsoX and ipsoY are sized to the count of valid values before Frequency fills them,
             // so they must be created after the trim above.
             ipsoX = new double[e + 1];
-            ipsoX[0] = 0;
+            if (e >= 0)
+                ipsoX[0] = 0;
             ipsoY = new double[e + 1];
-            ipsoY[0] = 0;
+            if (e >= 0)
+                ipsoY[0] = 0;
             // SomeStat receives the trimmed array, so numOfValues, minimum, maximum, mean and sum
             // cover valid cells only.
             s.SomeStat(ref data, ref numOfValues, ref minValue, ref maxValue, ref meanValue, ref sum);
-            s.CountByClass(ref data, ref minVal, ref maxVal, ref istVal);
-            s.Frequency(ref data, ref ipsoX, ref ipsoY);
+            // CountByClass needs one class at least, and Frequency one value at least.
+            if (numOfClasses > 0)
+                s.CountByClass(ref data, ref minVal, ref maxVal, ref istVal);
+            if (e >= 0)
+                s.Frequency(ref data, ref ipsoX, ref ipsoY);
         }
 
         public string makeReport()

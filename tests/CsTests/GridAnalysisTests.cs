@@ -76,6 +76,21 @@ public class GridAnalysisTests : IDisposable
     }
 
     [Fact]
+    public void FractionalNoDataCellsAreLeftOut()
+    {
+        string path = Path.Combine(dir, "frac.asc");
+        File.WriteAllText(path, "ncols 3\nnrows 2\nxllcorner 0\nyllcorner 0\ncellsize 1\nNODATA_value -3.3\n1 2 -3.3\n4 -3.3 6\n");
+        var host = new Host.MainForm();
+        Layer lay = host.Layers.Add(path);
+        var a = new clsGridAnalizer();
+        a.AnalizeGrd(ref lay);
+        host.Close();
+
+        Assert.Equal(new[] { 1.0, 6, 3.25, 13 }, new[] { a.minValue, a.maxValue, a.meanValue, a.sum });
+        Assert.Contains("# of NoData: \t2", a.makeReport().Split(new[] { Environment.NewLine }, StringSplitOptions.None));
+    }
+
+    [Fact]
     public void CountByClassAtClassBoundaries()
     {
         double[] values = { 31, 10, 0, 20, 10.5, 30, -1, 40 };

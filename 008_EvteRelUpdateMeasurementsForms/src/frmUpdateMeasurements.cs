@@ -888,6 +888,9 @@ namespace EvteRel.UpdateMeasurements.Forms
             // The items in cboLayers must be MyLayersList instances. Every caller wraps this in
             // try/catch, so a failure here ends in a message box and does not escape the event.
             MyLayersList selectedLayer = (MyLayersList)this.cboLayers.SelectedItem;
+            // With no layer to pick, a change of units has nothing to show.
+            if (selectedLayer == null)
+                return;
             // Tag holds the fixed prefix, so the text is rebuilt on each call instead of growing.
             lblLayerType.Text = lblLayerType.Tag + selectedLayer.LayerType.ToString();
 

@@ -120,7 +120,7 @@ Namespace AxMapWinGIS
                     For c As Integer = 0 To h.NumberCols - 1
                         Dim v As Double = grd.Value(c, r)
                         Dim k As Integer = 40 + CInt(If(span > 0, 190 * (v - lo) / span, 0))
-                        If v <> h.NodataValue Then bmp.SetPixel(c, r, System.Drawing.Color.FromArgb(k, k, k))
+                        If v <> CSng(h.NodataValue) Then bmp.SetPixel(c, r, System.Drawing.Color.FromArgb(k, k, k))
                     Next
                 Next
                 Dim ext As MapWinGIS.Extents = grd.Extents, x0, y0, x1, y1 As Double

@@ -160,7 +160,8 @@ Namespace MapWinGIS
         Private Function Extreme(ByVal Sign As Integer) As Double
             Dim m As Double = m_Header.NodataValue
             For Each v As Single In If(m_Cells, New Single() {})
-                If v <> m_Header.NodataValue AndAlso (m = m_Header.NodataValue OrElse Sign * (v - m) > 0) Then m = v
+                ' Cells are singles, so nodata is compared as one (-3.3 as a double is no single).
+                If v <> CSng(m_Header.NodataValue) AndAlso (m = m_Header.NodataValue OrElse Sign * (v - m) > 0) Then m = v
             Next
             Return m
         End Function

@@ -9,8 +9,8 @@ Partial Public Class frmConfigOpts
         'Get the current values of the settings and preferences
         txtMaxAttrLength.Text = m_MainPlugin.ConfigOpts.MAXFIELDVALUELENGTH.ToString
         txtMaxPreviewFeatures.Text = m_MainPlugin.ConfigOpts.PREVIEWMAXFEATURES.ToString
-        ' ACTIONTIMEOUT is held in milliseconds but shown in seconds, so 30000 displays as 30 and
-        ' 1500 as 1.5.
+        ' ACTIONTIMEOUT is held in milliseconds but shown in seconds in the current culture, as Save
+        ' reads it, so 30000 displays as 30 and 1500 as 1.5 (1,5 with a decimal comma).
         txtTimeout.Text = (m_MainPlugin.ConfigOpts.ACTIONTIMEOUT / 1000).ToString
 
         txtProxyServer.Text = m_MainPlugin.ConfigOpts.PROXYSERVER
@@ -88,12 +88,13 @@ Partial Public Class frmConfigOpts
         End If
 
         ' Nothing is written until all three numeric checks pass, so a failed check leaves every
-        ' setting unchanged.
-        m_MainPlugin.ConfigOpts.MAXFIELDVALUELENGTH = CInt(Math.Abs(Double.Parse(txtMaxAttrLength.Text, InvariantCulture)))
-        m_MainPlugin.ConfigOpts.PREVIEWMAXFEATURES = CInt(Math.Abs(Double.Parse(txtMaxPreviewFeatures.Text, InvariantCulture)))
+        ' setting unchanged. The numbers are read in the current culture, as IsNumeric checks them
+        ' and Load shows them.
+        m_MainPlugin.ConfigOpts.MAXFIELDVALUELENGTH = CInt(Math.Abs(Double.Parse(txtMaxAttrLength.Text, CurrentCulture)))
+        m_MainPlugin.ConfigOpts.PREVIEWMAXFEATURES = CInt(Math.Abs(Double.Parse(txtMaxPreviewFeatures.Text, CurrentCulture)))
         ' Seconds are converted back to milliseconds, so 2.5 becomes 2500. Math.Abs drops a minus
         ' sign, and CInt rounds halves to even.
-        m_MainPlugin.ConfigOpts.ACTIONTIMEOUT = CInt(1000 * Math.Abs(Double.Parse(txtTimeout.Text, InvariantCulture)))
+        m_MainPlugin.ConfigOpts.ACTIONTIMEOUT = CInt(1000 * Math.Abs(Double.Parse(txtTimeout.Text, CurrentCulture)))
         m_MainPlugin.ConfigOpts.PROXYSERVER = txtProxyServer.Text
         m_MainPlugin.ConfigOpts.PROXYPORT = nudProxyPort.Value
         m_MainPlugin.ConfigOpts.PROXYUSERNAME = txtProxyUsername.Text

@@ -45,6 +45,17 @@ Public Class OnlineDataTests
         Return d
     End Function
 
+    ''' <summary>Runs Action in the culture Name (de-DE: a decimal comma), then restores the thread's own.</summary>
+    Private Shared Sub InCulture(ByVal Name As String, ByVal Action As Action)
+        Dim own As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Name)
+        Try
+            Action()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = own
+        End Try
+    End Sub
+
     Private Shared Function Bitmap(ByVal Folder As String, ByVal Name As String) As String
         Dim f As String = IO.Path.Combine(Folder, Name)
         Using b As New Drawing.Bitmap(2, 2)
@@ -72,7 +83,7 @@ Public Class OnlineDataTests
         Assert.DoesNotContain(plugin.m_StatusBar, host.Status.Panels.Cast(Of StatusBarPanel))
     End Sub
 
-    <Fact> Public Sub SettingsSaveKeepsTheValuesAndRefusesANonNumber()
+    <Fact> Public Sub SettingsSaveKeepsTheValuesAsShownAndRefusesANonNumber()
         Dim plugin As clsODPMWInterface = Nothing
         Dim host As Host.MainForm = HostWithPlugin(plugin)
         Answering(Sub() host.ItemClicked("mnuODPSettings"),
@@ -108,6 +119,17 @@ Public Class OnlineDataTests
         Assert.Equal("Numbers Only, Please!", notice)
         Assert.Equal(300, plugin.ConfigOpts.MAXFIELDVALUELENGTH)
         Assert.Equal(2500, plugin.ConfigOpts.ACTIONTIMEOUT)
+
+        ' With a decimal comma a timeout of 1.5 s is shown as 1,5 and saved as 1.5 s again.
+        plugin.ConfigOpts.ACTIONTIMEOUT = 1500
+        Dim shown As String = Nothing
+        InCulture("de-DE", Sub() Answering(Sub() host.ItemClicked("mnuODPSettings"),
+                                           Sub(f)
+                                               shown = Ctl(f, "txtTimeout").Text
+                                               CType(Ctl(f, "Button1"), Button).PerformClick()
+                                           End Sub))
+        Assert.Equal("1,5", shown)
+        Assert.Equal(1500, plugin.ConfigOpts.ACTIONTIMEOUT)
         host.Close()
     End Sub
 

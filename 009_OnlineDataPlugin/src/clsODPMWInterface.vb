@@ -1379,7 +1379,7 @@ Public Class clsODPMWInterface
 
                         newElement.Attributes.Append(myAttrib)
                         myAttrib = myDoc.CreateAttribute("FeatureSimplificationThreshold")
-                        myAttrib.InnerText = EROSItem.m_Item.FeatureSimplificationThreshold.ToString
+                        myAttrib.InnerText = EROSItem.m_Item.FeatureSimplificationThreshold.ToString(System.Globalization.CultureInfo.InvariantCulture)
                         newElement.Attributes.Append(myAttrib)
                         myAttrib = myDoc.CreateAttribute("MapWindowAbsLayerPosition")
                         myAttrib.InnerText = m_MapWin.Layers.Item(EROSItem.m_Item.mwLayerHandle).GlobalPosition.ToString
@@ -1434,7 +1434,7 @@ Public Class clsODPMWInterface
 
                         newElement.Attributes.Append(myAttrib)
                         myAttrib = myDoc.CreateAttribute("FeatureSimplificationThreshold")
-                        myAttrib.InnerText = LoadedItemInQuestion.FeatureSimplificationThreshold.ToString
+                        myAttrib.InnerText = LoadedItemInQuestion.FeatureSimplificationThreshold.ToString(System.Globalization.CultureInfo.InvariantCulture)
                         newElement.Attributes.Append(myAttrib)
                         myAttrib = myDoc.CreateAttribute("MapWindowAbsLayerPosition")
                         myAttrib.InnerText = m_MapWin.Layers.Item(LoadedItemInQuestion.mwLayerHandle).GlobalPosition.ToString

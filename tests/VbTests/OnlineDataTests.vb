@@ -185,13 +185,13 @@ Public Class OnlineDataTests
         host.Close()
     End Sub
 
-    <Fact> Public Sub ProjectSavedAndLoadedAgainRestoresItsOnlineItems()
+    <Fact> Public Sub ProjectSavedAndLoadedAgainWithADecimalCommaRestoresItsOnlineItems()
         Dim plugin As clsODPMWInterface = Nothing
         Dim host As Host.MainForm = HostWithPlugin(plugin)
         Dim dir As String = TempDir()
         Dim layer As MapWindow.Interfaces.Layer = host.Layers.Add(Bitmap(dir, "rivers.bmp"), "Rivers")
         layer.Visible = False
-        Dim item As New clsLoadedItem With {.FriendlyName = "Rivers", .mwLayerHandle = layer.Handle, .DataLoadOpt = DataLoadOption.OptimalProcessNoAttribs, .LoadedTempFile = layer.FileName}
+        Dim item As New clsLoadedItem With {.FriendlyName = "Rivers", .mwLayerHandle = layer.Handle, .DataLoadOpt = DataLoadOption.OptimalProcessNoAttribs, .LoadedTempFile = layer.FileName, .FeatureSimplificationThreshold = 0.5}
         With item.CatalogItem
             .DataType = OnlineDataType.OGCWFS
             .Name = "rivers" : .Title = "Rivers of the world" : .ResourceLink = "http://wfs.example/ows?"
@@ -201,19 +201,20 @@ Public Class OnlineDataTests
         plugin.AddedItems.Add(item)
         plugin.originalProjection = "+proj=longlat +datum=WGS84"
         Dim file As String = IO.Path.Combine(dir, "p.hostprj")
-        host.SaveProject(file)
+        InCulture("de-DE", Sub() host.SaveProject(file))
         host.Close()
 
         Dim plugin2 As clsODPMWInterface = Nothing
         Dim host2 As Host.MainForm = HostWithPlugin(plugin2)
         Dim notices As New List(Of String)
-        Answering(Sub() host2.OpenProject(file), Dismiss(notices))
+        InCulture("de-DE", Sub() Answering(Sub() host2.OpenProject(file), Dismiss(notices)))
         Assert.Equal({"Online Data Loading"}, notices)
         Assert.Equal("", Ctl(plugin2.form_ErrorLog, "TextBox1").Text)
         Assert.Equal("+proj=longlat +datum=WGS84", plugin2.originalProjection)
         Dim back As clsLoadedItem = Assert.Single(plugin2.AddedItems.Cast(Of clsLoadedItem))
         Assert.Equal("Rivers", back.FriendlyName)
         Assert.Equal(DataLoadOption.OptimalProcessNoAttribs, back.DataLoadOpt)
+        Assert.Equal(0.5, back.FeatureSimplificationThreshold)
         Assert.Equal("Data Layers", back.TargetGroup)
         Assert.Equal(layer.FileName, back.LoadedTempFile)
         Assert.Equal(OnlineDataType.OGCWFS, back.CatalogItem.DataType)

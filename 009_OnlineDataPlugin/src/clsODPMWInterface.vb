@@ -1068,13 +1068,19 @@ Public Class clsODPMWInterface
         ' pattern does not match, the whole request string is left in place.
         Dim QueryLayers As Object = Regex.Replace(getMapRequest, "^.*getmap&layers=([^&]+)&.*$", "$1", RegexOptions.IgnoreCase)
         Dim URI167 As String = getMapRequest.Replace("REQUEST=getmap", "REQUEST=getfeatureinfo") & "&QUERY_LAYERS=" & QueryLayers & "&X=" & x.ToString & "&Y=" & y.ToString
-        Dim ttt As String = Comm.DownloadFileTextNoPrg(URI167)
-        Dim rtnXML As New XmlDocument
-        ' With no resolver, external DTDs and entities in the server reply are not fetched.
-        rtnXML.XmlResolver = Nothing
-        ' The XML declaration is stripped before parsing the reply.
-        rtnXML.LoadXml(Regex.Replace(ttt, "^<\?xml[^>]*\?>", "", RegexOptions.IgnoreCase))
-        Return rtnXML
+        Try
+            Dim ttt As String = Comm.DownloadFileTextNoPrg(URI167)
+            Dim rtnXML As New XmlDocument
+            ' With no resolver, external DTDs and entities in the server reply are not fetched.
+            rtnXML.XmlResolver = Nothing
+            ' The XML declaration is stripped before parsing the reply.
+            rtnXML.LoadXml(Regex.Replace(ttt, "^<\?xml[^>]*\?>", "", RegexOptions.IgnoreCase))
+            Return rtnXML
+        Catch
+            ' A failed request or a reply that is not XML (plain text, an HTML page) gives Nothing,
+            ' which TestGetFeatureInfoWMS turns into its error text.
+            Return Nothing
+        End Try
     End Function
     ''' <summary>
     ''' Drops items whose map layer no longer exists. Lists are walked from the end because items

@@ -41,13 +41,31 @@ Public Class HostMessagesTests
         Assert.Equal(-111.96, CType(shown.GetObject(), MapWinGIS.Image).Extents.xMin, 6)
     End Sub
 
-    <Fact> Public Sub IdentifyOnAWmsLayerOverAParcelShowsItsAttributes()
-        Parcels()
+    <Fact> Public Sub IdentifyOnAWmsLayerShowsTheParcelsAttributesOrAnErrorForAPlainTextReply()
+        Dim item As clsLoadedItem = Parcels()
         Dim x, y As Double
         m_Host.View.ProjToPixel(-111.6, 41.68, x, y)
         Menu("Identify")
         Dim shown As String = PhotoViewerTests.Drive(Sub() PhotoViewerLocationTests.Raise(m_Host.Map, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(x), CInt(y), 0)))
         Assert.StartsWith("Identify: NAME=Orchard|PARCEL_ID=4| ", shown)
+
+        ' A service that answers GetFeatureInfo in plain text, as many do by default.
+        Dim plain As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        plain.Start()
+        Dim answer As New Threading.Thread(Sub()
+                                               Using c As Net.Sockets.TcpClient = plain.AcceptTcpClient(), s As Net.Sockets.NetworkStream = c.GetStream()
+                                                   s.Read(New Byte(8191) {}, 0, 8192)
+                                                   Dim body As String = "NAME = Orchard" & vbCrLf
+                                                   Dim reply() As Byte = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: text/plain" & vbCrLf & "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & body)
+                                                   s.Write(reply, 0, reply.Length)
+                                               End Using
+                                           End Sub) With {.IsBackground = True}
+        answer.Start()
+        item.GetMapRequest = Text.RegularExpressions.Regex.Replace(item.GetMapRequest, "^http://127\.0\.0\.1:\d+/", "http://127.0.0.1:" & CType(plain.LocalEndpoint, Net.IPEndPoint).Port & "/")
+        Menu("Identify")
+        shown = PhotoViewerTests.Drive(Sub() PhotoViewerLocationTests.Raise(m_Host.Map, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(x), CInt(y), 0)))
+        plain.Stop()
+        Assert.StartsWith("Identify: Error Getting Feature Information ", shown)
     End Sub
 
     <Fact> Public Sub PrintAsksTheServiceForAnImageOfThePageAndThePluginAnswersOk()

@@ -54,7 +54,9 @@ Partial Public Class frmErrorLog
         Try
             m_comms.ExecuteUrlTextNoPrg("http://www.errorreports.example/sitetools/AutoReportError.php", strPostData, True)
         Catch ex As Exception
-
+            ' A report that could not be sent is not told as submitted, and the log is kept.
+            MsgBox("The error data could not be sent: " & ex.Message, MsgBoxStyle.Exclamation, "Error Data Not Sent")
+            Exit Sub
         End Try
         MsgBox("Thank you! The data has been submitted.", MsgBoxStyle.Information, "Thank you!")
         TextBox1.Text = ""

@@ -56,6 +56,7 @@ Partial Public Class frmConfigOpts
             rkScalarValue.SetValue(Me.Name & "_w", Me.Size.Width)
             rkScalarValue.SetValue(Me.Name & "_h", Me.Size.Height)
         End If
+        rkScalarValue.Close()
     End Sub
     Private Sub form_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
@@ -67,6 +68,7 @@ Partial Public Class frmConfigOpts
             rkScalarValue.SetValue(Me.Name & "_w", Me.Size.Width)
             rkScalarValue.SetValue(Me.Name & "_h", Me.Size.Height)
         End If
+        rkScalarValue.Close()
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

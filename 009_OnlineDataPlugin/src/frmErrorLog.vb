@@ -102,6 +102,7 @@ Partial Public Class frmErrorLog
             regOADF.SetValue(Me.Name & "_w", Me.Size.Width)
             regOADF.SetValue(Me.Name & "_h", Me.Size.Height)
         End If
+        regOADF.Close()
     End Sub
 
     Private Sub form_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
@@ -112,5 +113,6 @@ Partial Public Class frmErrorLog
             regOADF.SetValue(Me.Name & "_w", Me.Size.Width)
             regOADF.SetValue(Me.Name & "_h", Me.Size.Height)
         End If
+        regOADF.Close()
     End Sub
 End Class

@@ -54,7 +54,9 @@ Partial Public Class frmErrorLog
         Try
             m_comms.ExecuteUrlTextNoPrg("http://www.errorreports.example/sitetools/AutoReportError.php", strPostData, True)
         Catch ex As Exception
-
+            ' A report that could not be sent is not told as submitted, and the log is kept.
+            MsgBox("The error data could not be sent: " & ex.Message, MsgBoxStyle.Exclamation, "Error Data Not Sent")
+            Exit Sub
         End Try
         MsgBox("Thank you! The data has been submitted.", MsgBoxStyle.Information, "Thank you!")
         TextBox1.Text = ""
@@ -100,6 +102,7 @@ Partial Public Class frmErrorLog
             regOADF.SetValue(Me.Name & "_w", Me.Size.Width)
             regOADF.SetValue(Me.Name & "_h", Me.Size.Height)
         End If
+        regOADF.Close()
     End Sub
 
     Private Sub form_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
@@ -110,5 +113,6 @@ Partial Public Class frmErrorLog
             regOADF.SetValue(Me.Name & "_w", Me.Size.Width)
             regOADF.SetValue(Me.Name & "_h", Me.Size.Height)
         End If
+        regOADF.Close()
     End Sub
 End Class

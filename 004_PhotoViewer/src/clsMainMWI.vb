@@ -675,6 +675,12 @@ Public Class clsMainMWI
                         End If
                     Case "SQL"
                         connString = projectConnString
+                        ' The project keeps no password, so a SQL login asks for it again: OK in the
+                        ' SQL Server settings sets mySQLInfo and connString.
+                        If Not mySQLInfo Is Nothing AndAlso Not mySQLInfo.TrustedConn AndAlso mySQLInfo.Password = "" Then
+                            fSQLConfig = New frmConfiguration
+                            fSQLConfig.ShowDialog()
+                        End If
                         If CheckConnection(connString, m_dbType) = False Then
                             Exit Sub
                         End If
@@ -764,6 +770,9 @@ Public Class clsMainMWI
             elemFolder.InnerText = relativeDB
             DBInfoElem.AppendChild(elemFolder)
             elemFolder = pluginData.CreateElement("ConnectionString")
+            ' A SQL login's password is not written in the project (nor below); LoadProjectInfo asks
+            ' for it again.
+            If m_dbType.ToUpper = "SQL" Then relativeConn = Text.RegularExpressions.Regex.Replace(relativeConn, "(password|pwd)=[^;]*", "$1=", Text.RegularExpressions.RegexOptions.IgnoreCase)
             elemFolder.InnerText = relativeConn
             DBInfoElem.AppendChild(elemFolder)
 
@@ -782,7 +791,7 @@ Public Class clsMainMWI
                 elemFolder.InnerText = mySQLInfo.UserID
                 SQLnode.AppendChild(elemFolder)
                 elemFolder = pluginData.CreateElement("Password")
-                elemFolder.InnerText = mySQLInfo.Password
+                elemFolder.InnerText = ""
                 SQLnode.AppendChild(elemFolder)
                 elemFolder = pluginData.CreateElement("SQLDatabase")
                 elemFolder.InnerText = mySQLInfo.database

@@ -91,7 +91,8 @@ Module globalFunctions
         ' explicit address and port, then the same string with port 22.
         myconn = New OleDbConnection(connstring)
         InitialConnString = connstring
-        InitialtSQL = mySQLInfo
+        ' A copy: SQLInfo is a class, and the attempts below change the fields of mySQLInfo itself.
+        If Not mySQLInfo Is Nothing Then InitialtSQL = New SQLInfo With {.Address = mySQLInfo.Address, .UserID = mySQLInfo.UserID, .Password = mySQLInfo.Password, .TrustedConn = mySQLInfo.TrustedConn, .database = mySQLInfo.database}
         Try
             myconn.Open()
         Catch exInfo As Exception
@@ -124,7 +125,7 @@ Module globalFunctions
                 myconn = Nothing
 
                 'convert database to use port 22
-                connstring = Replace(connstring.ToLower, "127.0.0.1,1433", "127.0.0.1,22")
+                connstring = Replace(connstring, "127.0.0.1,1433", "127.0.0.1,22")
                 mySQLInfo.Address = "127.0.0.1,22"
                 myconn = New OleDbConnection(connstring)
                 Try
@@ -136,8 +137,8 @@ Module globalFunctions
                     "Attempted To Fix Connection String, Error = " & ex1.Message & vbCr & vbCr & _
                     "Attempted To Fix Connection String Again, Error = " & ex2.Message & vbCr & vbCr & _
                     "Please verify that your database exists and is accessible")
-                    ' After all three attempts fail, the caller's connstring is put back
-                    ' unchanged.
+                    ' After all three attempts fail, the caller's connstring and the settings
+                    ' are put back unchanged.
                     connstring = InitialConnString
                     mySQLInfo = InitialtSQL
                     Return False
@@ -176,12 +177,13 @@ Module globalFunctions
             Else
                 TmpArray = Split(ConnString, ";")
                 For i = 0 To UBound(TmpArray)
-                    If InStr(TmpArray(i), "SERVER") <> 0 And InStr(TmpArray(i), "Data Source") <> 0 Then
+                    If InStr(TmpArray(i), "Provider=SQLOLEDB") <> 0 Then ConnValid = True
+                    If InStr(TmpArray(i), "SERVER") <> 0 Or InStr(TmpArray(i), "Data Source") <> 0 Then
                         ServAvail = True
                         TmpArray2 = Split(TmpArray(i), "=")
                         ReturnVal.Address = TmpArray2(1)
                     End If
-                    If InStr(TmpArray(i), "Trusted_Connection=") <> 0 And InStr(TmpArray(i), "Integrated Security") <> 0 Then
+                    If InStr(TmpArray(i), "Trusted_Connection=") <> 0 Or InStr(TmpArray(i), "Integrated Security") <> 0 Then
                         TrustAvail = True
                         TmpArray2 = Split(TmpArray(i), "=")
                         If TmpArray2(1) = "Yes" Then
@@ -190,15 +192,21 @@ Module globalFunctions
                             ReturnVal.TrustedConn = False
                         End If
                     End If
+                    If InStr(TmpArray(i), "Database=") <> 0 Then
+                        DBAvail = True
+                        TmpArray2 = Split(TmpArray(i), "=")
+                        ReturnVal.database = TmpArray2(1)
+                    End If
                     If (InStr(TmpArray(i), "uid")) Then
                         ServAvail = True
                         TmpArray2 = Split(TmpArray(i), "=")
-                        ReturnVal.Address = TmpArray2(1)
+                        ReturnVal.UserID = TmpArray2(1)
                     End If
-                    If InStr(TmpArray(i), "pwd") Then
+                    ' TestWin98Compatibility writes "pwd=", BuildSQLConnString "password=".
+                    If InStr(TmpArray(i), "pwd") Or InStr(TmpArray(i), "password") Then
                         ServAvail = True
                         TmpArray2 = Split(TmpArray(i), "=")
-                        ReturnVal.Address = TmpArray2(1)
+                        ReturnVal.Password = TmpArray2(1)
                     End If
                 Next
                 If (ServAvail = False) Or (TrustAvail = False) Or (ConnValid = False) Or (DBAvail = False) Then ReturnVal = Nothing

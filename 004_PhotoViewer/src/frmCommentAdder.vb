@@ -20,6 +20,8 @@ Public Class frmCommentAdder
                                 " where Location_ID = " & locID & " order by Photo_ID asc"
                 PhotoList = globalFunctions.OpenTable("photoList", globalVariables.dbQuery, globalVariables.connString)
             ElseIf VB.LCase(globalVariables.viewComment) = "photo" Then
+                ' The photo listed here, the viewer's choice, is the one the comment is written to.
+                selectedPicID = picID
                 globalVariables.dbQuery = "select Location_ID, Photo_Description from Photos" & _
                                 " where Location_ID = " & locID & " and Photo_ID = " & picID
                 PhotoList = globalFunctions.OpenTable("photoList", globalVariables.dbQuery, globalVariables.connString)
@@ -218,8 +220,8 @@ Public Class frmCommentAdder
                 'Get the photo ID from the selected photo
                 picID = PhotoList.Rows(cboxPhotoName.SelectedIndex).Item("Photo_ID")
             ElseIf VB.LCase(globalVariables.viewComment) = "photo" Then
-                'Get the photo ID from the comment viewer
-                picID = globalVariables.fCommentViewer.pictureID
+                'Get the photo ID of the photo PreLoad listed
+                picID = selectedPicID
             End If
             ' Kept so the Closed handler refreshes the comment list for the photo that was written
             ' to.

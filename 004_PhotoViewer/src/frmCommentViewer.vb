@@ -27,7 +27,8 @@ Public Class frmCommentViewer
             ' The combo index only picks an entry in Locations. Comments are matched on that
             ' entry's stored locationID.
             locID = tempLoc.locationID
-            ' Kept for lvComments_Click, which in photo mode has no photo column to read.
+            ' Kept for lvComments_Click, which in photo mode has no photo column to read;
+            ' UpdateLVComments sets it to the photo it lists.
             pictureID = photoID
 
             ' Clear drops the columns as well as the items, so the header is rebuilt below on
@@ -218,8 +219,8 @@ Public Class frmCommentViewer
             tempLoc = fPhotoViewer.Locations(locID)
             locID = tempLoc.locationID
 
-            ' The adder receives the stored location ID and the chosen photo's Photo_ID, as used
-            ' at load.
+            ' The adder receives the stored location ID and the Photo_ID of the photo chosen in
+            ' the viewer now.
             fCommentAdder.PreLoad(locID, fPhotoViewer.SelectedPhotoID())
         Catch ex As Exception
             MsgBox("Error in cbtnComAdd_Click()" & Chr(13) _
@@ -286,6 +287,8 @@ Public Class frmCommentViewer
                 lvComments_Click(sender, New System.EventArgs)
             ElseIf LCase(viewComment) = "photo" Then
                 dbQuery = "select * from Comments where Location_ID = " & locationID & " and Photo_ID = " & selectedPicID & " order by Location_ID, Photo_ID, Comment_ID asc"
+                ' The list now holds this photo's comments, which lvComments_Click matches on pictureID.
+                pictureID = selectedPicID
                 If CDTOpen = False Then
                     ComDT = New DataTable
                     CDTOpen = True

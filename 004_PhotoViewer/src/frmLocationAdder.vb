@@ -314,8 +314,12 @@ Public Class frmLocationAdder
                 dbQuery = "select distinct Location_ID from Photos order by Location_ID"
                 LocDT = OpenTable("locDT", dbQuery, connString)
                 ' The IDs are sorted ascending, so the last row holds the highest ID and the new
-                ' location gets one more; with IDs 1, 2 and 7 it gets 8.
-                locID = LocDT.Rows(LocDT.Rows.Count - 1).Item("Location_ID") + 1
+                ' location gets one more; with IDs 1, 2 and 7 it gets 8, and with no rows 1.
+                If LocDT.Rows.Count > 0 Then
+                    locID = LocDT.Rows(LocDT.Rows.Count - 1).Item("Location_ID") + 1
+                Else
+                    locID = 1
+                End If
                 LocationID = locID
                 LocDT.Clear()
             Else
@@ -389,7 +393,8 @@ Public Class frmLocationAdder
             shpLayer = Nothing
             shpPoint = Nothing
             photoFName = Path.GetFileNameWithoutExtension(sfName)
-            bmpFName = Dir(imageLocation & "\" & photoFName & ".*")
+            shpFileDirName = Path.GetDirectoryName(sfName)
+            bmpFName = Dir(Path.Combine(shpFileDirName, photoFName & ".*"))
             ' Dir with a pattern returns the first match, Dir() with no argument returns the next,
             ' and "" ends the loop.
             Do Until bmpFName = ""
@@ -397,9 +402,9 @@ Public Class frmLocationAdder
                     ' .sbn and .sbx are the shapefile's spatial index files, which no longer match
                     ' after a shape is added.
                     Case ".sbx"
-                        Kill(shpFileDirName & "\" & bmpFName)
+                        Kill(Path.Combine(shpFileDirName, bmpFName))
                     Case ".sbn"
-                        Kill(shpFileDirName & "\" & bmpFName)
+                        Kill(Path.Combine(shpFileDirName, bmpFName))
                 End Select
                 bmpFName = Dir()
             Loop
@@ -441,7 +446,7 @@ Public Class frmLocationAdder
             ' Mono's Close validates every box, and the name now stands in the shapefile.
             tboxLocDescription.CausesValidation = False
             Me.Close()
-        Catch ex As System.ExecutionEngineException
+        Catch ex As Exception
             addingLoc = False
             If Not retVal Then
                 MsgBox(shpFile.ErrorMsg(shpFile.LastErrorCode))

@@ -299,9 +299,10 @@ Public Class frmViewer2
             MsgBox("Error in frmViewer2_Load()" & Chr(13) & "Message = " & ex.Message, MsgBoxStyle.Exclamation, "Photo Viewer:frmViewer2")
         End Try
 ' Reached after normal completion, after every GoTo and after the Catch, so the cursor is always
-' restored.
+' restored and the user's own changes report their errors again.
 FinalizeInit:
         Me.Cursor = Cursors.Default
+        Me.loading = False
     End Sub
 
     Private Sub frmViewer2_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
@@ -342,8 +343,9 @@ FinalizeInit:
     Private Sub frmViewer2_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         'When the size of the viewer is changed, don't distort the image
         Try
-            ' The Count guard skips redrawing before any photos are loaded.
-            If V2Photos.Count > 0 Then
+            ' The guard skips redrawing before any photos are loaded, and while none is viewed
+            ' (numPhotoView -1, the shape's photo not found).
+            If V2Photos.Count > 0 And numPhotoView > 0 Then
                 ' numPhotoView is 1-based, so the list index is one less.
                 Dim fname As String = V2Photos(numPhotoView - 1).photoFName
                 UpdatePicture(fname)
@@ -627,7 +629,7 @@ FinalizeInit:
     ''' </summary>
     Private Sub ckboxChangePhotoView_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ckboxChangePhotoView.CheckedChanged
         Try
-            If V2Photos.Count > 0 Then
+            If V2Photos.Count > 0 And numPhotoView > 0 Then
                 Dim fname As String = V2Photos(numPhotoView - 1).photoFName
                 UpdatePicture(fname)
             End If

@@ -46,7 +46,8 @@ Public Class frmDBConnection
             m_LegendIcon = New System.Drawing.Icon(Me.GetType(), "camera.ico")
 
             If m_dbType <> "" Then
-                cboxDBType.SelectedText = m_dbType
+                ' Selecting the item raises SelectedIndexChanged, which restores the type's mode.
+                cboxDBType.SelectedItem = m_dbType
             Else
                 ' Index 0 is "Access" in the designer item list. Selecting it raises
                 ' SelectedIndexChanged, which sets m_dbType.
@@ -120,8 +121,9 @@ Public Class frmDBConnection
                 'Set the shapefile layer handle, if a new shapefile name was entered
                 If shapeLH = -1 Then
                     For i = 0 To m_MapWin.Layers.NumLayers - 1
-                        If m_MapWin.Layers(i).FileName = tboxShapefilePath.Text Then
-                            shapeLH = m_MapWin.Layers(i).Handle
+                        ' Layers takes a handle; GetHandle gives the one at position i.
+                        If m_MapWin.Layers(m_MapWin.Layers.GetHandle(i)).FileName = tboxShapefilePath.Text Then
+                            shapeLH = m_MapWin.Layers.GetHandle(i)
                             ' Setting i past the upper bound ends the For loop at the first layer
                             ' whose FileName matches. If nothing matches, shapeLH stays -1.
                             i = m_MapWin.Layers.NumLayers

@@ -194,4 +194,90 @@ Public Class PhotoViewerLocationTests
         host.Close()
         Assert.Equal("PhotoViewer: That location already exists in this Shapefile OK;", messages)
     End Sub
+
+    ''' <summary>Photo comments of the Old Mill's first photo; then its photo 3 is chosen in the viewer
+    ''' and a comment added: it is stored for photo 3, which the adder shows, and the list shows its text.</summary>
+    <Fact> Public Sub PhotoCommentAfterChoosingAnotherPhoto()
+        Dim dir As String = PhotoViewerTests.NewFolder()
+        Dim db As String = PhotoViewerTests.NewAccessDb(dir, Sql)
+        Dim host As Host.MainForm = PhotoViewerTests.NewHost()
+        Assert.Equal("", PhotoViewerTests.Drive(
+            Sub()
+                host.ItemClicked("PhotoViewer")
+                Dim v As frmPhotoViewer = globalVariables.fPhotoViewer
+                v.cbtnPhotoComments.PerformClick()
+                Dim cv As frmCommentViewer = globalVariables.fCommentViewer
+                v.cboxPhotos.SelectedIndex = 1
+                cv.cbtnComAdd.PerformClick()
+                Dim ca As frmCommentAdder = globalVariables.fCommentAdder
+                Assert.Equal("Wheel pit", ca.cboxPhotoName.Text)
+                ca.tboxAuthor.Text = "H. Ford"
+                ca.tboxComment.Text = "Pit is flooded"
+                ca.ValidateChildren()
+                ca.cbtnAddComment.PerformClick()
+                Assert.Equal("1/Pit is flooded", String.Join("|", cv.lvComments.Items.Cast(Of ListViewItem).Select(Function(i) i.Text)) & "/" & cv.tboxComment.Text)
+                Assert.Equal("3|1|H. Ford", Rows("select Photo_ID, Comment_ID, Author from Comments where Location_ID = 1"))
+                cv.Close()
+            End Sub, Setup(dir, Sub(f) PhotoViewerTests.SelectAccess(f, db))))
+        host.Close()
+    End Sub
+
+    ''' <summary>Types a new location's name and coordinates into the adder and clicks Add.</summary>
+    Private Shared Sub AddTypedLocation(ByVal a As frmLocationAdder, ByVal Name As String)
+        a.tboxLocDescription.Text = Name
+        Raise(a.tboxLocDescription, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
+        a.tboxXCoordinate.Text = "150"
+        Raise(a.tboxXCoordinate, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
+        a.tboxYCoordinate.Text = "250"
+        Raise(a.tboxYCoordinate, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
+        a.ActiveControl = a.cbtnAddLocation
+        a.cbtnAddLocation.PerformClick()
+    End Sub
+
+    ''' <summary>The first location of an empty shapefile and Photos table gets Location_ID 1, and the
+    ''' shapefile's spatial index files, stale now, are deleted.</summary>
+    <Fact> Public Sub FirstLocationOfAnEmptyDatabase()
+        Dim dir As String = PhotoViewerTests.NewFolder()
+        Dim db As String = PhotoViewerTests.NewAccessDb(dir, Sql & "DELETE FROM Photos;")
+        Dim sample As New MapWinGIS.Shapefile, empty As New MapWinGIS.Shapefile
+        sample.Open(IO.Path.Combine(dir, "locations.shp"))
+        empty.CreateNew(IO.Path.Combine(dir, "locations.shp"), MapWinGIS.ShpfileType.SHP_POINT)
+        For i As Integer = 0 To sample.NumFields - 1
+            empty.EditInsertField(sample.Field(i), i)
+        Next
+        empty.StopEditingShapes()
+        IO.File.WriteAllText(IO.Path.Combine(dir, "locations.sbn"), "")
+        IO.File.WriteAllText(IO.Path.Combine(dir, "locations.sbx"), "")
+        Dim host As Host.MainForm = PhotoViewerTests.NewHost()
+        Assert.Equal("", PhotoViewerTests.Drive(
+            Sub()
+                host.ItemClicked("PhotoViewer")
+                Dim v As frmPhotoViewer = globalVariables.fPhotoViewer
+                Assert.Equal("0", v.lblNumLocations.Text)
+                v.cbtnAddLoc.PerformClick()
+                AddTypedLocation(globalVariables.fLocationAdder, "Ferry Landing")
+                Assert.Equal("1|1|New 1", Rows("select Location_ID, Photo_ID, Photo_Description from Photos"))
+                Assert.Equal("Ferry Landing", v.cboxLocations.Text)
+                Assert.Empty(IO.Directory.GetFiles(dir, "locations.sb?"))
+            End Sub, Setup(dir, Sub(f) PhotoViewerTests.SelectAccess(f, db)), AddPhotos(dir)))
+        host.Close()
+    End Sub
+
+    ''' <summary>When the database is gone while a location is added, the error is shown and map
+    ''' clicks no longer add a location.</summary>
+    <Fact> Public Sub AddingALocationWithoutTheDatabase()
+        Dim dir As String = PhotoViewerTests.NewFolder()
+        Dim db As String = PhotoViewerTests.NewAccessDb(dir, Sql)
+        Dim host As Host.MainForm = PhotoViewerTests.NewHost()
+        Dim messages As String = PhotoViewerTests.Drive(
+            Sub()
+                host.ItemClicked("PhotoViewer")
+                globalVariables.fPhotoViewer.cbtnAddLoc.PerformClick()
+                IO.File.Delete(db)
+                AddTypedLocation(globalVariables.fLocationAdder, "Ferry Landing")
+                Assert.False(globalVariables.addingLoc)
+            End Sub, Setup(dir, Sub(f) PhotoViewerTests.SelectAccess(f, db)))
+        host.Close()
+        Assert.Contains("Error in cbtnAddLocation_Click()", messages)
+    End Sub
 End Class

@@ -143,6 +143,9 @@ Public Class PhotoViewerTests
         Dim config As New Xml.XmlDocument()
         config.Load(IO.Path.ChangeExtension(project, ".MWPlugin.config"))
         Assert.Equal(1, config.SelectNodes("//PhotoViewer").Count)
+        ' A SQL login's password stays out of the file: opening the project asked for it again.
+        Assert.Equal("", config.SelectSingleNode("//PhotoViewer").SelectSingleNode("PVDatabaseInfo/SQLInfo/Password")?.InnerText & "")
+        Assert.DoesNotContain("password=gis", config.SelectSingleNode("//ConnectionString").InnerText)
         again.Close()
     End Sub
 
@@ -231,5 +234,96 @@ Public Class PhotoViewerTests
 
     <Fact> Public Sub SqlServerDatabaseSetupViewerAndProject()
         WithMariaDb(Schema, Sub(name) RunJobs(NewFolder(), AddressOf SelectMariaDb, ConfigureMariaDb(name)))
+    End Sub
+
+    ''' <summary>A project's SQL Server connection string without its settings gives its address,
+    ''' database, login and password.</summary>
+    <Fact> Public Sub SqlServerSettingsFromAConnectionString()
+        Dim info As SQLInfo = globalFunctions.GetSQLFromConnString("Provider=SQLOLEDB;SERVER=(local);Database=photos;Trusted_Connection=No;uid=gis;password=Gis2;Connect Timeout=15")
+        Assert.Equal("(local)|photos|False|gis|Gis2", String.Join("|", info.Address, info.database, info.TrustedConn, info.UserID, info.Password))
+    End Sub
+
+    ''' <summary>After a failed connection test the SQL Server settings show what the user typed.</summary>
+    <Fact> Public Sub FailedSqlServerTestKeepsTheSettings()
+        Dim shown As String = ""
+        Dim configs As Integer = 0
+        Dim host As Host.MainForm = NewHost()
+        Dim messages As String = Drive(Sub() host.ItemClicked("PhotoViewer"),
+            Handle("frmDBConnection", Sub(f)
+                                          Dim d As frmDBConnection = CType(f, frmDBConnection)
+                                          SelectMariaDb(d)
+                                          d.btnTestConnection.PerformClick()
+                                          d.btnDBSelect.PerformClick()
+                                          d.btnCancel.PerformClick()
+                                      End Sub),
+            Handle("frmConfiguration", Sub(f)
+                                           Dim c As frmConfiguration = CType(f, frmConfiguration)
+                                           configs += 1
+                                           If configs = 1 Then
+                                               c.tboxAddress.Text = "localhost"
+                                               c.tboxDatabase.Text = "photos"
+                                               c.ckboxTrusted.Checked = False
+                                               c.tboxUserID.Text = "gis"
+                                               c.tboxPassword.Text = "wrong"
+                                               c.btnOK.PerformClick()
+                                           Else
+                                               shown = String.Join("|", c.tboxAddress.Text, c.tboxUserID.Text, c.tboxPassword.Text)
+                                               c.Close()
+                                           End If
+                                       End Sub))
+        host.Close()
+        Assert.Contains("Error Connecting To Database", messages)
+        Assert.Equal("localhost|gis|wrong", shown)
+    End Sub
+
+    ''' <summary>The setup opened again after SQL Server was chosen (and cancelled) shows SQL Server;
+    ''' a shapefile path typed while the map's layer handles differ from their positions is taken.</summary>
+    <Fact> Public Sub SetupAgainAfterSqlAndARemovedLayer()
+        Dim dir As String = NewFolder()
+        Dim db As String = NewAccessDb(dir, Schema)
+        Dim host As Host.MainForm = NewHost()
+        host.Layers.Add(IO.Path.Combine(dir, "locations.shp"))
+        host.Layers.Add(IO.Path.Combine(dir, "photos.shp"))
+        host.Layers.Remove(host.Layers.GetHandle(0))
+        Dim setups As Integer = 0
+        Dim again As String = ""
+        Assert.Equal("", Drive(Sub()
+                                   host.ItemClicked("PhotoViewer")
+                                   host.ItemClicked("PhotoViewer")
+                                   Assert.Equal("1/2|1/1|Riffle|Gravel bed", Shown(globalVariables.fViewer2))
+                               End Sub,
+            Handle("frmDBConnection", Sub(f)
+                                          Dim d As frmDBConnection = CType(f, frmDBConnection)
+                                          setups += 1
+                                          If setups = 1 Then
+                                              d.cboxDBType.SelectedItem = "SQL"
+                                              d.btnCancel.PerformClick()
+                                          Else
+                                              again = d.cboxDBType.Text & "|" & d.tboxDBName.ReadOnly
+                                              FillSetup(d, dir, Sub(x) SelectAccess(x, db))
+                                          End If
+                                      End Sub)))
+        host.Close()
+        Assert.Equal("SQL|True", again)
+    End Sub
+
+    ''' <summary>A selected point whose photo the database lacks shows its error; resizing or
+    ''' changing the view then shows no error box, and a segment without units, chosen by the user,
+    ''' reports itself.</summary>
+    <Fact> Public Sub PointWhosePhotoTheDatabaseLacks()
+        Dim dir As String = NewFolder()
+        Dim db As String = NewAccessDb(dir, Schema & "UPDATE Photos SET Photo_ID = 4 WHERE Photo_ID = 3;")
+        Dim host As Host.MainForm = NewHost()
+        Assert.Equal("", Drive(Sub()
+                                   host.ItemClicked("PhotoViewer")
+                                   host.SelectShapes(host.Layers.GetHandle(0), {2})
+                                   Dim v As frmViewer2 = globalVariables.fViewer2
+                                   Assert.StartsWith("ERROR: The Photo in the shapefile", v.tboxDescAtt.Text)
+                                   v.Width += 40
+                                   v.ckboxChangePhotoView.Checked = Not v.ckboxChangePhotoView.Checked
+                                   v.cboxSegments.SelectedIndex = 1
+                                   Assert.StartsWith("ERROR: There were no Units", v.tboxDescAtt.Text)
+                               End Sub, Handle("frmDBConnection", Sub(f) FillSetup(CType(f, frmDBConnection), dir, Sub(d) SelectAccess(d, db)))))
+        host.Close()
     End Sub
 End Class

@@ -95,7 +95,7 @@ Public Module XMLfunctions
     ''' <remarks></remarks>
     Public Function timeZ(aTime As DateTime) As String
         ' A DateTime whose Kind is Unspecified is treated as local time before the conversion.
-        timeZ = aTime.ToUniversalTime.ToString("yyyy-MM-ddTHH:mm:ss.fff") 'sec is 2-digit with leading 0
+        timeZ = aTime.ToUniversalTime.ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture) 'sec is 2-digit with leading 0
         'remove milliseconds if zero
         If timeZ.EndsWith(".000") Then
             ' The text before ".fff" is 19 characters long, so "...T08:05:03.000" becomes

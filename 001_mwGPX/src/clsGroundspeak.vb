@@ -58,8 +58,8 @@ Public Class clsGroundspeakCache
         Return "<groundspeak:cache id =" & Chr(34) & id & Chr(34) & " archived = " & Chr(34) & archived & Chr(34) & _
             ">" & vbLf & "<name>" & name & "</name>" & vbLf & "<placed_by>" & placed_by & "</placed_by>" & _
             vbLf & "<owner>" & owner & "</owner>" & vbLf & "<type>" & cachetype & "</type>" & vbLf & _
-            "<container>" & container & "</container>" & vbLf & "<difficulty>" & difficulty & "</difficulty>" & _
-            vbLf & "<terrain>" & terrain & "</terrain>" & vbLf & "<short_description>" & short_description & "</short_description>" & _
+            "<container>" & container & "</container>" & vbLf & "<difficulty>" & difficulty.ToString(Globalization.CultureInfo.InvariantCulture) & "</difficulty>" & _
+            vbLf & "<terrain>" & terrain.ToString(Globalization.CultureInfo.InvariantCulture) & "</terrain>" & vbLf & "<short_description>" & short_description & "</short_description>" & _
             vbLf & "<long_description>" & long_description & "</long_description>" & vbLf & "<encoded_hints>" & _
             encoded_hints & "</encoded_hints>" & vbLf & "<logs>" & String.Join("", logs) & "</logs>" & _
             vbLf & "<travelbugs>" & travelbugs & "</travelbugs>" & vbLf & "</groundspeak:cache>" & vbLf

@@ -11,6 +11,17 @@ Public Class MwGpxTests
         Return lDoc.DocumentElement
     End Function
 
+    ''' <summary>Runs aAction with the thread's culture set to aName, as on a machine of that culture.</summary>
+    Private Shared Sub InCulture(ByVal aName As String, ByVal aAction As Action)
+        Dim lCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(aName)
+        Try
+            aAction()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = lCulture
+        End Try
+    End Sub
+
     <Fact> Public Sub TrackSegmentRoundTrips()
         Dim lIn As XmlElement = Parse("<trkseg><extensions><speed>3.5</speed></extensions>" &
             "<link href=""http://example.org/a""><text>A</text><type>text/html</type></link>" &
@@ -35,14 +46,15 @@ Public Class MwGpxTests
     <Fact> Public Sub GeocacheWithLogsRoundTrips()
         Dim lIn As XmlElement = Parse("<wpt lat=""1.5"" lon=""2"" " & GS & "><name>GC1</name>" &
             "<groundspeak:cache id=""12"" archived=""True""><groundspeak:name>Tower</groundspeak:name>" &
-            "<groundspeak:type>Traditional Cache</groundspeak:type><groundspeak:difficulty>1.5</groundspeak:difficulty>" &
+            "<groundspeak:type>Traditional Cache</groundspeak:type><groundspeak:difficulty>1.5</groundspeak:difficulty><groundspeak:terrain>2.5</groundspeak:terrain>" &
             "<groundspeak:logs><groundspeak:log id=""1""><groundspeak:date>2011-05-01</groundspeak:date>" &
             "<groundspeak:type>Found it</groundspeak:type><groundspeak:finder id=""88"">Bob</groundspeak:finder>" &
             "<groundspeak:text>Nice</groundspeak:text></groundspeak:log>" &
             "<groundspeak:log id=""2""><groundspeak:finder id=""89"">Cy</groundspeak:finder>" &
             "<groundspeak:text>Gone</groundspeak:text></groundspeak:log></groundspeak:logs></groundspeak:cache></wpt>")
         Dim lBuilder As New StringBuilder("<gpx " & GS & ">")
-        Call New clsGPXwaypoint(lIn).AppendTo(lBuilder)
+        ' Written where the culture has a decimal comma, read back as the parser reads it.
+        InCulture("de-DE", Sub() Call New clsGPXwaypoint(lIn).AppendTo(lBuilder))
         Dim lBack As New clsGPXwaypoint(Parse(lBuilder.Append("</gpx>").ToString())("wpt"))
         Assert.Equal("GC1", lBack.name)
         Assert.Equal(1.5, lBack.lat)
@@ -52,6 +64,7 @@ Public Class MwGpxTests
         Assert.Equal("Tower", lCache.name)
         Assert.Equal("Traditional Cache", lCache.cachetype)
         Assert.Equal(1.5F, lCache.difficulty)
+        Assert.Equal(2.5F, lCache.terrain)
         Assert.Equal(2, lCache.logs.Count)
         Assert.Equal("1", lCache.logs(0).logid)
         Assert.Equal("2011-05-01", lCache.logs(0).logdate)
@@ -74,5 +87,7 @@ Public Class MwGpxTests
     <Fact> Public Sub TimeZDropsZeroMilliseconds()
         Assert.Equal("2011-05-02T08:00:10.250Z", XMLfunctions.timeZ(New DateTime(2011, 5, 2, 8, 0, 10, 250, DateTimeKind.Utc)))
         Assert.Equal("2011-05-02T08:00:10Z", XMLfunctions.timeZ(New DateTime(2011, 5, 2, 8, 0, 10, DateTimeKind.Utc)))
+        ' A culture whose time separator is a dot still writes the GPX form.
+        InCulture("fi-FI", Sub() Assert.Equal("2011-05-02T08:00:10.250Z", XMLfunctions.timeZ(New DateTime(2011, 5, 2, 8, 0, 10, 250, DateTimeKind.Utc))))
     End Sub
 End Class

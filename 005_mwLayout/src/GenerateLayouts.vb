@@ -68,8 +68,9 @@ Partial Public Class GenerateLayouts
             Dim preview As MapWinGIS.Extents = _polygonShapefile.Shape(i).Extents
 
             ' The same map and text elements of the loaded template are changed in place for each
-            ' shape. After the loop, the layout on screen shows the last shape.
-            TryCast(cmbMapElement.SelectedItem, LayoutMapMW4).Envelope = New MapWindow.Geometries.Envelope(preview.xMin, preview.xMax, preview.yMin, preview.yMax)
+            ' shape. After the loop, the layout on screen shows the last shape. A template with no map
+            ' element has no envelope to set.
+            If cmbMapElement.SelectedItem IsNot Nothing Then TryCast(cmbMapElement.SelectedItem, LayoutMapMW4).Envelope = New MapWindow.Geometries.Envelope(preview.xMin, preview.xMax, preview.yMin, preview.yMax)
 
             'update atribute of the layout text element, if it has been selected
             If ckbModifyText.Checked AndAlso cmbAttributeField.SelectedItem IsNot Nothing AndAlso cmbTextElement.SelectedItem IsNot Nothing Then
@@ -115,7 +116,7 @@ Partial Public Class GenerateLayouts
         'change map extents
         Dim preview As MapWinGIS.Extents = _polygonShapefile.Shape(Convert.ToInt32(upDownFeature.Value)).Extents
 
-        TryCast(cmbMapElement.SelectedItem, LayoutMapMW4).Envelope = New MapWindow.Geometries.Envelope(preview.xMin, preview.xMax, preview.yMin, preview.yMax)
+        If cmbMapElement.SelectedItem IsNot Nothing Then TryCast(cmbMapElement.SelectedItem, LayoutMapMW4).Envelope = New MapWindow.Geometries.Envelope(preview.xMin, preview.xMax, preview.yMin, preview.yMax)
 
         'update atribute of the layout text element, if it has been selected
         If ckbModifyText.Checked AndAlso cmbAttributeField.SelectedItem IsNot Nothing AndAlso cmbTextElement.SelectedItem IsNot Nothing Then
@@ -201,11 +202,13 @@ Partial Public Class GenerateLayouts
             ' shapefile, path and field list are kept.
             If Not tmpShapefile.ShapefileType.ToString.ToLower.Contains("polygon") Then
                 MessageBox.Show("Invalid shapefile. Shapefile must be of type polygon")
+                tmpShapefile.Close()
                 Exit Sub
             End If
             txtBoxShapefile.Text = openfiledlg.FileName
             ' This is assigned only after the type check, so _polygonShapefile only ever holds a
-            ' polygon shapefile.
+            ' polygon shapefile. The one it replaces is closed first.
+            If _polygonShapefile IsNot Nothing Then _polygonShapefile.Close()
             _polygonShapefile = tmpShapefile
             ' The field list is rebuilt for the new shapefile, and the first field is preselected
             ' so a selection exists once the checkbox is ticked.

@@ -71,6 +71,29 @@ Public Class MwLayoutTests
         IO.Directory.Delete(outDir, True)
     End Sub
 
+    <Fact> Public Sub ATemplateWithoutAMapStillPreviewsAndGeneratesItsText()
+        Dim host As New Host.MainForm()
+        Dim f As Form = OpenGenerator(host)
+        Dim outDir As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(outDir)
+        Dim template As String = IO.Path.Combine(outDir, "nomap.mwl")
+        IO.File.WriteAllText(template, "<Layout><Text Name=""Title"" X=""75"" Y=""50"" Width=""677"" Height=""60"" Text=""District"" /></Layout>")
+        Ctl(f, "txtBoxOutputFolder").Text = outDir
+        ChooseFile(f, "btnTemplateFile", template)
+        ChooseFile(f, "btnShapefile", "districts.shp")
+        Ctl(f, "ckbModifyText").Checked = True
+        Ctl(f, "cmbAttributeField").SelectedItem = "NAME"
+        Ctl(f, "upDownFeature").Value = 1
+        Ctl(f, "btnPreview").PerformClick()
+        Assert.Equal("East", CType(Ctl(f, "cmbTextElement").SelectedItem, LayoutText).Text)
+        Ctl(f, "btnGenerate").PerformClick()
+        For i As Integer = 0 To 2
+            Assert.Equal(Names(i), CStr(XDocument.Load(IO.Path.Combine(outDir, "nomap" & i & ".mwl")).Root.Element("Text").Attribute("Text")))
+        Next
+        host.Close()
+        IO.Directory.Delete(outDir, True)
+    End Sub
+
     <Fact> Public Sub PreviewSetsTheChosenShapesEnvelopeAndTextWithoutAnOutputFolder()
         Dim host As New Host.MainForm()
         Dim f As Form = OpenGenerator(host)

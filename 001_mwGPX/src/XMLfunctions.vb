@@ -120,8 +120,8 @@ Public Module XMLfunctions
                 ' gets written, and a value of only spaces gives an empty string.
                 lStr = lStr.Trim
                 If lStr.Length > 0 Then
-                    'allow element values anything, even < or >
-                    Return "<" & aTag & ">" & aValue & "</" & aTag & ">" & vbLf
+                    'allow element values anything: < > & and quotes are written as entities
+                    Return "<" & aTag & ">" & Security.SecurityElement.Escape(CStr(aValue)) & "</" & aTag & ">" & vbLf
                 End If
             End If
         End If

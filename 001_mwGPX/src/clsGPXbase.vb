@@ -40,7 +40,7 @@ Public Class clsGPXbase
         Get
             Dim lBuilder As New StringBuilder()
             For Each lLink As clsGPXlink In pLinks
-                lBuilder.Append("<link href=" & Chr(34) & lLink.href & Chr(34) & ">" & vbLf)
+                lBuilder.Append("<link href=" & Chr(34) & Security.SecurityElement.Escape(lLink.href) & Chr(34) & ">" & vbLf)
                 lBuilder.Append(XMLfragment("text", lLink.text))
                 lBuilder.Append(XMLfragment("type", lLink.type))
                 lBuilder.Append("</link>" & vbLf)

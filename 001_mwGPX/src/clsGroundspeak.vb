@@ -55,14 +55,14 @@ Public Class clsGroundspeakCache
     ''' country and state are not written.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Return "<groundspeak:cache id =" & Chr(34) & id & Chr(34) & " archived = " & Chr(34) & archived & Chr(34) & _
-            ">" & vbLf & "<name>" & name & "</name>" & vbLf & "<placed_by>" & placed_by & "</placed_by>" & _
-            vbLf & "<owner>" & owner & "</owner>" & vbLf & "<type>" & cachetype & "</type>" & vbLf & _
-            "<container>" & container & "</container>" & vbLf & "<difficulty>" & difficulty.ToString(Globalization.CultureInfo.InvariantCulture) & "</difficulty>" & _
-            vbLf & "<terrain>" & terrain.ToString(Globalization.CultureInfo.InvariantCulture) & "</terrain>" & vbLf & "<short_description>" & short_description & "</short_description>" & _
-            vbLf & "<long_description>" & long_description & "</long_description>" & vbLf & "<encoded_hints>" & _
-            encoded_hints & "</encoded_hints>" & vbLf & "<logs>" & String.Join("", logs) & "</logs>" & _
-            vbLf & "<travelbugs>" & travelbugs & "</travelbugs>" & vbLf & "</groundspeak:cache>" & vbLf
+        Return "<groundspeak:cache id =" & Chr(34) & Security.SecurityElement.Escape(id) & Chr(34) & " archived = " & Chr(34) & archived & Chr(34) & _
+            ">" & vbLf & "<name>" & Security.SecurityElement.Escape(name) & "</name>" & vbLf & "<placed_by>" & Security.SecurityElement.Escape(placed_by) & "</placed_by>" & _
+            vbLf & "<owner>" & Security.SecurityElement.Escape(owner) & "</owner>" & vbLf & "<type>" & Security.SecurityElement.Escape(cachetype) & "</type>" & vbLf & _
+            "<container>" & Security.SecurityElement.Escape(container) & "</container>" & vbLf & "<difficulty>" & difficulty.ToString(Globalization.CultureInfo.InvariantCulture) & "</difficulty>" & _
+            vbLf & "<terrain>" & terrain.ToString(Globalization.CultureInfo.InvariantCulture) & "</terrain>" & vbLf & "<short_description>" & Security.SecurityElement.Escape(short_description) & "</short_description>" & _
+            vbLf & "<long_description>" & Security.SecurityElement.Escape(long_description) & "</long_description>" & vbLf & "<encoded_hints>" & _
+            Security.SecurityElement.Escape(encoded_hints) & "</encoded_hints>" & vbLf & "<logs>" & String.Join("", logs) & "</logs>" & _
+            vbLf & "<travelbugs>" & Security.SecurityElement.Escape(travelbugs) & "</travelbugs>" & vbLf & "</groundspeak:cache>" & vbLf
     End Function
 End Class
 ''' <summary>
@@ -90,10 +90,10 @@ Public Class clsGroundspeakLog
     Public logtext As String
 
     Public Overrides Function ToString() As String
-        Return "<groundspeak:log id=" & Chr(34) & logid & Chr(34) & ">" & vbLf & _
-                "<groundspeak:date>" & logdate & "</groundspeak:date>" & vbLf & _
-                "<groundspeak:type>" & logtype & "</groundspeak:type>" & vbLf & _
-                "<groundspeak:finder id=" & Chr(34) & logfinderid & Chr(34) & ">" & logfinder & "</groundspeak:finder>" & vbLf & _
-                "<groundspeak:text>" & logtext & "</groundspeak:text>" & vbLf & "</groundspeak:log>" & vbLf
+        Return "<groundspeak:log id=" & Chr(34) & Security.SecurityElement.Escape(logid) & Chr(34) & ">" & vbLf & _
+                "<groundspeak:date>" & Security.SecurityElement.Escape(logdate) & "</groundspeak:date>" & vbLf & _
+                "<groundspeak:type>" & Security.SecurityElement.Escape(logtype) & "</groundspeak:type>" & vbLf & _
+                "<groundspeak:finder id=" & Chr(34) & Security.SecurityElement.Escape(logfinderid) & Chr(34) & ">" & Security.SecurityElement.Escape(logfinder) & "</groundspeak:finder>" & vbLf & _
+                "<groundspeak:text>" & Security.SecurityElement.Escape(logtext) & "</groundspeak:text>" & vbLf & "</groundspeak:log>" & vbLf
     End Function
 End Class

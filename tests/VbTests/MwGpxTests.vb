@@ -24,12 +24,12 @@ Public Class MwGpxTests
 
     <Fact> Public Sub TrackSegmentRoundTrips()
         Dim lIn As XmlElement = Parse("<trkseg><extensions><speed>3.5</speed></extensions>" &
-            "<link href=""http://example.org/a""><text>A</text><type>text/html</type></link>" &
+            "<link href=""http://example.org/a?b=1&amp;c=2""><text>A</text><type>text/html</type></link>" &
             "<trkpt lat=""47.62"" lon=""-122.35""><ele>40.5</ele><time>2011-05-02T08:00:00Z</time></trkpt>" &
-            "<trkpt lat=""47.621"" lon=""-122.349""><time>2011-05-02T08:00:10.250Z</time><name>B</name></trkpt></trkseg>")
+            "<trkpt lat=""47.621"" lon=""-122.349""><time>2011-05-02T08:00:10.250Z</time><name>B &amp; C</name></trkpt></trkseg>")
         Dim lOut As XmlElement = Parse(New clsGPXtracksegment(lIn).ToString())
         Assert.Equal("3.5", lOut("extensions")("speed").InnerText)
-        Assert.Equal("http://example.org/a", lOut("link").GetAttribute("href"))
+        Assert.Equal("http://example.org/a?b=1&c=2", lOut("link").GetAttribute("href"))
         Assert.Equal("A", lOut("link")("text").InnerText)
         Assert.Equal("text/html", lOut("link")("type").InnerText)
         Dim lPoints As XmlNodeList = lOut.GetElementsByTagName("trkpt")
@@ -45,11 +45,11 @@ Public Class MwGpxTests
 
     <Fact> Public Sub GeocacheWithLogsRoundTrips()
         Dim lIn As XmlElement = Parse("<wpt lat=""1.5"" lon=""2"" " & GS & "><name>GC1</name>" &
-            "<groundspeak:cache id=""12"" archived=""True""><groundspeak:name>Tower</groundspeak:name>" &
+            "<groundspeak:cache id=""12"" archived=""True""><groundspeak:name>Tower &amp; Bell</groundspeak:name>" &
             "<groundspeak:type>Traditional Cache</groundspeak:type><groundspeak:difficulty>1.5</groundspeak:difficulty><groundspeak:terrain>2.5</groundspeak:terrain>" &
             "<groundspeak:logs><groundspeak:log id=""1""><groundspeak:date>2011-05-01</groundspeak:date>" &
             "<groundspeak:type>Found it</groundspeak:type><groundspeak:finder id=""88"">Bob</groundspeak:finder>" &
-            "<groundspeak:text>Nice</groundspeak:text></groundspeak:log>" &
+            "<groundspeak:text>Nice &lt;3</groundspeak:text></groundspeak:log>" &
             "<groundspeak:log id=""2""><groundspeak:finder id=""89"">Cy</groundspeak:finder>" &
             "<groundspeak:text>Gone</groundspeak:text></groundspeak:log></groundspeak:logs></groundspeak:cache></wpt>")
         Dim lBuilder As New StringBuilder("<gpx " & GS & ">")
@@ -61,7 +61,7 @@ Public Class MwGpxTests
         Dim lCache As clsGroundspeakCache = lBack.cache
         Assert.Equal("12", lCache.id)
         Assert.True(lCache.archived)
-        Assert.Equal("Tower", lCache.name)
+        Assert.Equal("Tower & Bell", lCache.name)
         Assert.Equal("Traditional Cache", lCache.cachetype)
         Assert.Equal(1.5F, lCache.difficulty)
         Assert.Equal(2.5F, lCache.terrain)
@@ -71,7 +71,7 @@ Public Class MwGpxTests
         Assert.Equal("Found it", lCache.logs(0).logtype)
         Assert.Equal("88", lCache.logs(0).logfinderid)
         Assert.Equal("Bob", lCache.logs(0).logfinder)
-        Assert.Equal("Nice", lCache.logs(0).logtext)
+        Assert.Equal("Nice <3", lCache.logs(0).logtext)
         Assert.Equal("89", lCache.logs(1).logfinderid)
         Assert.Equal("Gone", lCache.logs(1).logtext)
     End Sub

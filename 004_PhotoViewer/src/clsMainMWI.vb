@@ -676,6 +676,7 @@ Public Class clsMainMWI
                     Case "SQL"
                         connString = projectConnString
                         If CheckConnection(connString, m_dbType) = False Then
+                            ifOpened = False
                             Exit Sub
                         End If
                     Case Else
@@ -749,12 +750,13 @@ Public Class clsMainMWI
             'Rewrite the database name as a relative path
             Dim relativeDB As String = ""
             Dim relativeConn As String = ""
-            If dbName <> " then" Then
+            If dbName <> "" Then
                 relativeDB = GetRelativePath(dbName, ProjectFile)
                 relativeConn = Replace(connString, dbName, relativeDB, 1, -1, CompareMethod.Binary)
             Else
+                ' A server database has no file name, so its connection string is kept as it is.
                 relativeDB = ""
-                relativeConn = ""
+                relativeConn = connString
             End If
 
             elemFolder = pluginData.CreateElement("DatabaseType")

@@ -95,9 +95,11 @@ Public Class frmLocationAdder
                         ' Cancel keeps focus in the name box when this runs as the Validating
                         ' event.
                         e.Cancel = True
+                        shpFile.Close()
                         Exit Sub
                     End If
                 Next
+                shpFile.Close()
                 cbtnGISFromMap.Focus()
                 e.Cancel = False
             Else
@@ -292,6 +294,7 @@ Public Class frmLocationAdder
                     photoFName = Path.GetFileNameWithoutExtension(sfName) & ".shp"
                     MsgBox("That Location Name already exists in the Shapefile: " & photoFName)
                     shpFile.Close()
+                    addingLoc = False
                     Exit Sub
                 End If
             Next
@@ -354,6 +357,7 @@ Public Class frmLocationAdder
                 If photoAdded = False Then
                     MsgBox("An image was not added, Unable to add New Location: " & locName)
                     shpFile.Close()
+                    addingLoc = False
                     Exit Sub
                 End If
             End If

@@ -130,7 +130,7 @@ Public Class frmViewer2
 
                 ' Selecting the first watershed cascades to its first stream, segment, unit and
                 ' photo.
-                Me.cboxWatersheds.SelectedIndex = 0
+                If Me.cboxWatersheds.Items.Count > 0 Then Me.cboxWatersheds.SelectedIndex = 0
 
             ElseIf LCase(globalVariables.selecter) = "shapes" Then
 
@@ -1093,6 +1093,7 @@ FinalizeInit:
         Dim imageName As String
         Dim scale As Double
         Dim m_image As New MapWinGIS.Image
+        Dim oldImage As System.Drawing.Image = pboxViewer.Image
 
         Try
             ' A zero panel height would give scale 0 and a zero-size bitmap, so drawing is skipped
@@ -1144,6 +1145,7 @@ FinalizeInit:
                     ' clone lets both the bitmap and the loaded image be disposed, which releases
                     ' the file.
                     pboxViewer.Image = bmap.Clone
+                    If Not oldImage Is Nothing Then oldImage.Dispose()
                     bmap.Dispose()
                     tempImage.Dispose()
                     bmap = Nothing
@@ -1163,8 +1165,9 @@ FinalizeInit:
 
                     Try
                         ' This image is shown directly, so its file stays open while it is
-                        ' displayed.
+                        ' displayed; the one it replaces is disposed, which releases its file.
                         pboxViewer.Image = System.Drawing.Image.FromFile(imageName)
+                        If Not oldImage Is Nothing Then oldImage.Dispose()
                     Catch
                         MsgBox("Error: The file " & filename & " is missing from the specified location( " & _
                                        globalVariables.imageLocation & " )" & Chr(13) & _

@@ -163,11 +163,11 @@ Public Class frmCommentAdder
         End Try
     End Sub
 
-    Private Sub tboxComment_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles tboxComment.KeyPress
+    Private Sub tboxComment_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tboxComment.TextChanged
 
         Try
-            ' KeyPress runs before the typed character reaches Text, so this check sees the
-            ' previous contents. Validating repeats the check when the box loses focus.
+            ' TextChanged runs once the typed character is in Text, so this check sees the new
+            ' contents. Validating repeats the check when the box loses focus.
             If tboxAuthor.Text <> "" And tboxComment.Text <> "" Then
                 cbtnAddComment.Enabled = True
             Else
@@ -175,7 +175,7 @@ Public Class frmCommentAdder
             End If
 
         Catch ex As Exception
-            VB.MsgBox("Error in tboxComment_KeyPress()" & Chr(13) & _
+            VB.MsgBox("Error in tboxComment_TextChanged()" & Chr(13) & _
                       "Message = " & ex.Message, MsgBoxStyle.Exclamation, "Photo Viewer:frmCommentAdder")
         End Try
     End Sub

@@ -685,6 +685,7 @@ Public Class frmDBConnection
                 cboxXCoordField.Items.Add(fldName)
                 cboxYCoordField.Items.Add(fldName)
             Next i
+            m_MWShape.Close()
 
         Catch ex As Exception
             MsgBox("Error in LoadFields()" & ControlChars.Cr & "Message = " & ex.Message, MsgBoxStyle.Exclamation, "Photo Viewer:frmDBConnection")

@@ -282,6 +282,7 @@ Module globalFunctions
             MsgBox("Error in FindSFIndex()" + _
                 vbCr + "Message = " + ex.Message, vbExclamation, "Photo Viewer:globalFunctions")
         End Try
+        Return -1
     End Function
 
     ' ********************************************************************

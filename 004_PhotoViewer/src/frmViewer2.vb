@@ -122,6 +122,8 @@ Public Class frmViewer2
                 'there were no Watersheds
                 tboxDescAtt.Text = "ERROR: There were no Watersheds available in the database"
                 Call DisableAll()
+                ' With no watershed there is nothing to select or mark on the overview map.
+                GoTo FinalizeInit
             End If
 
             ' LCase makes the selecter test case-insensitive. Any other value leaves the boxes
@@ -130,7 +132,7 @@ Public Class frmViewer2
 
                 ' Selecting the first watershed cascades to its first stream, segment, unit and
                 ' photo.
-                If Me.cboxWatersheds.Items.Count > 0 Then Me.cboxWatersheds.SelectedIndex = 0
+                Me.cboxWatersheds.SelectedIndex = 0
 
             ElseIf LCase(globalVariables.selecter) = "shapes" Then
 

@@ -122,6 +122,8 @@ Public Class frmViewer2
                 'there were no Watersheds
                 tboxDescAtt.Text = "ERROR: There were no Watersheds available in the database"
                 Call DisableAll()
+                ' With no watershed there is nothing to select or mark on the overview map.
+                GoTo FinalizeInit
             End If
 
             ' LCase makes the selecter test case-insensitive. Any other value leaves the boxes
@@ -1095,6 +1097,7 @@ FinalizeInit:
         Dim imageName As String
         Dim scale As Double
         Dim m_image As New MapWinGIS.Image
+        Dim oldImage As System.Drawing.Image = pboxViewer.Image
 
         Try
             ' A zero panel height would give scale 0 and a zero-size bitmap, so drawing is skipped
@@ -1146,6 +1149,7 @@ FinalizeInit:
                     ' clone lets both the bitmap and the loaded image be disposed, which releases
                     ' the file.
                     pboxViewer.Image = bmap.Clone
+                    If Not oldImage Is Nothing Then oldImage.Dispose()
                     bmap.Dispose()
                     tempImage.Dispose()
                     bmap = Nothing
@@ -1165,8 +1169,9 @@ FinalizeInit:
 
                     Try
                         ' This image is shown directly, so its file stays open while it is
-                        ' displayed.
+                        ' displayed; the one it replaces is disposed, which releases its file.
                         pboxViewer.Image = System.Drawing.Image.FromFile(imageName)
+                        If Not oldImage Is Nothing Then oldImage.Dispose()
                     Catch
                         MsgBox("Error: The file " & filename & " is missing from the specified location( " & _
                                        globalVariables.imageLocation & " )" & Chr(13) & _

@@ -76,10 +76,9 @@ Public Class MwLayoutTests
         Dim f As Form = OpenGenerator(host)
         Dim outDir As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
         IO.Directory.CreateDirectory(outDir)
-        Dim template As String = IO.Path.Combine(outDir, "nomap.mwl")
-        IO.File.WriteAllText(template, "<Layout><Text Name=""Title"" X=""75"" Y=""50"" Width=""677"" Height=""60"" Text=""District"" /></Layout>")
         Ctl(f, "txtBoxOutputFolder").Text = outDir
-        ChooseFile(f, "btnTemplateFile", template)
+        ' nomap.mwl holds one text element and no map element.
+        ChooseFile(f, "btnTemplateFile", "nomap.mwl")
         ChooseFile(f, "btnShapefile", "districts.shp")
         Ctl(f, "ckbModifyText").Checked = True
         Ctl(f, "cmbAttributeField").SelectedItem = "NAME"

@@ -11,17 +11,6 @@ Public Class MwGpxTests
         Return lDoc.DocumentElement
     End Function
 
-    ''' <summary>Runs aAction with the thread's culture set to aName, as on a machine of that culture.</summary>
-    Private Shared Sub InCulture(ByVal aName As String, ByVal aAction As Action)
-        Dim lCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(aName)
-        Try
-            aAction()
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = lCulture
-        End Try
-    End Sub
-
     <Fact> Public Sub TrackSegmentRoundTrips()
         Dim lIn As XmlElement = Parse("<trkseg><extensions><speed>3.5</speed></extensions>" &
             "<link href=""http://example.org/a?b=1&amp;c=2""><text>A</text><type>text/html</type></link>" &
@@ -54,7 +43,7 @@ Public Class MwGpxTests
             "<groundspeak:text>Gone</groundspeak:text></groundspeak:log></groundspeak:logs></groundspeak:cache></wpt>")
         Dim lBuilder As New StringBuilder("<gpx " & GS & ">")
         ' Written where the culture has a decimal comma, read back as the parser reads it.
-        InCulture("de-DE", Sub() Call New clsGPXwaypoint(lIn).AppendTo(lBuilder))
+        OnlineDataTests.InCulture("de-DE", Sub() Call New clsGPXwaypoint(lIn).AppendTo(lBuilder))
         Dim lBack As New clsGPXwaypoint(Parse(lBuilder.Append("</gpx>").ToString())("wpt"))
         Assert.Equal("GC1", lBack.name)
         Assert.Equal(1.5, lBack.lat)
@@ -88,6 +77,6 @@ Public Class MwGpxTests
         Assert.Equal("2011-05-02T08:00:10.250Z", XMLfunctions.timeZ(New DateTime(2011, 5, 2, 8, 0, 10, 250, DateTimeKind.Utc)))
         Assert.Equal("2011-05-02T08:00:10Z", XMLfunctions.timeZ(New DateTime(2011, 5, 2, 8, 0, 10, DateTimeKind.Utc)))
         ' A culture whose time separator is a dot still writes the GPX form.
-        InCulture("fi-FI", Sub() Assert.Equal("2011-05-02T08:00:10.250Z", XMLfunctions.timeZ(New DateTime(2011, 5, 2, 8, 0, 10, 250, DateTimeKind.Utc))))
+        OnlineDataTests.InCulture("fi-FI", Sub() Assert.Equal("2011-05-02T08:00:10.250Z", XMLfunctions.timeZ(New DateTime(2011, 5, 2, 8, 0, 10, 250, DateTimeKind.Utc))))
     End Sub
 End Class

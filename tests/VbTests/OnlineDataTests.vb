@@ -46,7 +46,7 @@ Public Class OnlineDataTests
     End Function
 
     ''' <summary>Runs Action in the culture Name (de-DE: a decimal comma), then restores the thread's own.</summary>
-    Private Shared Sub InCulture(ByVal Name As String, ByVal Action As Action)
+    Friend Shared Sub InCulture(ByVal Name As String, ByVal Action As Action)
         Dim own As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Name)
         Try

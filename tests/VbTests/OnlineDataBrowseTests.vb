@@ -15,6 +15,7 @@ Partial Public Class OnlineDataBrowseTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Settle(m_Plugin)
         m_Host.Close()
         m_Server.Stop()
     End Sub
@@ -44,6 +45,16 @@ Partial Public Class OnlineDataBrowseTests
             Threading.Thread.Sleep(20)
         Loop
         Assert.True(Done())
+    End Sub
+
+    ''' <summary>
+    ''' Lets the plug-in's fetching threads end, answering their calls to the host's form: one left
+    ''' waiting on a form that no test pumps any more keeps the test run from ending.
+    ''' </summary>
+    Friend Shared Sub Settle(ByVal Plugin As clsODPMWInterface)
+        Dim fetcherThread As Reflection.FieldInfo = GetType(clsDataFetcher).GetField("m_Thread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        WaitFor(Function() Not Plugin.AddedItems.Cast(Of clsLoadedItem).Where(Function(i) i.DataFetcher IsNot Nothing).Select(Function(i) CType(fetcherThread.GetValue(i.DataFetcher), Threading.Thread)) _
+                    .Concat({Plugin.AddedItemsSB.rqThread, If(Plugin.EROSItem Is Nothing, Nothing, Plugin.EROSItem.downloadthread)}).Any(Function(t) t IsNot Nothing AndAlso t.IsAlive))
     End Sub
 
     Friend Function Hidden(ByVal Item As clsLoadedItem) As MapWindow.Interfaces.Layer

@@ -17,6 +17,7 @@ Public Class OnlineDataErosTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        OnlineDataBrowseTests.Settle(m_Plugin)
         m_Host.Close()
         m_Server.Stop()
     End Sub
@@ -112,6 +113,7 @@ Public Class OnlineDataErosTests
             Assert.Equal("Online Data", host2.Layers.Groups.ItemByHandle(layer.GroupHandle).Text)
             Assert.Equal(-111.96, Imagery(host2, plugin2.EROSItem).Extents.xMin, 6)
         Finally
+            OnlineDataBrowseTests.Settle(plugin2)
             host2.Close()
         End Try
     End Sub

@@ -223,6 +223,7 @@ Public Class OnlineDataTests
         Assert.Equal(50000.0, back.CatalogItem.ScaleHintMax)
         Assert.Equal({-10.5, 35.25, 30.0, 60.0}, {back.CatalogItem.BoundingBox.MinX, back.CatalogItem.BoundingBox.MinY, back.CatalogItem.BoundingBox.MaxX, back.CatalogItem.BoundingBox.MaxY})
         Assert.Equal("False", back.ProjectLoading_CustomizationsNode.Attributes("Visible").InnerText)
+        OnlineDataBrowseTests.Settle(plugin2)
         host2.Close()
     End Sub
 

@@ -12,10 +12,11 @@ Public Class HostMessagesTests
         m_Online.Dispose()
     End Sub
 
-    ''' <summary>The stand-in's WMS parcels as an online layer, once its first image is on the map; it is the current layer.</summary>
+    ''' <summary>The stand-in's WMS parcels as an online layer, once its image is on the map and no other is asked for; it is the current layer.</summary>
     Private Function Parcels() As clsLoadedItem
         Dim item As clsLoadedItem = m_Online.AddLayer(m_Online.Browse("WMS"), "parcels")
         OnlineDataBrowseTests.WaitFor(Function() item.InvisibleLayersList.Count = 1)
+        OnlineDataBrowseTests.Settle(m_Online.m_Plugin)
         m_Host.Layers.CurrentLayer = item.mwLayerHandle
         Return item
     End Function

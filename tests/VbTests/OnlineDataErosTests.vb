@@ -44,7 +44,9 @@ Public Class OnlineDataErosTests
     End Function
 
     Private Shared Function Imagery(ByVal Host As Host.MainForm, ByVal Eros As frmEROSDownloader) As MapWinGIS.Image
-        OnlineDataBrowseTests.WaitFor(Function() Eros.m_Item.InvisibleLayersList.Count = 1 AndAlso Not Eros.downloadthread.IsAlive)
+        ' The imagery of the newest view: no download runs and no view waits for one.
+        Dim waiting As Reflection.FieldInfo = GetType(frmEROSDownloader).GetField("m_Waiting", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        OnlineDataBrowseTests.WaitFor(Function() Eros.m_Item.InvisibleLayersList.Count = 1 AndAlso Not Eros.downloadthread.IsAlive AndAlso waiting.GetValue(Eros) Is Nothing)
         Return Host.Layers.Item(CInt(Eros.m_Item.InvisibleLayersList(0))).GetObject()
     End Function
 

@@ -105,6 +105,16 @@ Partial Public Class OnlineDataBrowseTests
         End Using
     End Sub
 
+    <Fact> Public Sub AFetchAbortedAsTheHostClosesCallsNoFormAndEnds()
+        ' At the host's exit Mono aborts the fetching thread, which waits on the host's form that no
+        ' longer answers (this thread does not pump): the error it then reports must not wait on a form too.
+        Dim item As clsLoadedItem = AddLayer(Browse("WMS"), "parcels")
+        Dim fetcher As Threading.Thread = m_Plugin.AddedItemsSB.rqThread
+        Assert.True(Threading.SpinWait.SpinUntil(Function() CStr(m_Plugin.AddedItemsSB.Status(item)) = "Fetching", 5000))
+        fetcher.Abort()
+        Assert.True(fetcher.Join(5000))
+    End Sub
+
     <Fact> Public Sub GetFeatureInfoWmsAtAFeatureReturnsItsAttributes()
         Dim item As clsLoadedItem = AddLayer(Browse("WMS"), "parcels")
         WaitFor(Function() item.GetMapRequest <> "")

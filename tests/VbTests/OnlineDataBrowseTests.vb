@@ -48,8 +48,9 @@ Partial Public Class OnlineDataBrowseTests
     End Sub
 
     ''' <summary>
-    ''' Lets the plug-in's fetching threads end, answering their calls to the host's form: one left
-    ''' waiting on a form that no test pumps any more keeps the test run from ending.
+    ''' Lets the plug-in's fetching threads end, answering their calls to the host's form, so that no
+    ''' fetch outlives its test: one left waiting on that form would be answered in a later test's
+    ''' pumping, or aborted when the test domain unloads.
     ''' </summary>
     Friend Shared Sub Settle(ByVal Plugin As clsODPMWInterface)
         Dim fetcherThread As Reflection.FieldInfo = GetType(clsDataFetcher).GetField("m_Thread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)

@@ -19,10 +19,10 @@ Public Class clsGroundspeakCache
                 Case "type"
                     aName = "cachetype"
                 Case "logs"
-                    Dim aLogList As XmlNode
+                    Dim aLogNode As XmlNode
                     ' Each child of logs becomes one log, kept in document order.
-                    For Each aLogList In xNode.ChildNodes
-                        logs.Add(New clsGroundspeakLog(aLogList))
+                    For Each aLogNode In xNode.ChildNodes
+                        logs.Add(New clsGroundspeakLog(aLogNode))
                     Next
                     ' Nothing skips the by-name copy below, since the logs were already added.
                     aName = Nothing

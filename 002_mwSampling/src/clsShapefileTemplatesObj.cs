@@ -286,7 +286,7 @@ namespace mwSampling
                     // Dialog_Options children are read by position, not by name: 0 caption, 1 help
                     // title, 2 help text, 3 width, each from its first attribute. This order must
                     // match AddOptionsXML. An empty width keeps the 300 set by Initialize.
-                    if ((dialog_Options.ChildNodes[3].Attributes[0].InnerText ?? "") != (("" ?? "")))
+                    if (dialog_Options.ChildNodes[3].Attributes[0].InnerText != "")
                     {
                         this.DialogWidth = Conversions.ToInteger(dialog_Options.ChildNodes[3].Attributes[0].InnerText);
                     }
@@ -309,12 +309,12 @@ namespace mwSampling
                         newfield.Label = thisField.ChildNodes[2].Attributes[0].InnerText;
                         // An empty Required or ReadOnly value keeps the field's constructor
                         // default, so an empty Required loads as true, not false.
-                        if ((thisField.ChildNodes[3].Attributes[0].InnerText ?? "") != (("" ?? "")))
+                        if (thisField.ChildNodes[3].Attributes[0].InnerText != "")
                         {
                             newfield.IsRequired = Conversions.ToBoolean(thisField.ChildNodes[3].Attributes[0].InnerText);
                         }
 
-                        if ((thisField.ChildNodes[4].Attributes[0].InnerText ?? "") != (("" ?? "")))
+                        if (thisField.ChildNodes[4].Attributes[0].InnerText != "")
                         {
                             newfield.IsReadOnly = Conversions.ToBoolean(thisField.ChildNodes[4].Attributes[0].InnerText);
                         }

@@ -364,7 +364,7 @@ namespace mwSampling
             try
             {
                 // This is written as the version attribute but is never checked on load.
-                string protocolversion = 1d.ToString();
+                string protocolversion = "1";
 
                 xmlDoc.LoadXml("<shape_template_options type=\"templatefile\" version=\"" + protocolversion + "\">\r\n</shape_template_options>");
 

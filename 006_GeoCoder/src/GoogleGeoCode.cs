@@ -36,9 +36,9 @@ namespace GeoCoder
 
         public location[] GeoCodeAddress()
         {
-            const string myXmlString = "http://maps.google.com/maps/geo?q=";
-            string newString = myXmlString + address + "&output=xml&key=" + apiKey;
-            XmlDocument xmlCoordResult = ContactGoogle(newString);
+            const string myGeoCodeUrl = "http://maps.google.com/maps/geo?q=";
+            string myRequestUrl = myGeoCodeUrl + address + "&output=xml&key=" + apiKey;
+            XmlDocument xmlCoordResult = ContactGoogle(myRequestUrl);
             // A failed or unreadable reply comes back as a single location with accuracy -1, the
             // same as the default.
             if (xmlCoordResult == null) return new[] { new location() { accuracy = -1 } };

@@ -107,7 +107,7 @@ namespace GeoCoder
             }
 
             //run down the nodes and get the values
-            switch (Convert.ToString(myNode.Name))
+            switch (myNode.Name)
             {
                 case "CountryNameCode":
                     local.country = myNode.InnerText;

@@ -10,7 +10,6 @@ namespace VnRPToolkit
     {
         private string eraseSpaces(string lstrSessionId)
         {
-            string loginfo;
             // Each pass trims the ends and turns double spaces into single ones.
             String str = lstrSessionId.Trim().Replace("  ", " ");
             // The loop stops when a pass changes nothing, so "a    b" becomes "a b".
@@ -19,9 +18,7 @@ namespace VnRPToolkit
                 lstrSessionId = str;
                 str = lstrSessionId.Trim().Replace("  ", " ");
             }
-            loginfo = str;
-            loginfo = loginfo;
-            return (loginfo);
+            return str;
         }
     }
 }

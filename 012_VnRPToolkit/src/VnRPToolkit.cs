@@ -156,7 +156,7 @@ namespace VnRPToolkit
             get
             {
                 string lstrSubRevision;
-                string lstrMainRevision = FileVersionInfo.GetVersionInfo((System.Reflection.Assembly.GetExecutingAssembly().Location)).FileMajorPart.ToString(); ;
+                string lstrMainRevision = FileVersionInfo.GetVersionInfo((System.Reflection.Assembly.GetExecutingAssembly().Location)).FileMajorPart.ToString();
                 string lstrMinorRevision = FileVersionInfo.GetVersionInfo((System.Reflection.Assembly.GetExecutingAssembly().Location)).FileMinorPart.ToString();
                 lstrSubRevision = FileVersionInfo.GetVersionInfo((System.Reflection.Assembly.GetExecutingAssembly().Location)).FileBuildPart.ToString();
                 return lstrMainRevision + "." + lstrMinorRevision + "." + lstrSubRevision;

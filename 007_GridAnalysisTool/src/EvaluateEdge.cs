@@ -80,7 +80,7 @@ namespace GridAnalysisTool
                 edg[ny-1, col] = ndvReg;
                 res[ny-1, col] = ndvReg;
             }
-            bool change = false;
+            bool same = false;
             for (int col = 1; col < nx - 1; col++)
             {
                 for (int row = 1; row < ny - 1; row++)
@@ -100,8 +100,8 @@ namespace GridAnalysisTool
                         // A cell is marked 1 when any of its eight neighbours differs from it,
                         // including a nodata neighbour, so region borders and borders with nodata
                         // both count as edges.
-                        change = sameValues(win, 9);
-                        if (change == false)
+                        same = sameValues(win, 9);
+                        if (same == false)
                         {
                             cun[row, col] = 1;
                         }

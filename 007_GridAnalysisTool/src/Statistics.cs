@@ -14,7 +14,7 @@ namespace GridAnalysisTool
             Array.Sort(values);
             double minV = minVal[0];
             double maxV = maxVal[0];
-            double idx = 0;
+            int idx = 0;
 
             // Picks the class with the smallest lower bound whose upper bound is also strictly
             // lower than the current choice; only that class counts values equal to its minimum.
@@ -30,8 +30,6 @@ namespace GridAnalysisTool
 
             double minBig = minVal[0];
             int idxMin = 0;
-            minBig = minVal[0];
-            idxMin = 0;
 
             // Finds the class with the strictly smallest lower bound; on ties the first index
             // wins.
@@ -59,9 +57,8 @@ namespace GridAnalysisTool
             {
                 if (i == idx)
                 {
-                    foreach (double vn in values)
+                    foreach (double v in values)
                     {
-                        double v = (double)vn;
                         if (v >= minVal[i] && v <= maxVal[i])
                         {
                             // freq is added to, not reset, so the caller must pass it zeroed and
@@ -75,9 +72,8 @@ namespace GridAnalysisTool
                     }
                 }
                 else {
-                    foreach (double vn in values)
+                    foreach (double v in values)
                     {
-                        double v = (double)vn;
                         // Other classes use a half-open range (min, max], so a value on a shared
                         // boundary is counted once, in the lower class. A class with min equal to
                         // max still counts its single value.
@@ -121,13 +117,12 @@ namespace GridAnalysisTool
             // Sorting in place reorders the caller's array so the first and last items give min
             // and max.
             Array.Sort(values);
-            minValue = (double)values[0];
-            maxValue = (double)values[numOfValues - 1];
+            minValue = values[0];
+            maxValue = values[numOfValues - 1];
             double s = 0.0;
             int n = 0;
-            foreach (double vn in values)
+            foreach (double v in values)
             {
-                double v = (double)vn;
                 s = s + v;
                 n++;
             }

@@ -51,7 +51,7 @@ namespace GridAnalysisTool
         {
             lay = _lay;
 
-            Grid g = lay.GetGridObject as Grid;   //get grid object
+            Grid g = lay.GetGridObject;   //get grid object
             // first information
             xllcenter = g.Header.XllCenter;
             yllcenter = g.Header.YllCenter;
@@ -70,7 +70,7 @@ namespace GridAnalysisTool
             ymax = lay.Extents.yMax;
 
             // grid colorScheme
-            GridColorScheme col = (GridColorScheme)lay.ColoringScheme as GridColorScheme;
+            GridColorScheme col = (GridColorScheme)lay.ColoringScheme;
             numOfClasses = col.NumBreaks;
             minVal = new double[numOfClasses];
             maxVal = new double[numOfClasses];
@@ -101,7 +101,6 @@ namespace GridAnalysisTool
             }
 
             #region extraction grid data
-            float thisValue;
             float[] tmpArr;
             int e = -1;
 
@@ -113,14 +112,13 @@ namespace GridAnalysisTool
             g.GetFloatWindow(0, numOfRow - 1, 0, numOfCol - 1, ref tmpArr[0]);
             foreach (float V in tmpArr)
             {
-                thisValue = V;
                 // Cells equal to the header's no-data value, as a float like the cells, are dropped,
                 // so data holds only valid cells packed from index 0; e ends as the index of the
                 // last kept value, or -1 when every cell is no-data.
-                if (thisValue != Convert.ToSingle(nodata))
+                if (V != Convert.ToSingle(nodata))
                 {
                     e++;
-                    data[e] = thisValue;
+                    data[e] = V;
                 }
             }
             // Trims data to the e + 1 values kept; with 100 cells of which 12 are no-data, data

@@ -16,8 +16,7 @@ namespace SpatialConverter.Classes
             //create new datatable
             dt = new DataTable();
             connectionString = GetConnectionString(datasource);
-            DataTable Dbdata = GetData(datasource);
-            return Dbdata;
+            return GetData(datasource);
         }
         #endregion
         #region Local Methods

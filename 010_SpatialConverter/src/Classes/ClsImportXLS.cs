@@ -24,9 +24,7 @@ namespace SpatialConverter.Classes
         public static DataTable GetWorkbookData(string datasource, string tablename)
         {
             connectionString = GetConnectionString(datasource);
-            DataTable worksheetdata = GetData(tablename);
-
-            return worksheetdata;
+            return GetData(tablename);
         }
 
         static private ArrayList workbooks;

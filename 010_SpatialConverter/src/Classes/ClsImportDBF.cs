@@ -95,20 +95,16 @@ namespace SpatialConverter.Classes
                     ColumnName = dc.ColumnName
                 }
                 )) { dt.Columns.Add(dc); }
+            //insert the column nameas
+            DataRow dr = dt.NewRow();
+            // Each cell holds its own column name, so columns ID and NAME give row 0 =
+            // "ID","NAME", and data starts at row 1.
+            for (int i = 0; i < dt.Columns.Count; i++)
             {
-                //insert the column nameas
-                DataRow dr = dt.NewRow();
-                {
-                    // Each cell holds its own column name, so columns ID and NAME give row 0 =
-                    // "ID","NAME", and data starts at row 1.
-                    for (int i = 0; i < dt.Columns.Count; i++)
-                    {
-                        dr[i] = dt.Columns[i].ColumnName;
-                    }
-                    //insert row
-                    dt.Rows.Add(dr);
-                }
+                dr[i] = dt.Columns[i].ColumnName;
             }
+            //insert row
+            dt.Rows.Add(dr);
         }
         #endregion
     }

@@ -208,7 +208,7 @@ namespace SpatialConverter.Forms
         private void CreatePolygoneDBF()
         {
             string line = string.Empty;
-            // The file must be set before GetHeader2 runs, because GetHeader2 uses its name as the
+            // The file must be set before GetHeader runs, because GetHeader uses its name as the
             // table name.
             this.dbfFile = new FileInfo(ExportLocation);
             try
@@ -216,9 +216,9 @@ namespace SpatialConverter.Forms
                 //// Force the connection to the dbf file:
                 conn.Open();
                 this.oleDbCommand = new OleDbCommand { Connection = this.conn };
-                // GetHeader2 returns the INSERT column list and puts the CREATE TABLE statement
+                // GetHeader returns the INSERT column list and puts the CREATE TABLE statement
                 // into line. Every row must follow the same column order.
-                string header = this.GetHeader2(ref line);
+                string header = this.GetHeader(ref line);
                 oleDbCommand.CommandText = line;
                 oleDbCommand.ExecuteNonQuery();
 
@@ -271,7 +271,7 @@ namespace SpatialConverter.Forms
                 conn.Open();
                 this.oleDbCommand = new OleDbCommand { Connection = this.conn };
 
-                string header = this.GetHeader2(ref line);
+                string header = this.GetHeader(ref line);
                 this.oleDbCommand.CommandText = line;
                 this.oleDbCommand.ExecuteNonQuery();
 
@@ -308,7 +308,7 @@ namespace SpatialConverter.Forms
                         line += ",'" + EscapeSqlValue(NewSf.get_CellValue(cellDataNum, shpID)) + "'";
                     }
 
-                    // Point rows carry no Id or PartId, because GetHeader2 adds those columns only
+                    // Point rows carry no Id or PartId, because GetHeader adds those columns only
                     // for polygon and polyline types.
                     this.oleDbCommand.CommandText = "INSERT INTO " + this.dbfFile.Name + "(" + header + ") values (" + line + ")";
                     this.oleDbCommand.ExecuteNonQuery();
@@ -326,7 +326,7 @@ namespace SpatialConverter.Forms
         /// </summary>
         /// <param name="line">This output parameter provides a string to generate a sql database.</param>
         /// <returns>A string with the header.</returns>
-        private string GetHeader2(ref string line)
+        private string GetHeader(ref string line)
         {
             // Coordinate, Id and PartId columns are 50 characters wide. Attribute columns below
             // take their width from the source field.
@@ -437,7 +437,7 @@ namespace SpatialConverter.Forms
                 }
                 /////////////// Adding shapeID and partID
                 line += ",'" + shapeNum + "'";
-                // Id and PartId follow z and m, the same order GetHeader2 uses.
+                // Id and PartId follow z and m, the same order GetHeader uses.
                 line += ",'" + partId + "'";
                 // Attributes are written only on the row for the shape's point 0. All other rows,
                 // including every row of later parts, get empty strings to keep the value count

@@ -50,7 +50,7 @@ namespace SpatialConverter.Forms
         protected void CreatePointXLS()
         {
             string line = string.Empty;
-            // The file must be set before GetHeader2 runs, because GetHeader2 uses its name as the
+            // The file must be set before GetHeader runs, because GetHeader uses its name as the
             // table name in CREATE TABLE.
             this.xlstFile = new FileInfo(ExportLocation);
             try
@@ -61,10 +61,10 @@ namespace SpatialConverter.Forms
                 // CommandText changes.
                 this.oleDbCommand = new OleDbCommand { Connection = this.conn };
 
-                // GetHeader2 returns the column list for the INSERTs and puts the CREATE TABLE
+                // GetHeader returns the column list for the INSERTs and puts the CREATE TABLE
                 // statement into line. The values below must follow the same order: x, y, then z
                 // and m by type, then the attributes from field 1 on.
-                string header = this.GetHeader2(ref line);
+                string header = this.GetHeader(ref line);
                 this.oleDbCommand.CommandText = line;
                 this.oleDbCommand.ExecuteNonQuery();
 
@@ -101,7 +101,7 @@ namespace SpatialConverter.Forms
                         line += ",'" + EscapeSqlValue(NewSf.get_CellValue(cellDataNum, shpID)) + "'";
                     }
 
-                    // Point rows carry no Id or PartId, because GetHeader2 adds those columns only
+                    // Point rows carry no Id or PartId, because GetHeader adds those columns only
                     // for polygon and polyline types.
                     this.oleDbCommand.CommandText = "INSERT INTO " + this.xlstFile.Name + "(" + header + ") values (" + line + ")";
                     this.oleDbCommand.ExecuteNonQuery();
@@ -175,7 +175,7 @@ namespace SpatialConverter.Forms
                 conn.Open();
                 this.oleDbCommand = new OleDbCommand { Connection = conn };
 
-                string header = this.GetHeader2(ref line);
+                string header = this.GetHeader(ref line);
                 oleDbCommand.CommandText = line;
                 oleDbCommand.ExecuteNonQuery();
 
@@ -260,7 +260,7 @@ namespace SpatialConverter.Forms
         /// </summary>
         /// <param name="line">This output parameter provides a string to generate a sql database.</param>
         /// <returns>A string with the header.</returns>
-        private string GetHeader2(ref string line)
+        private string GetHeader(ref string line)
         {
             // Every column is text, so numbers are stored in their string form.
             StringBuilder header = new StringBuilder("CREATE TABLE " + this.xlstFile.Name + "(x char(255), y char(255)");
@@ -369,7 +369,7 @@ namespace SpatialConverter.Forms
                 }
                 /////////////// Adding shapeID and partID
                 line += ",'" + shapeNum + "'";
-                // Id and PartId follow z and m, the same order GetHeader2 uses.
+                // Id and PartId follow z and m, the same order GetHeader uses.
                 line += ",'" + partId + "'";
                 // Attributes are written only on the row for the shape's point 0. All other rows,
                 // including every row of later parts, get empty strings so the value count still

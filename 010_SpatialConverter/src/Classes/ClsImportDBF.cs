@@ -16,8 +16,7 @@ namespace SpatialConverter.Classes
             //create new datatable
             dt = new DataTable();
             connectionString = GetConnectionString(datasource);
-            DataTable Dbdata = GetData(datasource);
-            return Dbdata;
+            return GetData(datasource);
         }
         #endregion
         #region Local Methods
@@ -96,20 +95,16 @@ namespace SpatialConverter.Classes
                     ColumnName = dc.ColumnName
                 }
                 )) { dt.Columns.Add(dc); }
+            //insert the column nameas
+            DataRow dr = dt.NewRow();
+            // Each cell holds its own column name, so columns ID and NAME give row 0 =
+            // "ID","NAME", and data starts at row 1.
+            for (int i = 0; i < dt.Columns.Count; i++)
             {
-                //insert the column nameas
-                DataRow dr = dt.NewRow();
-                {
-                    // Each cell holds its own column name, so columns ID and NAME give row 0 =
-                    // "ID","NAME", and data starts at row 1.
-                    for (int i = 0; i < dt.Columns.Count; i++)
-                    {
-                        dr[i] = dt.Columns[i].ColumnName;
-                    }
-                    //insert row
-                    dt.Rows.Add(dr);
-                }
+                dr[i] = dt.Columns[i].ColumnName;
             }
+            //insert row
+            dt.Rows.Add(dr);
         }
         #endregion
     }

@@ -133,7 +133,7 @@ Public Class frmCommentAdder
     Private Sub tboxAuthor_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles tboxAuthor.KeyPress
         Try
             Select Case eventArgs.KeyChar
-                Case ChrW(13)
+                Case ControlChars.Cr
                     ' Enter runs the author check by hand, which moves focus to Add once both
                     ' fields are filled.
                     Call tboxAuthor_Validating(eventSender, New System.ComponentModel.CancelEventArgs())

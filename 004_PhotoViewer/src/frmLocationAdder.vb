@@ -221,25 +221,25 @@ Public Class frmLocationAdder
 #Region "cbtnAddLocation_Click event code"
     Private Sub cbtnAddLocation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbtnAddLocation.Click
         If tboxLocDescription.Text = "" Then
-            MsgBox("Please enter a location.", 64, "Please Enter Location")
+            MsgBox("Please enter a location.", MsgBoxStyle.Information, "Please Enter Location")
             Exit Sub
         Else
             Try
                 ' Text that will not parse throws in Double.Parse or CDbl and is handled by the
                 ' catch below.
                 If (tboxXCoordinate.Text = "") Or (Double.Parse(tboxXCoordinate.Text) <> CDbl(tboxXCoordinate.Text)) Then
-                    MsgBox("Please enter a valid X coordinate or click 'Get Coordinates from Map'.", 64, "Enter Valid Coordinate")
+                    MsgBox("Please enter a valid X coordinate or click 'Get Coordinates from Map'.", MsgBoxStyle.Information, "Enter Valid Coordinate")
                     Exit Sub
                 Else
                     If (tboxYCoordinate.Text = "") Or (Double.Parse(tboxYCoordinate.Text) <> CDbl(tboxYCoordinate.Text)) Then
-                        MsgBox("Please enter a valid Y coordinate or click 'Get Coordinates from Map'.", 64, "Enter Valid Coordinate")
+                        MsgBox("Please enter a valid Y coordinate or click 'Get Coordinates from Map'.", MsgBoxStyle.Information, "Enter Valid Coordinate")
                         Exit Sub
                     Else
                         'Continue Adding Location
                     End If
                 End If
             Catch
-                MsgBox("Please enter valid X and Y coordinates or click 'Get Coordinates from Map'.", 64, "Enter Valid Coordinate")
+                MsgBox("Please enter valid X and Y coordinates or click 'Get Coordinates from Map'.", MsgBoxStyle.Information, "Enter Valid Coordinate")
                 Exit Sub
             End Try
         End If

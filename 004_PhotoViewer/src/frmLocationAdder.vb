@@ -80,7 +80,6 @@ Public Class frmLocationAdder
     Private Sub tboxLocDescription_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tboxLocDescription.Validating
         Try
             Dim i As Integer
-            Dim shapeFName As String
             Dim shapePointFName As String
             shapePointFName = tboxLocDescription.Text
             Dim shpFile As MapWinGIS.Shapefile = New MapWinGIS.Shapefile
@@ -247,12 +246,9 @@ Public Class frmLocationAdder
         Dim reply As Boolean
         Dim shpFName As String
         Dim photoFName As String
-        Dim ibjFName As String
         Dim i As Integer
-        Dim j As Integer
         Dim locID As Integer
         Dim shapeIcon As System.Drawing.Icon
-        Dim shapePoint As MapWinGIS.Point
         Dim shpLayer As MapWinGIS.Shape
         Dim shpFile As MapWinGIS.Shapefile
         Dim shpPoint As MapWinGIS.Point
@@ -260,7 +256,6 @@ Public Class frmLocationAdder
         Dim imgPointType As MapWinGIS.Image
         Dim shpFileDirName As String
         Dim numShpfile As Integer
-        Dim errMsg As String
         Dim retVal As Boolean
         Dim bmpFName As String
 
@@ -372,11 +367,9 @@ Public Class frmLocationAdder
             shpLayer.Create(MapWinGIS.ShpfileType.SHP_POINT)
             shpPoint = New MapWinGIS.Point()
             shpPoint.x = tempXCoord
-            shapePoint = shpPoint
             shpPoint.y = tempYCoord
-            shapePoint = shpPoint
             ' A point shape holds its single point at index 0.
-            retVal = shpLayer.InsertPoint(shapePoint, 0)
+            retVal = shpLayer.InsertPoint(shpPoint, 0)
             ' The shape is appended at index numShpfile, the count before the insert, so i =
             ' numShpfile addresses the new record for the cell edits below.
             retVal = shpFile.EditInsertShape(shpLayer, numShpfile)

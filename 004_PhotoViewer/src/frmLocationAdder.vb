@@ -80,15 +80,15 @@ Public Class frmLocationAdder
     Private Sub tboxLocDescription_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tboxLocDescription.Validating
         Try
             Dim i As Integer
-            Dim shapePointFName As String
-            shapePointFName = tboxLocDescription.Text
+            Dim newLocName As String
+            newLocName = tboxLocDescription.Text
             Dim shpFile As MapWinGIS.Shapefile = New MapWinGIS.Shapefile
             If tboxLocDescription.Text <> "" Then
                 shpFile.Open(sfName)
                 For i = 0 To shpFile.NumShapes - 1
                     ' Column 1 holds the location name, and the match ignores case, so "Dock" and
                     ' "dock" clash.
-                    If LCase(shapePointFName) = (LCase(shpFile.CellValue(1, i))) Then
+                    If LCase(newLocName) = (LCase(shpFile.CellValue(1, i))) Then
                         MsgBox("That location already exists in this Shapefile")
                         tboxLocDescription.Text = ""
                         ' Cancel keeps focus in the name box when this runs as the Validating
@@ -245,11 +245,10 @@ Public Class frmLocationAdder
 
         Dim reply As Boolean
         Dim shpFName As String
-        Dim photoFName As String
         Dim i As Integer
         Dim locID As Integer
         Dim shapeIcon As System.Drawing.Icon
-        Dim shpLayer As MapWinGIS.Shape
+        Dim newShape As MapWinGIS.Shape
         Dim shpFile As MapWinGIS.Shapefile
         Dim shpPoint As MapWinGIS.Point
 
@@ -257,10 +256,10 @@ Public Class frmLocationAdder
         Dim shpFileDirName As String
         Dim numShpfile As Integer
         Dim retVal As Boolean
-        Dim bmpFName As String
+        Dim shpPartFName As String
 
         Try
-            shpLayer = New MapWinGIS.Shape()
+            newShape = New MapWinGIS.Shape()
             shpPoint = New MapWinGIS.Point()
             shpFile = New MapWinGIS.Shapefile()
 
@@ -286,8 +285,8 @@ Public Class frmLocationAdder
             ' passing validation.
             For i = 0 To shpFile.NumShapes - 1
                 If LCase(locName) = (LCase(shpFile.CellValue(1, i))) Then
-                    photoFName = Path.GetFileNameWithoutExtension(sfName) & ".shp"
-                    MsgBox("That Location Name already exists in the Shapefile: " & photoFName)
+                    shpFName = Path.GetFileNameWithoutExtension(sfName) & ".shp"
+                    MsgBox("That Location Name already exists in the Shapefile: " & shpFName)
                     shpFile.Close()
                     addingLoc = False
                     Exit Sub
@@ -363,16 +362,16 @@ Public Class frmLocationAdder
             ' Editing starts before the shape count is read for the insert index.
             shpFile.StartEditingShapes()
             numShpfile = shpFile.NumShapes
-            shpLayer = New MapWinGIS.Shape()
-            shpLayer.Create(MapWinGIS.ShpfileType.SHP_POINT)
+            newShape = New MapWinGIS.Shape()
+            newShape.Create(MapWinGIS.ShpfileType.SHP_POINT)
             shpPoint = New MapWinGIS.Point()
             shpPoint.x = tempXCoord
             shpPoint.y = tempYCoord
             ' A point shape holds its single point at index 0.
-            retVal = shpLayer.InsertPoint(shpPoint, 0)
+            retVal = newShape.InsertPoint(shpPoint, 0)
             ' The shape is appended at index numShpfile, the count before the insert, so i =
             ' numShpfile addresses the new record for the cell edits below.
-            retVal = shpFile.EditInsertShape(shpLayer, numShpfile)
+            retVal = shpFile.EditInsertShape(newShape, numShpfile)
             i = numShpfile
             ' Fields are found by name through FindSFIndex, so their order in the attribute table
             ' does not matter.
@@ -387,23 +386,23 @@ Public Class frmLocationAdder
             shpFile.StopEditingShapes(True, True)
             retVal = shpFile.Close()
             shpFile = Nothing
-            shpLayer = Nothing
+            newShape = Nothing
             shpPoint = Nothing
-            photoFName = Path.GetFileNameWithoutExtension(sfName)
+            shpFName = Path.GetFileNameWithoutExtension(sfName)
             shpFileDirName = Path.GetDirectoryName(sfName)
-            bmpFName = Dir(Path.Combine(shpFileDirName, photoFName & ".*"))
+            shpPartFName = Dir(Path.Combine(shpFileDirName, shpFName & ".*"))
             ' Dir with a pattern returns the first match, Dir() with no argument returns the next,
             ' and "" ends the loop.
-            Do Until bmpFName = ""
-                Select Case LCase(Path.GetExtension(bmpFName))
+            Do Until shpPartFName = ""
+                Select Case LCase(Path.GetExtension(shpPartFName))
                     ' .sbn and .sbx are the shapefile's spatial index files, which no longer match
                     ' after a shape is added.
                     Case ".sbx"
-                        Kill(Path.Combine(shpFileDirName, bmpFName))
+                        Kill(Path.Combine(shpFileDirName, shpPartFName))
                     Case ".sbn"
-                        Kill(Path.Combine(shpFileDirName, bmpFName))
+                        Kill(Path.Combine(shpFileDirName, shpPartFName))
                 End Select
-                bmpFName = Dir()
+                shpPartFName = Dir()
             Loop
             ' The layer is removed and added again so the map shows the new shape; without a
             ' handle, it is found by file name.

@@ -242,7 +242,7 @@ Public Class frmCommentViewer
     ''' the query.
     ''' </summary>
     Public Sub UpdateLVComments(ByVal sender As System.Object, ByVal selectedPicID As Integer)
-        Dim x, i, locationID, photoIDToSelect As Integer
+        Dim x, i, locationID, rowToSelect As Integer
         Try
             locationID = fPhotoViewer.cboxLocations.SelectedIndex
             locationID = fPhotoViewer.Locations(locationID).locationID
@@ -275,13 +275,13 @@ Public Class frmCommentViewer
                     ' Rows come sorted by Comment_ID, so the last match is the highest comment for
                     ' that photo. With no match the index stays 0 and the first row is selected.
                     If ComDT.Rows(x).Item("Photo_ID") = selectedPicID Then
-                        photoIDToSelect = x
+                        rowToSelect = x
                     End If
                     i = i + 1
                 Next
                 ' The list gets focus so the selected and focused row is highlighted.
                 lvComments.[Select]()
-                lvComments.Items(photoIDToSelect).Selected = True
+                lvComments.Items(rowToSelect).Selected = True
                 lvComments.SelectedItems(0).Focused = True
                 lvComments.SelectedItems(0).EnsureVisible()
                 lvComments_Click(sender, New System.EventArgs)
@@ -309,9 +309,9 @@ Public Class frmCommentViewer
                     i = i + 1
                 Next
                 ' The last row holds the highest Comment_ID for the photo.
-                photoIDToSelect = ComDT.Rows.Count - 1
+                rowToSelect = ComDT.Rows.Count - 1
                 lvComments.[Select]()
-                lvComments.Items(photoIDToSelect).Selected = True
+                lvComments.Items(rowToSelect).Selected = True
                 lvComments.SelectedItems(0).Focused = True
                 lvComments.SelectedItems(0).EnsureVisible()
                 lvComments_Click(sender, New System.EventArgs)

@@ -1096,7 +1096,6 @@ FinalizeInit:
         Dim tempImage As System.Drawing.Image
         Dim imageName As String
         Dim scale As Double
-        Dim m_image As New MapWinGIS.Image
         Dim oldImage As System.Drawing.Image = pboxViewer.Image
 
         Try

@@ -1067,14 +1067,14 @@ Public Class clsODPMWInterface
         ' The layers value after "getmap&layers=" (any case) is reused as QUERY_LAYERS. If the
         ' pattern does not match, the whole request string is left in place.
         Dim QueryLayers As Object = Regex.Replace(getMapRequest, "^.*getmap&layers=([^&]+)&.*$", "$1", RegexOptions.IgnoreCase)
-        Dim URI167 As String = getMapRequest.Replace("REQUEST=getmap", "REQUEST=getfeatureinfo") & "&QUERY_LAYERS=" & QueryLayers & "&X=" & x.ToString & "&Y=" & y.ToString
+        Dim featureInfoRequest As String = getMapRequest.Replace("REQUEST=getmap", "REQUEST=getfeatureinfo") & "&QUERY_LAYERS=" & QueryLayers & "&X=" & x.ToString & "&Y=" & y.ToString
         Try
-            Dim ttt As String = Comm.DownloadFileTextNoPrg(URI167)
+            Dim reply As String = Comm.DownloadFileTextNoPrg(featureInfoRequest)
             Dim rtnXML As New XmlDocument
             ' With no resolver, external DTDs and entities in the server reply are not fetched.
             rtnXML.XmlResolver = Nothing
             ' The XML declaration is stripped before parsing the reply.
-            rtnXML.LoadXml(Regex.Replace(ttt, "^<\?xml[^>]*\?>", "", RegexOptions.IgnoreCase))
+            rtnXML.LoadXml(Regex.Replace(reply, "^<\?xml[^>]*\?>", "", RegexOptions.IgnoreCase))
             Return rtnXML
         Catch
             ' A failed request or a reply that is not XML (plain text, an HTML page) gives Nothing,

@@ -347,7 +347,7 @@ Public Class clsODPMWInterface
         ' Set while the plug-in removes its own hidden layers, so those removals are not handled
         ' again here.
         If IgnoreRemovalEvents = True Then Exit Sub
-        Dim tt As Boolean = False
+        Dim itemRemoved As Boolean = False
         Dim i As Integer
         ' Each loop stops right after its RemoveAt, so removing inside the For does not skip or
         ' overrun an index.
@@ -357,7 +357,7 @@ Public Class clsODPMWInterface
                 If Not EROSItem Is Nothing Then EROSItem.ResetTimers()
                 RemoveODPLayer(LayerPointerToDelete)
                 AddedItems.RemoveAt(i)
-                tt = True
+                itemRemoved = True
                 Exit For
             End If
         Next
@@ -368,7 +368,7 @@ Public Class clsODPMWInterface
                 If Not EROSItem Is Nothing Then EROSItem.ResetTimers()
                 RemoveODPLayer(LayerPointerToDelete)
                 AddedItemsSB.Items.Remove(LayerPointerToDelete)
-                tt = True
+                itemRemoved = True
                 Exit For
             End If
         Next
@@ -381,13 +381,13 @@ Public Class clsODPMWInterface
                     EROSItem.Halt()
                     EROSItem.Close()
                     EROSItem = Nothing
-                    tt = True
+                    itemRemoved = True
                 End If
             End If
         End If
         ' ResetLayers runs only when this call removed something, no screen-based item is left and
         ' no EROS downloader is open.
-        If tt = True Then
+        If itemRemoved = True Then
             If AddedItemsSB.Items.Count = 0 Then
                 If EROSItem Is Nothing Then
                     ResetLayers()
@@ -1087,14 +1087,14 @@ Public Class clsODPMWInterface
     ''' are removed as they are found.
     ''' </summary>
     Public Sub RemoveZombieLayers()
-        Dim tt As Boolean = False
+        Dim itemRemoved As Boolean = False
         For i As Integer = AddedItems.Count - 1 To 0 Step -1
             Dim LayerPointerToDelete As clsLoadedItem = _
                 CType(AddedItems.Item(i), clsLoadedItem)
             If m_MapWin.Layers.Item(LayerPointerToDelete.mwLayerHandle) Is Nothing Then
                 Call RemoveODPLayer(LayerPointerToDelete)
                 AddedItems.RemoveAt(i)
-                tt = True
+                itemRemoved = True
             End If
         Next
         For i As Integer = AddedItemsSB.Items.Count - 1 To 0 Step -1
@@ -1103,12 +1103,12 @@ Public Class clsODPMWInterface
             If m_MapWin.Layers.Item(LayerPointerToDelete.mwLayerHandle) Is Nothing Then
                 Call RemoveODPLayer(LayerPointerToDelete)
                 AddedItemsSB.Items.RemoveAt(i)
-                tt = True
+                itemRemoved = True
             End If
         Next
         ' The coordinate system is reset only when something was dropped and no screen-based item
         ' is left.
-        If tt = True Then
+        If itemRemoved = True Then
             If AddedItemsSB.Items.Count = 0 Then
                 Call ResetLayers()
             End If
@@ -1146,7 +1146,7 @@ Public Class clsODPMWInterface
             End Try
 
             Dim ArrayToSort As New ArrayList
-            Dim sbf As Boolean = False
+            Dim noticeShown As Boolean = False
             'We must get the original projection!
 
             Dim rootElement As XmlElement = CType(myDoc.GetElementsByTagName("OnlineDataSources")(0), XmlElement)
@@ -1158,8 +1158,8 @@ Public Class clsODPMWInterface
                 If element.Name = "OnlineLayer" Then
                     ' The notice is shown once per project load, however many online layers there
                     ' are.
-                    If Not sbf Then
-                        sbf = True
+                    If Not noticeShown Then
+                        noticeShown = True
 
                         MsgBox("One or more online layers have been detected. These are now being reloaded." & vbCrLf & vbCrLf & "It may take a few moments for the online data to appear.", MsgBoxStyle.Information, "Online Data Loading")
                     End If
@@ -1258,9 +1258,9 @@ Public Class clsODPMWInterface
                 ' handle. Its imagery is loaded in the second pass when it starts visible.
                 If tLoadedItem.FriendlyName = "EROS Online Dataset" Then
                     If EROSItem Is Nothing Then
-                        Dim tt As String = GetTempFile()
+                        Dim tempFile As String = GetTempFile()
                         Dim myBitmap As New Bitmap(1, 1)
-                        Dim filename As String = System.IO.Path.ChangeExtension(tt, ".bmp")
+                        Dim filename As String = System.IO.Path.ChangeExtension(tempFile, ".bmp")
                         myBitmap.Save(filename, System.Drawing.Imaging.ImageFormat.Bmp)
                         Dim addedLayer As MapWindow.Interfaces.Layer = m_MapWin.Layers.Add(filename, tLoadedItem.FriendlyName)
                         tLoadedItem.mwLayerHandle = addedLayer.Handle

@@ -281,12 +281,12 @@ Public Class clsODPMWInterface
 
                     ' Only major.minor is sent. The process id is passed after a space as a
                     ' separate argument.
-                    Dim AssemblyName As String = Reflection.Assembly.GetExecutingAssembly.GetName.Version.Major.ToString & "." & Reflection.Assembly.GetExecutingAssembly.GetName.Version.Minor.ToString
+                    Dim CurrentVersion As String = Reflection.Assembly.GetExecutingAssembly.GetName.Version.Major.ToString & "." & Reflection.Assembly.GetExecutingAssembly.GetName.Version.Minor.ToString
                     Dim UpdateToolPath As String = System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\UpdateCheck.exe"
                     If System.IO.File.Exists(UpdateToolPath) Then
                         Dim UCMetaData As New System.Diagnostics.ProcessStartInfo
                         UCMetaData.FileName = UpdateToolPath
-                        UCMetaData.Arguments = "http://updates.plugin-author.example/SoftwareUpdates/checkupdate.php?p=MWODP&cv=" & AssemblyName.ToString & " " & System.Diagnostics.Process.GetCurrentProcess.Id.ToString
+                        UCMetaData.Arguments = "http://updates.plugin-author.example/SoftwareUpdates/checkupdate.php?p=MWODP&cv=" & CurrentVersion & " " & System.Diagnostics.Process.GetCurrentProcess.Id.ToString
                         System.Diagnostics.Process.Start(UCMetaData)
                     Else
                         If MsgBox("The Update Check tool could not be located; all updates will need to be manually downloaded." & vbCrLf & vbCrLf & "Open the download page now?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, "Update Check Tool Not Found") = MsgBoxResult.Yes Then
@@ -742,7 +742,7 @@ Public Class clsODPMWInterface
                     m_MapWin.View.UnlockLegend()
                     Exit Sub
                 End If
-                Dim pThread As New ReprojectProgressCallback(Me)
+                Dim progressCallback As New ReprojectProgressCallback(Me)
                 For Each subDir As System.IO.DirectoryInfo In tmpDirectory2
                     ' This local variable hides the field of the same name inside the loop. The
                     ' ElseIf branch below reads the field. Each cache subfolder is named after a
@@ -752,9 +752,9 @@ Public Class clsODPMWInterface
                     Dim tmpStr As String = subDir.FullName & "\comments.shp"
                     MapWinGeoProc.DataManagement.DeleteShapefile(tmpStr)
                     Dim aLyr As MapWindow.Interfaces.Layer = m_MapWin.Layers.Item(HandleWithComments)
-                    MapWinGeoProc.SpatialReference.ProjectShapefile(aLyr.Projection, originalProjection, m_MapWin.Layers.Item(HandleWithComments).FileName, tmpStr, pThread)
+                    MapWinGeoProc.SpatialReference.ProjectShapefile(aLyr.Projection, originalProjection, m_MapWin.Layers.Item(HandleWithComments).FileName, tmpStr, progressCallback)
                 Next
-                pThread.Progress("Status", 100, "")
+                progressCallback.Progress("Status", 100, "")
             ElseIf originalProjection <> "" Then
                 Dim tmpSHPFileOrigProj As String
                 tmpSHPFileOrigProj = Me.m_MapWin.Layers.Item(HandleWithComments).FileName.Substring(0, Me.m_MapWin.Layers.Item(HandleWithComments).FileName.IndexOf("\reprojected_cache"))
@@ -763,11 +763,11 @@ Public Class clsODPMWInterface
                 End If
                 tmpSHPFileOrigProj = tmpSHPFileOrigProj & Path.GetFileName(m_MapWin.Layers.Item(HandleWithComments).FileName)
 
-                Dim pThread As New ReprojectProgressCallback(Me)
+                Dim progressCallback As New ReprojectProgressCallback(Me)
                 MapWinGeoProc.DataManagement.DeleteShapefile(tmpSHPFileOrigProj)
                 Dim aLyr As MapWindow.Interfaces.Layer = m_MapWin.Layers.Item(HandleWithComments)
-                MapWinGeoProc.SpatialReference.ProjectShapefile(aLyr.Projection, originalProjection, m_MapWin.Layers.Item(HandleWithComments).FileName, tmpSHPFileOrigProj, pThread)
-                pThread.Progress("Status", 100, "")
+                MapWinGeoProc.SpatialReference.ProjectShapefile(aLyr.Projection, originalProjection, m_MapWin.Layers.Item(HandleWithComments).FileName, tmpSHPFileOrigProj, progressCallback)
+                progressCallback.Progress("Status", 100, "")
             End If
             m_MapWin.View.UnlockMap()
             m_MapWin.View.UnlockLegend()

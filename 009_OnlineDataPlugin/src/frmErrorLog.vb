@@ -67,7 +67,7 @@ Partial Public Class frmErrorLog
     ''' A user close only hides the form, so its log survives later Add calls; application exit,
     ''' Windows shutdown and Task Manager really close it.
     ''' </summary>
-    Private Sub frmUnhandledEx_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmErrorLog_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If e.CloseReason <> System.Windows.Forms.CloseReason.ApplicationExitCall Then
             If e.CloseReason <> System.Windows.Forms.CloseReason.WindowsShutDown And _
                 e.CloseReason <> System.Windows.Forms.CloseReason.TaskManagerClosing Then
@@ -77,7 +77,7 @@ Partial Public Class frmErrorLog
         End If
     End Sub
 
-    Private Sub frmUnhandledEx_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmErrorLog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Cursor = Cursors.Default
         Try
             Dim regMWSettings As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\\MapWindowODP", False)

@@ -202,8 +202,7 @@ Public Class clsODPMWInterface
         For Each FileInfo As IO.FileInfo In FileInfos
             If FileInfo.Name.Contains("MWODP-") Then
                 Try
-                    Dim tmp As String = FileInfo.FullName
-                    System.IO.File.Delete(tmp)
+                    System.IO.File.Delete(FileInfo.FullName)
                 Catch
 
                 End Try
@@ -1239,18 +1238,16 @@ Public Class clsODPMWInterface
 
                     ' A layer starts visible when it was saved visible or had dynamic visibility
                     ' turned on.
-                    If loadedItemData.ProjectLoading_CustomizationsNode.Attributes("Visible").InnerText = "True" OrElse CType(loadedItemData.ProjectLoading_CustomizationsNode, XmlNode).Item("DynamicVisibility").Attributes("UseDynamicVisibility").InnerText = "True" Then
+                    If loadedItemData.ProjectLoading_CustomizationsNode.Attributes("Visible").InnerText = "True" OrElse loadedItemData.ProjectLoading_CustomizationsNode.Item("DynamicVisibility").Attributes("UseDynamicVisibility").InnerText = "True" Then
                         loadedItemData.ProjectLoading_StartVisible = True
                     End If
 
                 End If
             Next
 
-            Dim ICS As IComparer = New LoadedItemSortClass
-
             ' Items are added in ascending group position, so each MoveTo places a layer in a
             ' group that already holds the ones saved below it.
-            ArrayToSort.Sort(ICS)
+            ArrayToSort.Sort(New LoadedItemSortClass)
 
 
             For Each tLoadedItem As clsLoadedItem In ArrayToSort
@@ -1326,10 +1323,9 @@ Public Class clsODPMWInterface
         If Not (OverrideSize.Width = 0 And OverrideSize.Height = 0) Then
             Return OverrideSize
         End If
-        Dim tRetval As New System.Drawing.Size( _
+        Return New System.Drawing.Size( _
             CType(m_MapWin.GetOCX, AxMapWinGIS.AxMap).Width, _
             CType(m_MapWin.GetOCX, AxMapWinGIS.AxMap).Height)
-        Return tRetval
     End Function
     Public Sub AddAndStartLoadedItem(ByVal newItem As clsLoadedItem, ByVal startVisible As Boolean, ByVal startDelay As Boolean)
 

@@ -202,8 +202,7 @@ Public Class clsODPMWInterface
         For Each FileInfo As IO.FileInfo In FileInfos
             If FileInfo.Name.Contains("MWODP-") Then
                 Try
-                    Dim tmp As String = FileInfo.FullName
-                    System.IO.File.Delete(tmp)
+                    System.IO.File.Delete(FileInfo.FullName)
                 Catch
 
                 End Try
@@ -281,12 +280,12 @@ Public Class clsODPMWInterface
 
                     ' Only major.minor is sent. The process id is passed after a space as a
                     ' separate argument.
-                    Dim AssemblyName As String = Reflection.Assembly.GetExecutingAssembly.GetName.Version.Major.ToString & "." & Reflection.Assembly.GetExecutingAssembly.GetName.Version.Minor.ToString
+                    Dim CurrentVersion As String = Reflection.Assembly.GetExecutingAssembly.GetName.Version.Major.ToString & "." & Reflection.Assembly.GetExecutingAssembly.GetName.Version.Minor.ToString
                     Dim UpdateToolPath As String = System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\UpdateCheck.exe"
                     If System.IO.File.Exists(UpdateToolPath) Then
                         Dim UCMetaData As New System.Diagnostics.ProcessStartInfo
                         UCMetaData.FileName = UpdateToolPath
-                        UCMetaData.Arguments = "http://updates.plugin-author.example/SoftwareUpdates/checkupdate.php?p=MWODP&cv=" & AssemblyName.ToString & " " & System.Diagnostics.Process.GetCurrentProcess.Id.ToString
+                        UCMetaData.Arguments = "http://updates.plugin-author.example/SoftwareUpdates/checkupdate.php?p=MWODP&cv=" & CurrentVersion & " " & System.Diagnostics.Process.GetCurrentProcess.Id.ToString
                         System.Diagnostics.Process.Start(UCMetaData)
                     Else
                         If MsgBox("The Update Check tool could not be located; all updates will need to be manually downloaded." & vbCrLf & vbCrLf & "Open the download page now?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, "Update Check Tool Not Found") = MsgBoxResult.Yes Then
@@ -347,7 +346,7 @@ Public Class clsODPMWInterface
         ' Set while the plug-in removes its own hidden layers, so those removals are not handled
         ' again here.
         If IgnoreRemovalEvents = True Then Exit Sub
-        Dim tt As Boolean = False
+        Dim itemRemoved As Boolean = False
         Dim i As Integer
         ' Each loop stops right after its RemoveAt, so removing inside the For does not skip or
         ' overrun an index.
@@ -357,7 +356,7 @@ Public Class clsODPMWInterface
                 If Not EROSItem Is Nothing Then EROSItem.ResetTimers()
                 RemoveODPLayer(LayerPointerToDelete)
                 AddedItems.RemoveAt(i)
-                tt = True
+                itemRemoved = True
                 Exit For
             End If
         Next
@@ -368,7 +367,7 @@ Public Class clsODPMWInterface
                 If Not EROSItem Is Nothing Then EROSItem.ResetTimers()
                 RemoveODPLayer(LayerPointerToDelete)
                 AddedItemsSB.Items.Remove(LayerPointerToDelete)
-                tt = True
+                itemRemoved = True
                 Exit For
             End If
         Next
@@ -381,13 +380,13 @@ Public Class clsODPMWInterface
                     EROSItem.Halt()
                     EROSItem.Close()
                     EROSItem = Nothing
-                    tt = True
+                    itemRemoved = True
                 End If
             End If
         End If
         ' ResetLayers runs only when this call removed something, no screen-based item is left and
         ' no EROS downloader is open.
-        If tt = True Then
+        If itemRemoved = True Then
             If AddedItemsSB.Items.Count = 0 Then
                 If EROSItem Is Nothing Then
                     ResetLayers()
@@ -742,7 +741,7 @@ Public Class clsODPMWInterface
                     m_MapWin.View.UnlockLegend()
                     Exit Sub
                 End If
-                Dim pThread As New ReprojectProgressCallback(Me)
+                Dim progressCallback As New ReprojectProgressCallback(Me)
                 For Each subDir As System.IO.DirectoryInfo In tmpDirectory2
                     ' This local variable hides the field of the same name inside the loop. The
                     ' ElseIf branch below reads the field. Each cache subfolder is named after a
@@ -752,9 +751,9 @@ Public Class clsODPMWInterface
                     Dim tmpStr As String = subDir.FullName & "\comments.shp"
                     MapWinGeoProc.DataManagement.DeleteShapefile(tmpStr)
                     Dim aLyr As MapWindow.Interfaces.Layer = m_MapWin.Layers.Item(HandleWithComments)
-                    MapWinGeoProc.SpatialReference.ProjectShapefile(aLyr.Projection, originalProjection, m_MapWin.Layers.Item(HandleWithComments).FileName, tmpStr, pThread)
+                    MapWinGeoProc.SpatialReference.ProjectShapefile(aLyr.Projection, originalProjection, m_MapWin.Layers.Item(HandleWithComments).FileName, tmpStr, progressCallback)
                 Next
-                pThread.Progress("Status", 100, "")
+                progressCallback.Progress("Status", 100, "")
             ElseIf originalProjection <> "" Then
                 Dim tmpSHPFileOrigProj As String
                 tmpSHPFileOrigProj = Me.m_MapWin.Layers.Item(HandleWithComments).FileName.Substring(0, Me.m_MapWin.Layers.Item(HandleWithComments).FileName.IndexOf("\reprojected_cache"))
@@ -763,11 +762,11 @@ Public Class clsODPMWInterface
                 End If
                 tmpSHPFileOrigProj = tmpSHPFileOrigProj & Path.GetFileName(m_MapWin.Layers.Item(HandleWithComments).FileName)
 
-                Dim pThread As New ReprojectProgressCallback(Me)
+                Dim progressCallback As New ReprojectProgressCallback(Me)
                 MapWinGeoProc.DataManagement.DeleteShapefile(tmpSHPFileOrigProj)
                 Dim aLyr As MapWindow.Interfaces.Layer = m_MapWin.Layers.Item(HandleWithComments)
-                MapWinGeoProc.SpatialReference.ProjectShapefile(aLyr.Projection, originalProjection, m_MapWin.Layers.Item(HandleWithComments).FileName, tmpSHPFileOrigProj, pThread)
-                pThread.Progress("Status", 100, "")
+                MapWinGeoProc.SpatialReference.ProjectShapefile(aLyr.Projection, originalProjection, m_MapWin.Layers.Item(HandleWithComments).FileName, tmpSHPFileOrigProj, progressCallback)
+                progressCallback.Progress("Status", 100, "")
             End If
             m_MapWin.View.UnlockMap()
             m_MapWin.View.UnlockLegend()
@@ -1067,14 +1066,14 @@ Public Class clsODPMWInterface
         ' The layers value after "getmap&layers=" (any case) is reused as QUERY_LAYERS. If the
         ' pattern does not match, the whole request string is left in place.
         Dim QueryLayers As Object = Regex.Replace(getMapRequest, "^.*getmap&layers=([^&]+)&.*$", "$1", RegexOptions.IgnoreCase)
-        Dim URI167 As String = getMapRequest.Replace("REQUEST=getmap", "REQUEST=getfeatureinfo") & "&QUERY_LAYERS=" & QueryLayers & "&X=" & x.ToString & "&Y=" & y.ToString
+        Dim featureInfoRequest As String = getMapRequest.Replace("REQUEST=getmap", "REQUEST=getfeatureinfo") & "&QUERY_LAYERS=" & QueryLayers & "&X=" & x.ToString & "&Y=" & y.ToString
         Try
-            Dim ttt As String = Comm.DownloadFileTextNoPrg(URI167)
+            Dim reply As String = Comm.DownloadFileTextNoPrg(featureInfoRequest)
             Dim rtnXML As New XmlDocument
             ' With no resolver, external DTDs and entities in the server reply are not fetched.
             rtnXML.XmlResolver = Nothing
             ' The XML declaration is stripped before parsing the reply.
-            rtnXML.LoadXml(Regex.Replace(ttt, "^<\?xml[^>]*\?>", "", RegexOptions.IgnoreCase))
+            rtnXML.LoadXml(Regex.Replace(reply, "^<\?xml[^>]*\?>", "", RegexOptions.IgnoreCase))
             Return rtnXML
         Catch
             ' A failed request or a reply that is not XML (plain text, an HTML page) gives Nothing,
@@ -1087,14 +1086,14 @@ Public Class clsODPMWInterface
     ''' are removed as they are found.
     ''' </summary>
     Public Sub RemoveZombieLayers()
-        Dim tt As Boolean = False
+        Dim itemRemoved As Boolean = False
         For i As Integer = AddedItems.Count - 1 To 0 Step -1
             Dim LayerPointerToDelete As clsLoadedItem = _
                 CType(AddedItems.Item(i), clsLoadedItem)
             If m_MapWin.Layers.Item(LayerPointerToDelete.mwLayerHandle) Is Nothing Then
                 Call RemoveODPLayer(LayerPointerToDelete)
                 AddedItems.RemoveAt(i)
-                tt = True
+                itemRemoved = True
             End If
         Next
         For i As Integer = AddedItemsSB.Items.Count - 1 To 0 Step -1
@@ -1103,12 +1102,12 @@ Public Class clsODPMWInterface
             If m_MapWin.Layers.Item(LayerPointerToDelete.mwLayerHandle) Is Nothing Then
                 Call RemoveODPLayer(LayerPointerToDelete)
                 AddedItemsSB.Items.RemoveAt(i)
-                tt = True
+                itemRemoved = True
             End If
         Next
         ' The coordinate system is reset only when something was dropped and no screen-based item
         ' is left.
-        If tt = True Then
+        If itemRemoved = True Then
             If AddedItemsSB.Items.Count = 0 Then
                 Call ResetLayers()
             End If
@@ -1146,7 +1145,7 @@ Public Class clsODPMWInterface
             End Try
 
             Dim ArrayToSort As New ArrayList
-            Dim sbf As Boolean = False
+            Dim noticeShown As Boolean = False
             'We must get the original projection!
 
             Dim rootElement As XmlElement = CType(myDoc.GetElementsByTagName("OnlineDataSources")(0), XmlElement)
@@ -1158,8 +1157,8 @@ Public Class clsODPMWInterface
                 If element.Name = "OnlineLayer" Then
                     ' The notice is shown once per project load, however many online layers there
                     ' are.
-                    If Not sbf Then
-                        sbf = True
+                    If Not noticeShown Then
+                        noticeShown = True
 
                         MsgBox("One or more online layers have been detected. These are now being reloaded." & vbCrLf & vbCrLf & "It may take a few moments for the online data to appear.", MsgBoxStyle.Information, "Online Data Loading")
                     End If
@@ -1239,18 +1238,16 @@ Public Class clsODPMWInterface
 
                     ' A layer starts visible when it was saved visible or had dynamic visibility
                     ' turned on.
-                    If loadedItemData.ProjectLoading_CustomizationsNode.Attributes("Visible").InnerText = "True" OrElse CType(loadedItemData.ProjectLoading_CustomizationsNode, XmlNode).Item("DynamicVisibility").Attributes("UseDynamicVisibility").InnerText = "True" Then
+                    If loadedItemData.ProjectLoading_CustomizationsNode.Attributes("Visible").InnerText = "True" OrElse loadedItemData.ProjectLoading_CustomizationsNode.Item("DynamicVisibility").Attributes("UseDynamicVisibility").InnerText = "True" Then
                         loadedItemData.ProjectLoading_StartVisible = True
                     End If
 
                 End If
             Next
 
-            Dim ICS As IComparer = New LoadedItemSortClass
-
             ' Items are added in ascending group position, so each MoveTo places a layer in a
             ' group that already holds the ones saved below it.
-            ArrayToSort.Sort(ICS)
+            ArrayToSort.Sort(New LoadedItemSortClass)
 
 
             For Each tLoadedItem As clsLoadedItem In ArrayToSort
@@ -1258,9 +1255,9 @@ Public Class clsODPMWInterface
                 ' handle. Its imagery is loaded in the second pass when it starts visible.
                 If tLoadedItem.FriendlyName = "EROS Online Dataset" Then
                     If EROSItem Is Nothing Then
-                        Dim tt As String = GetTempFile()
+                        Dim tempFile As String = GetTempFile()
                         Dim myBitmap As New Bitmap(1, 1)
-                        Dim filename As String = System.IO.Path.ChangeExtension(tt, ".bmp")
+                        Dim filename As String = System.IO.Path.ChangeExtension(tempFile, ".bmp")
                         myBitmap.Save(filename, System.Drawing.Imaging.ImageFormat.Bmp)
                         Dim addedLayer As MapWindow.Interfaces.Layer = m_MapWin.Layers.Add(filename, tLoadedItem.FriendlyName)
                         tLoadedItem.mwLayerHandle = addedLayer.Handle
@@ -1326,10 +1323,9 @@ Public Class clsODPMWInterface
         If Not (OverrideSize.Width = 0 And OverrideSize.Height = 0) Then
             Return OverrideSize
         End If
-        Dim tRetval As New System.Drawing.Size( _
+        Return New System.Drawing.Size( _
             CType(m_MapWin.GetOCX, AxMapWinGIS.AxMap).Width, _
             CType(m_MapWin.GetOCX, AxMapWinGIS.AxMap).Height)
-        Return tRetval
     End Function
     Public Sub AddAndStartLoadedItem(ByVal newItem As clsLoadedItem, ByVal startVisible As Boolean, ByVal startDelay As Boolean)
 
